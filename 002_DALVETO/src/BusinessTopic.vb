@@ -137,9 +137,8 @@ Public Class BusinessTopic
 
         Public Sub Disconnect(ByVal app As Application)
 
-            ' definitions is Shared and was set by AddCustomProperties. ReleaseComObject throws on
-            ' Nothing, so Connect must have succeeded first.
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(definitions)
+            ' definitions is Shared and was set by AddCustomProperties.
+            Marshal.ReleaseComObject(definitions)
             definitions = Nothing
 
             transaction = Nothing
@@ -173,7 +172,7 @@ Public Class BusinessTopic
         End Sub
 
 
-        Public Sub transaction_execute(ByVal doc As Document)
+        Public Sub transaction_execute(ByVal doc As Document) Handles transaction.Execute
 
             ' we assume the local variable topic is set to the central topic of the document
 
@@ -309,7 +308,7 @@ Public Class BusinessTopic
 
         Public Sub Disconnect(ByVal app As Application)
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(definitions)
+            Marshal.ReleaseComObject(definitions)
             definitions = Nothing
 
             transaction = Nothing
@@ -332,7 +331,7 @@ Public Class BusinessTopic
         End Sub
 
 
-        Public Sub transaction_execute(ByVal doc As Document)
+        Public Sub transaction_execute(ByVal doc As Document) Handles transaction.Execute
 
             Dim task As New SetTask(topic)
 

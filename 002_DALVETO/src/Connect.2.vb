@@ -22,8 +22,8 @@ Partial Public Class Connect
     ' Declare a public object variable for your application. 
 
 	'// Declare ControlStripType objects
-	Public Shared ogcHelp As ControlStripType, centralCS As ControlStripType, csJobDescription As ControlStripType, csTask As ControlStripType, _
-       csTeamMember As ControlStripType, csAddComTopic As ControlStripType, csComPane As ControlStripType, csAddStage As ControlStripType
+	' The other strip types are declared with the control-strip fields in Connect.vb.
+	Public Shared ogcHelp As ControlStripType
 
 	'ogc pane
 
@@ -62,8 +62,7 @@ Partial Public Class Connect
 		applicationObject.ControlStripTypeRegistry.UnRegisterControlStripType("compane")
         applicationObject.ControlStripTypeRegistry.UnRegisterControlStripType("addStage")
 
-        ' Marshal.ReleaseComObject throws on Nothing, so a strip type that was never assigned
-        ' stops the rest of the teardown.
+        ' Marshal (DALVETO.Marshal) passes over Nothing and objects that are not COM objects.
         Marshal.ReleaseComObject(centralCS)
         Marshal.ReleaseComObject(csJobDescription)
         Marshal.ReleaseComObject(csTask)

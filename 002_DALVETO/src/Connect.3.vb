@@ -17,7 +17,7 @@ Namespace DALVETO
 		''' If/ElseIf chain where the first condition that holds wins, so the order of the branches
 		''' is part of the mapping. When no branch matches, myPane.browser is not assigned at all.
 		''' </summary>
-		Private Sub ogcHelpCommand_Click()
+		Private Sub ogcHelpCommand_Click() Handles ogcHelpCommand.Execute
 
             ' dalvetoVer is not declared in this method, so the value checkVersion returns stays set
             ' for the rest of Connect after this handler ends.

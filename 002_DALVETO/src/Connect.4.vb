@@ -8,7 +8,7 @@ Namespace DALVETO
 Partial Public Class Connect
     Implements Extensibility.IDTExtensibility2
 
-    Public Shared Sub openProjectCommand_Click()
+    Public Shared Sub openProjectCommand_Click() Handles openProjectCommand.Execute
         ' Unlike the other commands, this one returns without a message while any document is
         ' open.
         If applicationObject.Documents.Count > 0 Then Exit Sub
@@ -113,7 +113,7 @@ Partial Public Class Connect
         End Try
     End Sub
 
-    Public Shared Sub newProjectCommand_Click()
+    Public Shared Sub newProjectCommand_Click() Handles newProjectCommand.Execute
         If applicationObject.Documents.Count > 0 Then
             MsgBox("Sie müssen alle offene Dokumente schließen, bevor Sie ein neuen Projektt öffnen" & vbLf & "Bitte versuchen Sie es erneut.", , "DALVETO Fehler")
             Exit Sub
@@ -125,7 +125,7 @@ Partial Public Class Connect
         End If
     End Sub
 
-    Public Shared Sub importProjectCommand_Click()
+    Public Shared Sub importProjectCommand_Click() Handles importProjectCommand.Execute
         If applicationObject.Documents.Count > 0 Then
             MsgBox("Sie müssen alle offene Dokumente schließen, bevor Sie ein neuen Projektt öffnen" & vbLf & "Bitte versuchen Sie es erneut.", , "DALVETO Fehler")
             Exit Sub
@@ -136,7 +136,7 @@ Partial Public Class Connect
         End If
     End Sub
 
-    Public Shared Sub deleteProjectCommand_Click()
+    Public Shared Sub deleteProjectCommand_Click() Handles deleteProjectCommand.Execute
         If applicationObject.Documents.Count > 0 Then
             MsgBox("Sie müssen alle offene Dokumente schließen, bevor Sie ein neuen Projektt öffnen" & vbLf & "Bitte versuchen Sie es erneut.", , "DALVETO Fehler")
             Exit Sub
@@ -171,7 +171,7 @@ Partial Public Class Connect
         End If
     End Sub
 
-    Public Sub archiveProjectCommand_Click()
+    Public Sub archiveProjectCommand_Click() Handles archiveProjectCommand.Execute
         ' New, import, delete, archive and move all refuse to run while any document is open.
         If applicationObject.Documents.Count <> 0 Then
             MsgBox("Bitte schließen Sie alle geöffneten Dateien vor der Archivierung Ihres Projekts", , "DALVETO")
@@ -186,7 +186,7 @@ Partial Public Class Connect
                     ' Cancel on this prompt leaves the command. OK closes all documents through
                     ' closeAllDocs first.
                     If applicationObject.Documents.Count <> 0 Then
-                        If MsgBox("Um fortzufahren, müssen Sie zuerst alle offenen Dateien schließen." & vbCrLf & "Klicken Sie 'OK'  zum Speichern und / oder Schliessen.", MsgBoxStyle.OkCancel, Nothing) = MsgBoxResult.Ok Then closeAllDocs() Else Exit Sub
+                        If MsgBox("Um fortzufahren, müssen Sie zuerst alle offenen Dateien schließen." & vbCrLf & "Klicken Sie 'OK'  zum Speichern und / oder Schliessen.", MsgBoxStyle.OkCancel, Nothing) = MsgBoxResult.Ok Then newProjectForm.closeAllDocs() Else Exit Sub
                     End If
                 Catch ex As IOException
                     'Windows cannot find the path/file specified:
@@ -269,6 +269,15 @@ Partial Public Class Connect
                                 MsgBox(ex.StackTrace & vbCrLf & ex.Message)
                             End Try
 
+                            ' The project's folder is copied to the destination on the copy
+                            ' thread. A failed copy ends the command before the lists change.
+                            CopyStuff.sourcePath = sDestination
+                            CopyStuff.destinationPath = sDestination2
+                            thrdCopyFiles = New System.Threading.Thread(AddressOf CopyStuff.CopyFolder)
+                            thrdCopyFiles.Start()
+                            thrdCopyFiles.Join()
+                            If CopyStuff.copyError IsNot Nothing Then Throw CopyStuff.copyError
+
                         Catch ex As IOException
                             MsgBox(ex.StackTrace & ex.Message)
                             MsgBox("Quellen und Bestimmungsort müssen unterschiedlich sein." & vbCrLf & "Bitte wählen Sie einen anderen Ordner.")
@@ -349,7 +358,7 @@ Partial Public Class Connect
         Try
             Try
                 If applicationObject.Documents.Count <> 0 Then
-                    If MsgBox("Um fortzufahren, müssen Sie zuerst alle offenen Dateien schließen." & vbCrLf & "Klicken Sie 'OK'  zum Speichern und / oder Schliessen.", MsgBoxStyle.OkCancel, Nothing) = MsgBoxResult.Ok Then closeAllDocs() Else Exit Sub
+                    If MsgBox("Um fortzufahren, müssen Sie zuerst alle offenen Dateien schließen." & vbCrLf & "Klicken Sie 'OK'  zum Speichern und / oder Schliessen.", MsgBoxStyle.OkCancel, Nothing) = MsgBoxResult.Ok Then newProjectForm.closeAllDocs() Else Exit Sub
                 End If
             Catch ex As IOException
                 'Windows cannot find the path/file specified:
@@ -453,11 +462,11 @@ Partial Public Class Connect
 
     End Sub
 
-    Public Sub closeProjectCommand_Click()
+    Public Sub closeProjectCommand_Click() Handles closeProjectCommand.Execute
         ' The flag is cleared before closeAllDocs runs, so it stays cleared even if closing
         ' throws.
         projectLoaded = False
-        closeAllDocs()
+        newProjectForm.closeAllDocs()
     End Sub
 
     Public Shared Sub addProjectMemberActionCommand_Click()

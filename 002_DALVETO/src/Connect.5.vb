@@ -57,7 +57,7 @@ Partial Public Class Connect
         End If
     End Sub
 
-    Public Shared Sub createStageActionCommand_Click()
+    Public Shared Sub createStageActionCommand_Click() Handles createStageActionCommand.Execute
         If projectLoaded Then
 
             Try

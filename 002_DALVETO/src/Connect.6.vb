@@ -395,7 +395,7 @@ MsgBoxStyle.Information, "DALVETO Benachrichtigung")
     ''' sub map
     ''' </summary>
     ''' <remarks></remarks>
-    Sub csJobDescriptionCommand_Click()
+    Sub csJobDescriptionCommand_Click() Handles csJobDescriptionCommand.Execute
         Dim myMMap As Mindjet.MindManager.Interop.Document
         Try
             Dim theTopic As Mindjet.MindManager.Interop.Topic
@@ -499,7 +499,7 @@ MsgBoxStyle.Information, "DALVETO Benachrichtigung")
     ''' Project Control Navigator - set of templates for the different topics of management of the projects, open all six documents
     ''' </summary>
     ''' <remarks></remarks>
-    Public Sub dashNavCommand_Click() 'frmDashboardNav
+    Public Sub dashNavCommand_Click() Handles dashNavCommand.Execute 'frmDashboardNav
         Dim thisenvelope As New frmDashboardNav
         If thisenvelope.ShowDialog = Windows.Forms.DialogResult.OK Then
             ' The counter is Shared and is incremented before the Select, so the first OK opens
@@ -539,7 +539,7 @@ MsgBoxStyle.Information, "DALVETO Benachrichtigung")
     ''' Team member log.
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub csTeamMemberCommand_Click()
+    Private Sub csTeamMemberCommand_Click() Handles csTeamMemberCommand.Execute
         If projectLoaded Then
             Try
                 Dim thisenvelope As New frmTeamMember
@@ -560,7 +560,7 @@ MsgBoxStyle.Information, "DALVETO Benachrichtigung")
     ''' Project Task Command.
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub csTaskCommand_Click()
+    Private Sub csTaskCommand_Click() Handles csTaskCommand.Execute
         If projectLoaded Then
             Try
                 Dim thisenvelope As New frmTask
@@ -581,7 +581,7 @@ MsgBoxStyle.Information, "DALVETO Benachrichtigung")
     ''' Communications Plan form.
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub csComPaneCommand_Click()
+    Private Sub csComPaneCommand_Click() Handles csComPaneCommand.Execute
         If projectLoaded Then
             Try
                 Dim thisEnvelope As New frmCommunications

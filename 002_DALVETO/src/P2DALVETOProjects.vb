@@ -20,7 +20,7 @@ Namespace DALVETO
     End Class
     Public Class P2DALVETOProjects
 
-        Public a() As P2DALVETOProject
+        Public P2DALVETOProject() As P2DALVETOProject
 
         Public Sub addProject(ByVal aProject As P2DALVETOProject, ByRef projectCollection() As P2DALVETOProject)
 
@@ -48,13 +48,13 @@ Namespace DALVETO
         Public Function findProject(ByVal aProject As P2DALVETOProject, ByRef projectCollection As P2DALVETOProjects) As Integer
 
             Dim i As Integer
-            If projectCollection.a.Length >= 0 Then
+            If projectCollection.P2DALVETOProject.Length >= 0 Then
                 i = -1
                 Try
 
                     Dim ps As P2DALVETOProject
 
-                    For Each ps In projectCollection.a
+                    For Each ps In projectCollection.P2DALVETOProject
                         i = i + 1
                         ' Matches on mapPathPrefix alone, case-sensitive; returns the first
                         ' match's zero-based index.

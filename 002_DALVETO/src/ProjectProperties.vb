@@ -167,6 +167,35 @@ Public Class Timeline
     Public timelineRAG As RAG = RAG.green
 End Class
 
+''' <summary>Values of Budget.currency: 0 = none, 1 = euro, 2 = dollar, then the other codes.</summary>
+Public Enum BudgetCurrency
+    none = 0
+    EUR = 1
+    USD = 2
+    AED = 3
+    AUD = 4
+    CAD = 5
+    CHF = 6
+    CZK = 7
+    DKK = 8
+    GBP = 9
+    ISK = 10
+    RUB = 11
+    SAR = 12
+    SEK = 13
+    ZAR = 14
+End Enum
+
+''' <summary>Values of Timeline.timeUnit.</summary>
+Public Enum TimeUnit
+    none = 0
+    hours = 1
+    days = 2
+    weeks = 3
+    months = 4
+    years = 6
+End Enum
+
 Public Class ProjectsProperties
     Public propertiesCollection() As ProjectProperties
 

@@ -203,7 +203,7 @@ Partial Public Class frmProjectControl
                         readerr.Close()
                     End If
 
-                    meineProjekts.addProject(meinProjekt, meineProjekts.a)
+                    meineProjekts.addProject(meinProjekt, meineProjekts.P2DALVETOProject)
                     propertyProjects.addProject(projectProperty, propertyProjects.propertiesCollection)
                     Connect.myProject = meinProjekt
                     Connect.projectProperties = projectProperty

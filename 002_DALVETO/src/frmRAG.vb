@@ -1,4 +1,4 @@
-Imports BusinessTopic
+Imports DALVETO.BusinessTopic
 Imports Microsoft.VisualBasic
 Namespace DALVETO
 ''' <summary>
@@ -85,11 +85,11 @@ Public Class frmRAG
                 ' is repeated for budget and time and has to stay in step. Any other RAG value
                 ' gets no icon.
                 Select Case Connect.propertiesCollection.propertiesCollection(lstProjekt.CheckedIndices(i)).projectRAG
-                    Case BusinessTopic.RAG.red
+                    Case RAG.red
                         currentTopic.UserIcons.AddStockIcon(Mindjet.MindManager.Interop.MmStockIcon.mmIconStock17, 1)
-                    Case BusinessTopic.RAG.amber
+                    Case RAG.amber
                         currentTopic.UserIcons.AddStockIcon(Mindjet.MindManager.Interop.MmStockIcon.mmIconStock21, 1)
-                    Case BusinessTopic.RAG.green
+                    Case RAG.green
                         currentTopic.UserIcons.AddStockIcon(Mindjet.MindManager.Interop.MmStockIcon.mmIconStock19, 1)
                 End Select
 
@@ -163,11 +163,11 @@ Public Class frmRAG
                 ' currentTopic is the Budget topic again after the last ParentTopic, so the budget
                 ' icon goes there and not on "Verbleibende".
                 Select Case Connect.propertiesCollection.propertiesCollection(lstProjekt.CheckedIndices(i)).aBudget.budgetRAG
-                    Case BusinessTopic.RAG.red
+                    Case RAG.red
                         currentTopic.UserIcons.AddStockIcon(Mindjet.MindManager.Interop.MmStockIcon.mmIconStock17, 1)
-                    Case BusinessTopic.RAG.amber
+                    Case RAG.amber
                         currentTopic.UserIcons.AddStockIcon(Mindjet.MindManager.Interop.MmStockIcon.mmIconStock21, 1)
-                    Case BusinessTopic.RAG.green
+                    Case RAG.green
                         currentTopic.UserIcons.AddStockIcon(Mindjet.MindManager.Interop.MmStockIcon.mmIconStock19, 1)
                 End Select
 
@@ -208,11 +208,11 @@ Public Class frmRAG
                 currentTopic = currentTopic.ParentTopic
 
                 Select Case Connect.propertiesCollection.propertiesCollection(lstProjekt.CheckedIndices(i)).aTimeline.timelineRAG
-                    Case BusinessTopic.RAG.red
+                    Case RAG.red
                         currentTopic.UserIcons.AddStockIcon(Mindjet.MindManager.Interop.MmStockIcon.mmIconStock17, 1)
-                    Case BusinessTopic.RAG.amber
+                    Case RAG.amber
                         currentTopic.UserIcons.AddStockIcon(Mindjet.MindManager.Interop.MmStockIcon.mmIconStock21, 1)
-                    Case BusinessTopic.RAG.green
+                    Case RAG.green
                         currentTopic.UserIcons.AddStockIcon(Mindjet.MindManager.Interop.MmStockIcon.mmIconStock19, 1)
                 End Select
 

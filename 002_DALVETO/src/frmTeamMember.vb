@@ -1,6 +1,7 @@
 Option Explicit On 
 
 Imports Mindjet.MindManager.Interop
+Imports DALVETO.Connect
 Namespace DALVETO
 Partial Public Class frmTeamMember
 

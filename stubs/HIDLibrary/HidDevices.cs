@@ -8,6 +8,8 @@
 //                   it measures (default 0), e.g. "5010:100:2.5,5010:20:0.1,5011:10:0.5". Repeat an entry for
 //                   more sensors of one model. Unset or empty: there is no device.
 //   HIDSIM_ZERO_MS  how long a zero calibration takes, in ms (default 3000); meanwhile 'I' commands get no reply.
+//   HIDSIM_FLAGS    the warning flags byte of every data report (decimal; default 0): 1 low voltage, 2 voltage
+//                   error, 4 temperature change.
 // Sensor i (0-based, in list order) has the path \\?\hid#vid_1422&pid_<PID>#6&5e1a0000&0&<i, 4 digits>#{guid},
 // device type <PID>, serial number <PID><i+1, 5 digits>, device ID <i+1, 2 digits>.
 using System;
@@ -147,7 +149,7 @@ namespace HIDLibrary
             if (s.Length > 1) float.TryParse(s[1], NumberStyles.Float, CultureInfo.InvariantCulture, out fwd);
             if (s.Length > 2) float.TryParse(s[2], NumberStyles.Float, CultureInfo.InvariantCulture, out refl);
             byte[] r = new byte[ReportLength];
-            r[1] = type; r[5] = _measurement; r[6] = _units;
+            r[1] = type; r[5] = _measurement; r[6] = _units; r[7] = (byte)HidDevices.Setting("HIDSIM_FLAGS", 0);
             float[] values = _units == 14
                 ? new float[] { 0, 25, fwd * 1000, refl * 1000, 0, 0, 0, 0, 0, 0, fwd * 1000, fwd * 1000 }
                 : new float[] { fwd, 25, fwd, refl, fwd, _filter, 0, 0, 100, _fullScale, fwd, fwd };

@@ -19,7 +19,7 @@ Namespace DALVETO.Mm6VisualProjectMapsPMI
         Public Shared projectLoaded As Boolean
 
         'Paths für die Menu Icons
-        Dim AppPath As String = path()
+        Dim AppPath As String = Connect.path()
 
         'Define all instances of every command
         Dim WithEvents authStartCom As Mindjet.MindManager.Interop.Command
@@ -94,7 +94,7 @@ Namespace DALVETO.Mm6VisualProjectMapsPMI
         End Sub
 
         'define update state of every command
-        Public Sub authStartCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean)
+        Public Sub authStartCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean) Handles authStartCom.UpdateState
 
             ' Every button is always enabled and never checked. The state does not depend on
             ' projectLoaded or on an open map.
@@ -107,7 +107,7 @@ Namespace DALVETO.Mm6VisualProjectMapsPMI
 
         End Sub
 
-        Public Sub authInitCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean)
+        Public Sub authInitCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean) Handles authInitCom.UpdateState
 
             Try
                 pChecked = False
@@ -118,19 +118,7 @@ Namespace DALVETO.Mm6VisualProjectMapsPMI
 
         End Sub
 
-        Public Sub authExcCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean)
-
-            Try
-                pChecked = False
-                pEnabled = True
-            Catch ex As Exception
-                HandleError(ex)
-            End Try
-
-        End Sub
-
-
-        Public Sub authContCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean)
+        Public Sub authExcCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean) Handles authExcCom.UpdateState
 
             Try
                 pChecked = False
@@ -142,7 +130,19 @@ Namespace DALVETO.Mm6VisualProjectMapsPMI
         End Sub
 
 
-        Public Sub authCloseCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean)
+        Public Sub authContCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean) Handles authContCom.UpdateState
+
+            Try
+                pChecked = False
+                pEnabled = True
+            Catch ex As Exception
+                HandleError(ex)
+            End Try
+
+        End Sub
+
+
+        Public Sub authCloseCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean) Handles authCloseCom.UpdateState
 
             Try
                 pChecked = False
@@ -156,25 +156,25 @@ Namespace DALVETO.Mm6VisualProjectMapsPMI
         'Do someting after a button has been clicked
         'use the functionality from Connect
 
-        Public Sub authStartCom_Click()
+        Public Sub authStartCom_Click() Handles authStartCom.Execute
             ' The click handlers only forward to Connect, so these buttons act the same as the
             ' matching commands there.
             Connect.projectAuthorisationCommand_Click()
         End Sub
 
-        Public Sub authInitCom_Click()
+        Public Sub authInitCom_Click() Handles authInitCom.Execute
             Connect.inititationAuthorisationCommand_Click()
         End Sub
 
-        Public Sub authExcCom_Click()
+        Public Sub authExcCom_Click() Handles authExcCom.Execute
             Connect.exceptionAuthorisationCommand_Click()
         End Sub
 
-        Public Sub authContCom_Click()
+        Public Sub authContCom_Click() Handles authContCom.Execute
             Connect.continuationAuthorisationCommand_Click()
         End Sub
 
-        Public Sub authCloseCom_Click()
+        Public Sub authCloseCom_Click() Handles authCloseCom.Execute
             Connect.closureAuthorisationCommand_Click()
 
         End Sub
@@ -185,15 +185,15 @@ Namespace DALVETO.Mm6VisualProjectMapsPMI
         Public Sub Dispose() Implements IDisposable.Dispose
             'Release all commands
             'Cleanup the ribbon code
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(authStartCom)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(authInitCom)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(authExcCom)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(authContCom)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(authCloseCom)
+            Marshal.ReleaseComObject(authStartCom)
+            Marshal.ReleaseComObject(authInitCom)
+            Marshal.ReleaseComObject(authExcCom)
+            Marshal.ReleaseComObject(authContCom)
+            Marshal.ReleaseComObject(authCloseCom)
 
             ' m_app is the same wrapper object the caller passed in, so this also releases the
             ' caller's reference to the application.
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(m_app)
+            Marshal.ReleaseComObject(m_app)
         End Sub
 
         ''' <summary>

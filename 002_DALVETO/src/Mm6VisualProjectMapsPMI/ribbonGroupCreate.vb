@@ -29,7 +29,7 @@ Class ribbonGroupCreate
   ''' Field initializers run before the body of New, so AppPath is already set when the icon paths
   ''' are built. The folder from path() ends in a backslash.
   ''' </summary>
-  Private AppPath As String = path()
+  Private AppPath As String = Connect.path()
   ' Flag to record the project has been loaded
   Public Shared projectLoaded As Boolean
 #End Region
@@ -180,7 +180,7 @@ Class ribbonGroupCreate
   ''' Each state query reports the command as enabled and unchecked, whatever map is active. The
   ''' same pattern repeats for the other six commands.
   ''' </summary>
-  Public Sub prjMemberCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean)
+  Public Sub prjMemberCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean) Handles prjMemberCom.UpdateState
     Try
       pChecked = False
       pEnabled = True
@@ -192,7 +192,7 @@ Class ribbonGroupCreate
 
 
 #Region "prjPbsCom State"
-  Public Sub prjPbsCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean)
+  Public Sub prjPbsCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean) Handles prjPbsCom.UpdateState
     Try
       pChecked = False
       pEnabled = True
@@ -204,7 +204,7 @@ Class ribbonGroupCreate
 
 
 #Region "prjProdDescCom State"
-  Public Sub prjProdDescCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean)
+  Public Sub prjProdDescCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean) Handles prjProdDescCom.UpdateState
     Try
       pChecked = False
       pEnabled = True
@@ -216,7 +216,7 @@ Class ribbonGroupCreate
 
 
 #Region "prjStageCom State"
-  Public Sub prjStageCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean)
+  Public Sub prjStageCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean) Handles prjStageCom.UpdateState
     Try
       pChecked = False
       pEnabled = True
@@ -228,7 +228,7 @@ Class ribbonGroupCreate
 
 
 #Region "prjStagePlanCom State"
-  Public Sub prjStagePlanCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean)
+  Public Sub prjStagePlanCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean) Handles prjStagePlanCom.UpdateState
     Try
       pChecked = False
       pEnabled = True
@@ -240,7 +240,7 @@ Class ribbonGroupCreate
 
 
 #Region "prjTaskCom State"
-  Public Sub prjTaskCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean)
+  Public Sub prjTaskCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean) Handles prjTaskCom.UpdateState
     Try
       pChecked = False
       pEnabled = True
@@ -252,7 +252,7 @@ Class ribbonGroupCreate
 
 
 #Region "prjWorkPackCom State"
-  Public Sub prjWorkPackCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean)
+  Public Sub prjWorkPackCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean) Handles prjWorkPackCom.UpdateState
     Try
       pChecked = False
       pEnabled = True
@@ -267,49 +267,49 @@ Class ribbonGroupCreate
   ''' <summary>
   ''' There is no Try here, so an exception from Connect propagates to whoever raised the click.
   ''' </summary>
-  Public Sub prjMemberCom_Click()
+  Public Sub prjMemberCom_Click() Handles prjMemberCom.Execute
     Connect.addProjectMemberActionCommand_Click()
   End Sub
 #End Region
 
 
 #Region "prjPbsCom Click"
-  Public Sub prjPbsCom_Click()
+  Public Sub prjPbsCom_Click() Handles prjPbsCom.Execute
     Connect.createPBSActionCommand_Click()
   End Sub
 #End Region
 
   
 #Region "prjProdDescCom Click"
-  Public Sub prjProdDescCom_Click()
+  Public Sub prjProdDescCom_Click() Handles prjProdDescCom.Execute
     Connect.createProductDescriptionActionCommand_Click()
   End Sub
 #End Region
 
 
 #Region "prjStageCom Click"
-  Public Sub prjStageCom_Click()
+  Public Sub prjStageCom_Click() Handles prjStageCom.Execute
     Connect.createStageActionCommand_Click()
   End Sub
 #End Region
 
 
 #Region "prjStagePlanCom Click"
-  Public Sub prjStagePlanCom_Click()
+  Public Sub prjStagePlanCom_Click() Handles prjStagePlanCom.Execute
     Connect.createStagePlanActionCommand_Click()
   End Sub
 #End Region
 
 
 #Region "prjTaskCom Click"
-  Public Sub prjTaskCom_Click()
+  Public Sub prjTaskCom_Click() Handles prjTaskCom.Execute
     Connect.createTaskActionCommand_Click()
   End Sub
 #End Region
 
 
 #Region "prjWorkPackCom Click"
-  Public Sub prjWorkPackCom_Click()
+  Public Sub prjWorkPackCom_Click() Handles prjWorkPackCom.Execute
     Connect.createWorkPackageActionCommand_Click()
   End Sub
 #End Region
@@ -320,17 +320,17 @@ Class ribbonGroupCreate
   ''' obtained through m_app.Commands. After this call none of these fields may be used again.
   ''' </summary>
   Public Sub Dispose() Implements IDisposable.Dispose
-    System.Runtime.InteropServices.Marshal.ReleaseComObject(Me.prjMemberCom)
-    System.Runtime.InteropServices.Marshal.ReleaseComObject(Me.prjPbsCom)
-    System.Runtime.InteropServices.Marshal.ReleaseComObject(Me.prjProdDescCom)
-    System.Runtime.InteropServices.Marshal.ReleaseComObject(Me.prjStageCom)
-    System.Runtime.InteropServices.Marshal.ReleaseComObject(Me.prjStagePlanCom)
-    System.Runtime.InteropServices.Marshal.ReleaseComObject(Me.prjTaskCom)
-    System.Runtime.InteropServices.Marshal.ReleaseComObject(Me.prjWorkPackCom)
+    Marshal.ReleaseComObject(Me.prjMemberCom)
+    Marshal.ReleaseComObject(Me.prjPbsCom)
+    Marshal.ReleaseComObject(Me.prjProdDescCom)
+    Marshal.ReleaseComObject(Me.prjStageCom)
+    Marshal.ReleaseComObject(Me.prjStagePlanCom)
+    Marshal.ReleaseComObject(Me.prjTaskCom)
+    Marshal.ReleaseComObject(Me.prjWorkPackCom)
 
     ' m_app is the reference the caller handed in, so this release also affects every other holder
     ' of that Application wrapper.
-    System.Runtime.InteropServices.Marshal.ReleaseComObject(m_app)
+    Marshal.ReleaseComObject(m_app)
   End Sub
 
 #End Region

@@ -28,7 +28,7 @@ Class ribbonGroupFile
   ''' The folder from path() ends in a backslash. File names appended below without a leading
   ''' separator, such as "Open Project.ico", therefore resolve directly inside the Resource folder.
   ''' </summary>
-  Private AppPath As String = path()
+  Private AppPath As String = Connect.path()
   ' Flag to record the project has been loaded
   Public Shared projectLoaded As Boolean
 #End Region
@@ -196,7 +196,7 @@ Class ribbonGroupFile
   ''' Each state query reports the command as enabled and unchecked, whatever project or map is
   ''' open. This applies to delete and properties as well.
   ''' </summary>
-  Public Sub newPrjCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean)
+  Public Sub newPrjCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean) Handles newPrjCom.UpdateState
     Try
       pChecked = False
       pEnabled = True
@@ -208,7 +208,7 @@ Class ribbonGroupFile
 
 
 #Region "openPrjCom State"
-  Public Sub openPrjCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean)
+  Public Sub openPrjCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean) Handles openPrjCom.UpdateState
     Try
       pChecked = False
       pEnabled = True
@@ -220,7 +220,7 @@ Class ribbonGroupFile
 
 
 #Region "importPrjCom State"
-  Public Sub importPrjCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean)
+  Public Sub importPrjCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean) Handles importPrjCom.UpdateState
     Try
       pChecked = False
       pEnabled = True
@@ -232,7 +232,7 @@ Class ribbonGroupFile
 
 
 #Region "deletePrjCom State"
-  Public Sub deletePrjCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean)
+  Public Sub deletePrjCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean) Handles deletePrjCom.UpdateState
     Try
       pChecked = False
       pEnabled = True
@@ -244,7 +244,7 @@ Class ribbonGroupFile
 
 
 #Region "CreateRAG State"
-  Public Sub CreateRAGCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean)
+  Public Sub CreateRAGCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean) Handles CreateRAGCom.UpdateState
     Try
       pChecked = False
       pEnabled = True
@@ -256,7 +256,7 @@ Class ribbonGroupFile
 
 
 #Region "viewOGCCom State"
-  Public Sub viewOGCCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean)
+  Public Sub viewOGCCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean) Handles viewOGCCom.UpdateState
     Try
       pChecked = False
       pEnabled = True
@@ -268,7 +268,7 @@ Class ribbonGroupFile
 
 
 #Region "projectPropertiesCom State"
-  Public Sub projectPropertiesCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean)
+  Public Sub projectPropertiesCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean) Handles projectPropertiesCom.UpdateState
     Try
       pChecked = False
       pEnabled = True
@@ -280,7 +280,7 @@ Class ribbonGroupFile
 
 
 #Region "helpCom State"
-  Public Sub helpCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean)
+  Public Sub helpCom_UpdateState(ByRef pEnabled As Boolean, ByRef pChecked As Boolean) Handles helpCom.UpdateState
     Try
       pChecked = False
       pEnabled = True
@@ -292,7 +292,7 @@ Class ribbonGroupFile
 
 
 #Region "newPrjCom Click"
-  Public Sub newPrjCom_Click()
+  Public Sub newPrjCom_Click() Handles newPrjCom.Execute
     ' There is no Try in these Click handlers, so an exception from Connect propagates to whoever
     ' raised the click.
     Connect.newProjectCommand_Click()
@@ -301,28 +301,28 @@ Class ribbonGroupFile
 
 
 #Region "openPrjCom Click"
-  Public Sub openPrjCom_Click()
+  Public Sub openPrjCom_Click() Handles openPrjCom.Execute
     Connect.openProjectCommand_Click()
   End Sub
 #End Region
 
 
 #Region "importPrjCom Click"
-  Public Sub importPrjCom_Click()
+  Public Sub importPrjCom_Click() Handles importPrjCom.Execute
     Connect.importProjectCommand_Click()
   End Sub
 #End Region
 
 
 #Region "deletePrjCom Click"
-  Public Sub deletePrjCom_Click()
+  Public Sub deletePrjCom_Click() Handles deletePrjCom.Execute
     Connect.deleteProjectCommand_Click()
   End Sub
 #End Region
 
 
 #Region "CreateRAG Click"
-  Public Sub CreateRAGCom_Click()
+  Public Sub CreateRAGCom_Click() Handles CreateRAGCom.Execute
     ' The Connect member for this command is RAGCommand_Click, whose name differs from the command
     ' name.
     Connect.RAGCommand_Click()
@@ -331,7 +331,7 @@ Class ribbonGroupFile
 
 
 #Region "viewOGCCom Click"
-  Public Sub viewOGCCom_Click()
+  Public Sub viewOGCCom_Click() Handles viewOGCCom.Execute
     ' This button calls Connect.P2Command_Click rather than a member named after viewOGCCom.
     ' Search for that name when tracing it.
     Connect.P2Command_Click()
@@ -340,13 +340,13 @@ Class ribbonGroupFile
 
 
 #Region "projectPropertiesCom Click"
-  Public Sub projectPropertiesCom_Click()
+  Public Sub projectPropertiesCom_Click() Handles projectPropertiesCom.Execute
     Connect.propertiesCommand_Click()
   End Sub
 #End Region
 
 #Region "helpCom Click"
-  Public Sub helpCom_Click()
+  Public Sub helpCom_Click() Handles helpCom.Execute
     ' The Connect member for this command is helpMenuCommand_Click.
     Connect.helpMenuCommand_Click()
   End Sub
@@ -358,18 +358,18 @@ Class ribbonGroupFile
   ''' obtained through m_app.Commands. After this call none of these fields may be used again.
   ''' </summary>
   Public Sub Dispose() Implements IDisposable.Dispose
-    System.Runtime.InteropServices.Marshal.ReleaseComObject(Me.newPrjCom)
-    System.Runtime.InteropServices.Marshal.ReleaseComObject(Me.openPrjCom)
-    System.Runtime.InteropServices.Marshal.ReleaseComObject(Me.importPrjCom)
-    System.Runtime.InteropServices.Marshal.ReleaseComObject(Me.deletePrjCom)
-    System.Runtime.InteropServices.Marshal.ReleaseComObject(Me.CreateRAGCom)
-    System.Runtime.InteropServices.Marshal.ReleaseComObject(Me.viewOGCCom)
-    System.Runtime.InteropServices.Marshal.ReleaseComObject(Me.projectPropertiesCom)
-    System.Runtime.InteropServices.Marshal.ReleaseComObject(Me.helpCom)
+    Marshal.ReleaseComObject(Me.newPrjCom)
+    Marshal.ReleaseComObject(Me.openPrjCom)
+    Marshal.ReleaseComObject(Me.importPrjCom)
+    Marshal.ReleaseComObject(Me.deletePrjCom)
+    Marshal.ReleaseComObject(Me.CreateRAGCom)
+    Marshal.ReleaseComObject(Me.viewOGCCom)
+    Marshal.ReleaseComObject(Me.projectPropertiesCom)
+    Marshal.ReleaseComObject(Me.helpCom)
 
     ' m_app is the reference the caller handed in, so this release also affects every other holder
     ' of that Application wrapper.
-    System.Runtime.InteropServices.Marshal.ReleaseComObject(m_app)
+    Marshal.ReleaseComObject(m_app)
   End Sub
 #End Region
   'Define path

@@ -378,4 +378,11 @@ namespace DALVETO.Sensor
         [LocalizableDescription("ReflectedScale.ShortText")]
         ReflectedScale,
     }
+
+    /// <summary>
+    /// The program's constants (DALVETO.UI.Constants), named in this namespace.
+    /// </summary>
+    public class Constants : DALVETO.UI.Constants
+    {
+    }
 }

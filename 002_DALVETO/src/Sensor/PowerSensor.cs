@@ -382,13 +382,16 @@ namespace DALVETO.Sensor
 		
 		/// <summary>
 		/// _disposing is set first so configuration-change events arriving during shutdown return
-		/// early. The watcher is stopped before the device is disconnected.
+		/// early. The watcher, if it started, is stopped before the device is disconnected.
 		/// </summary>
 		public virtual void Dispose()
 		{
 			_disposing = true;
-			_connectionMonitor.Stop();
-			_connectionMonitor.Dispose();
+			if(_connectionMonitor != null)
+			{
+				_connectionMonitor.Stop();
+				_connectionMonitor.Dispose();
+			}
 			Disconnect();
 		}
 		
@@ -728,8 +731,8 @@ namespace DALVETO.Sensor
 			record.Flags				=	_device.Data.Flags;
 			// Warning properties read these bits. Only the low three bits have names.
 			_warningFlags				=	(SensorWarningFlags)record.Flags;
-			record.Measurement			=	_device.Data.Measurement;
-			record.Units				=	_device.Data.Units;
+			record.Measurement			=	(MeasurementType)_device.Data.Measurement;
+			record.Units				=	(PowerUnits)_device.Data.Units;
 			record.ForwardAD			=	_device.Data.ForwardAD;
 			record.ReflectedAD			=	_device.Data.ReflectedAD;
 			record.PositivePeakAD		=	_device.Data.PositivePeakAD;

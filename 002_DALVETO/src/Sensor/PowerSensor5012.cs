@@ -15,6 +15,16 @@ namespace DALVETO.Sensor
         private static SensorCapabilities _capabilities;
 
         /// <summary>
+        /// The filter bandwidths the 5012 window sends in the configuration, in Hz (Full: no filter).
+        /// </summary>
+        public enum FilterBandwidth
+        {
+            Full = 0,
+            FourHundredKHz = 400000,
+            FourPointFiveKHz = 4500
+        }
+
+        /// <summary>
         /// Creates an object for the specified device using the specified path.
         /// </summary>
         public PowerSensor5012(string devicePath) : base(devicePath)

@@ -319,10 +319,10 @@ namespace DALVETO.Sensor
         doc.Load(DatabaseFilename);
 
         System.Xml.XPath.XPathNavigator nav = doc.CreateNavigator();
-        Assembly a = Assembly.GetEntryAssembly();
+        Assembly a = Assembly.GetExecutingAssembly();
 
         nav.MoveToChild("SensorDatabase", "");
-        // The entry assembly version is stamped here and compared on load to decide whether to
+        // The program's version is stamped here and compared on load to decide whether to
         // rebuild.
         nav.CreateAttribute("", "version", "", a.GetName().Version.ToString());
 
@@ -372,7 +372,7 @@ namespace DALVETO.Sensor
           doc.Load(DatabaseFilename);
 
           System.Xml.XPath.XPathNavigator nav = doc.CreateNavigator();
-          Assembly a = Assembly.GetEntryAssembly();
+          Assembly a = Assembly.GetExecutingAssembly();
 
           nav.MoveToChild("SensorDatabase", "");
           string version = nav.GetAttribute("version", "");

@@ -51,5 +51,18 @@ namespace DALVETO.UI
 
             LogErr(errText);
         }
+
+        /// <summary>
+        /// Logs the error with the object it came from (a sensor, a log folder) named first.
+        /// </summary>
+        public static void LogErr(string errorText, object source)
+        {
+            LogErr(source + ":\r\n" + errorText);
+        }
+
+        public static void LogErr(Exception ex, object source)
+        {
+            LogErr(ex.ToString(), source);
+        }
     }
 }

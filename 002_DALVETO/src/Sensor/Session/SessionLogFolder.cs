@@ -332,7 +332,7 @@ namespace DALVETO.Sensor.Session {
 				BaseFont baseFont = BaseFont.CreateFont( "Helvetica", BaseFont.CP1252, true );
 				iTextSharp.text.Font font = new iTextSharp.text.Font( baseFont, 7 );
 				iTextSharp.text.Font boldFont = new iTextSharp.text.Font( baseFont, 8, iTextSharp.text.Font.BOLD );
-				Document document = new Document( PageSize.LETTER.Rotate() );
+				Document document = new Document( PageSize.Letter.Rotate() );
 				document.SetMargins( 36, 36, 36, 36 );
 				PdfWriter.GetInstance( document, new FileStream( outputPath, FileMode.Create ) );
 				document.Open();
@@ -485,8 +485,9 @@ namespace DALVETO.Sensor.Session {
 
 		private static string UnicodeByteArrayToString( byte[] characters ) {
 			string constructedString = Encoding.Unicode.GetString( characters );
-			// Trim removes whitespace left around the serialized XML before it is parsed.
-			return ( constructedString.Trim() );
+			// Trim removes the byte order mark and whitespace left around the serialized XML
+			// before it is parsed.
+			return ( constructedString.Trim().TrimStart( '\uFEFF' ) );
 		}
 	}
 }

@@ -409,9 +409,9 @@ namespace DALVETO.Sensor.Session
         private static string UnicodeByteArrayToString(byte[] characters)
         {
             string str = System.Text.Encoding.Unicode.GetString(characters);
-            // Trim strips padding left by the encoder, so the output can be fed straight back to
-            // DeserializeObject.
-            return str.Trim();
+            // Trim strips the byte order mark and padding left by the encoder, so the output can
+            // be fed straight back to DeserializeObject.
+            return str.Trim().TrimStart('\uFEFF');
         }
 
 

@@ -53,7 +53,14 @@ namespace DALVETO.UI.CustomControls
             }
             set
             {
-                _rawData = value;
+                // A copy is kept: the calculators hand out one shared pair per measurement and
+                // refill it for the next units, so the label's reading must not change with it.
+                _rawData = (value == null) ? null : PowerSensorCalculator.CreateVUP(value.Value, value.Units);
+                if (_rawData != null)
+                {
+                    _rawData.Timestamp = value.Timestamp;
+                    _rawData.Precision = value.Precision;
+                }
 
                 if (_rawData == null)
                 {

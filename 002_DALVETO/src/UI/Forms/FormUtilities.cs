@@ -56,7 +56,7 @@ namespace DALVETO.UI.Forms
 			}
 		}
 
-        public static void ZoomInFont(Control parent, Control[] controls)
+        public static void ZoomInFont(Control parent, params Control[] controls)
         {
             // Skips hidden controls or those with a hidden parent.
             Graphics g = parent.CreateGraphics();
@@ -91,7 +91,7 @@ namespace DALVETO.UI.Forms
             }
         }
 
-        public static void ZoomOutFont(Control parent, Control[] controls)
+        public static void ZoomOutFont(Control parent, params Control[] controls)
         {
             Graphics g = parent.CreateGraphics();
 

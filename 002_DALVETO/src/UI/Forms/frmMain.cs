@@ -567,7 +567,8 @@ namespace DALVETO.UI.Forms
                 cultureIndex = cultureInfo.Split(new char[1] { '-' })[0];
             }
 
-            htmlFile = String.Format(@"{0}\Manual\index{1}.html", Path.GetDirectoryName(asm.Location), cultureIndex);
+            // Path.Combine: the page path is handed to the browser, which maps no backslashes.
+            htmlFile = Path.Combine(Path.GetDirectoryName(asm.Location), Path.Combine("Manual", String.Format("index{0}.html", cultureIndex)));
 
             // The whole archive is extracted next to the executable, but only when the page is
             // missing and the archive exists.
@@ -581,7 +582,11 @@ namespace DALVETO.UI.Forms
 
             if (File.Exists(htmlFile))
             {
-                System.Diagnostics.Process.Start(htmlFile);
+                // Mono's shell execute opens no documents on Unix: the desktop's opener is asked.
+                if (Environment.OSVersion.Platform == PlatformID.Unix)
+                    System.Diagnostics.Process.Start("xdg-open", "\"" + htmlFile + "\"");
+                else
+                    System.Diagnostics.Process.Start(htmlFile);
             }
             else
             {

@@ -5,7 +5,7 @@ using DALVETO.Sensor;
 using DALVETO.UI.CustomControls;
 using DALVETO.Sensor.Math;
 using DALVETO.UI.Forms;
-using DALVETO.Sensor.Session.SensorLimit;
+using static DALVETO.Sensor.Session.SensorLimit;
 
 namespace DALVETO.UI.Forms
 {
@@ -290,22 +290,22 @@ namespace DALVETO.UI.Forms
             switch (_elementsType)
             {
                 case ElementsType.DPMElements:
-                    _config.Measurement = (int)PowerSensor.MeasurementType.FORWARD_AVG;
+                    _config.Measurement = (int)PowerSensor.MeasurementType.AverageDPM;
                     break;
                 case ElementsType.FortyThreeElements:
 
                     switch (_digitalDisplayPanel.PrimaryMeasurement)
                     {
                         case Measurement.PositivePeak:
-                            _config.Measurement = (int)PowerSensor.MeasurementType.PEAK_POS;
+                            _config.Measurement = (int)PowerSensor.MeasurementType.Peak43;
                             break;
                         case Measurement.PeakAverage:
-                            _config.Measurement = (int)PowerSensor.MeasurementType.PEAK_AVG;
+                            _config.Measurement = (int)PowerSensor.MeasurementType.PeakAverage43;
                             break;
                         // Any 43-element view other than the two peak views is sent as forward
                         // average.
                         default :
-                            _config.Measurement = (int)PowerSensor.MeasurementType.FORWARD_AVG_43;
+                            _config.Measurement = (int)PowerSensor.MeasurementType.Average43;
                             break;
                     }
                     break;
@@ -313,7 +313,7 @@ namespace DALVETO.UI.Forms
             // The sensor is always configured in watts with no offset, filter or CCDF limit. Unit
             // conversion and offset are applied on the display side only, so the scales are
             // converted to watts here as well.
-            _config.Units = (int)PowerSensor.PowerUnits.WATT;
+            _config.Units = (int)PowerSensor.PowerUnits.W;
             _config.Offset = 0;
             _config.Filter = 0F;
             _config.CCDFLimit = 0F;

@@ -7,9 +7,7 @@ using System.Windows.Forms;
 using System.IO;
 using DALVETO.Sensor;
 using DALVETO.Sensor.Math;
-using DALVETO.Sensor.Daq.NiDaq;
 using DALVETO.Sensor.Session;
-using DALVETO.Sensor.Comm;
 
 namespace DALVETO.UI.Forms
 {

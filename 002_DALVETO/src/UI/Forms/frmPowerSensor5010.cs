@@ -621,7 +621,7 @@ namespace DALVETO.UI.Forms
 
                 // The progress bar and status are shown only when the sensor accepts the request;
                 // OnZeroCalibrationComplete hides them again.
-                if (_sensor.ZeroCalibrate() == DALVETO.Sensor.PowerSensor.ZeroCalibrationStatus.Accepted)
+                if (_sensor.ZeroCalibrate() == DALVETO.Sensor.PowerSensor.ResponseStatus.Success)
                 {
                     lblStatus.Text = FormatSensorStatusString(ResourceManager.GetString("ZeroCalibrating.Text"));
                     zeroCalibrationProgressBar.Value = zeroCalibrationProgressBar.Minimum;

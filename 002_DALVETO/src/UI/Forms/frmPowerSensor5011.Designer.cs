@@ -299,6 +299,7 @@ namespace DALVETO.UI.Forms
             // 
             this.chartToolStripMenuItem.Name = "chartToolStripMenuItem";
             resources.ApplyResources(this.chartToolStripMenuItem, "chartToolStripMenuItem");
+            this.chartToolStripMenuItem.Click += new System.EventHandler(this.chartToolStripMenuItem_Click);
             // 
             // unitsToolStripMenuItem
             // 

@@ -396,7 +396,7 @@ namespace DALVETO.UI.Forms
         {
             // The dialog accepts 0 to 100 dB. The value is stored as text, and the digital panel
             // shows it with " dB" appended.
-            ValueUnitsPair result = this.dlgInput.GetNumber(this, ResourceManager.GetString("SetInputOffset.Caption"), ResourceManager.GetString("SetInputOffset.Text"), MeasurementUnits.Decibel, 0, 100, _sessionConfig.GetPropertyValue(SessionPropertyName.InputOffset));
+            ValueUnitsPair result = dlgInput.GetNumber(this, ResourceManager.GetString("SetInputOffset.Caption"), ResourceManager.GetString("SetInputOffset.Text"), MeasurementUnits.Decibel, 0, 100, _sessionConfig.GetPropertyValue(SessionPropertyName.InputOffset));
 
             if (result != null)
             {
@@ -470,7 +470,7 @@ namespace DALVETO.UI.Forms
 
         private void specifyNumberOfReadingsToolStripMenuItem_Click(object sender, EventArgs e)
         {
-            ValueUnitsPair result = this.dlgInput.GetNumber(this, ResourceManager.GetString("SetSmoothingWindow.Caption"), ResourceManager.GetString("SetSmoothingWindow.Text"), MeasurementUnits.None, 2, 100, _sessionConfig.GetPropertyValue(SessionPropertyName.SmoothingSampleCount));
+            ValueUnitsPair result = dlgInput.GetNumber(this, ResourceManager.GetString("SetSmoothingWindow.Caption"), ResourceManager.GetString("SetSmoothingWindow.Text"), MeasurementUnits.None, 2, 100, _sessionConfig.GetPropertyValue(SessionPropertyName.SmoothingSampleCount));
             if (result != null)
             {
                 // The cast drops the fraction, so 7.9 becomes 7. The dialog bounds the value to
@@ -490,7 +490,7 @@ namespace DALVETO.UI.Forms
         {
             // The dialog bounds the reference to 0–120. The value is stored in watts whatever unit
             // was entered.
-            ValueUnitsPair result = this.dlgInput.GetNumber(this, ResourceManager.GetString("SetRelativeReference.Caption"), ResourceManager.GetString("SetRelativeReference.Text"), MeasurementUnits.Watts, 0, 120, _sessionConfig.GetPropertyValue(SessionPropertyName.RelativeReference));
+            ValueUnitsPair result = dlgInput.GetNumber(this, ResourceManager.GetString("SetRelativeReference.Caption"), ResourceManager.GetString("SetRelativeReference.Text"), MeasurementUnits.Watts, 0, 120, _sessionConfig.GetPropertyValue(SessionPropertyName.RelativeReference));
 
             if (result != null)
             {
@@ -796,8 +796,8 @@ namespace DALVETO.UI.Forms
             SensorConfiguration sensorConfiguration = new SensorConfiguration();
 
             // We always set the units to dBm for 5011 sensors.
-            sensorConfiguration.Units = (byte)PowerSensor.PowerUnits.DBM;
-            sensorConfiguration.Measurement = (byte)PowerSensor.MeasurementType.Avg;
+            sensorConfiguration.Units = (byte)PowerSensor.PowerUnits.dBm;
+            sensorConfiguration.Measurement = (byte)PowerSensor.MeasurementType.Average;
             // The sensor is always sent 0 for offset, filter and CCDF limit. Session offset and
             // smoothing settings are not part of this message.
             sensorConfiguration.Offset = 0;

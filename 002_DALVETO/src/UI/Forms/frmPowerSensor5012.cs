@@ -875,7 +875,7 @@ namespace DALVETO.UI.Forms
 
                     // The progress bar is shown and reset only when the sensor accepts the
                     // request. HandleClockTimerTick then advances it by one step per tick.
-                    if (_sensor.ZeroCalibrate() == PowerSensor.Result.Success)
+                    if (_sensor.ZeroCalibrate() == PowerSensor.ResponseStatus.Success)
                     {
                         lblStatus.Text = FormatSensorStatusString(ResourceManager.GetString("ZeroCalibrating.Text"));
                         zeroCalibrationProgressBar.Value = zeroCalibrationProgressBar.Minimum;
@@ -1368,7 +1368,7 @@ namespace DALVETO.UI.Forms
                     Refresh();
                 }
 
-                if (_sensor.SendConfiguration(c) == PowerSensor.Result.Success)
+                if (_sensor.SendConfiguration(c) == PowerSensor.ResponseStatus.Success)
                 {
                     MessageUtil.CheckShow(this, ResourceManager.GetString("SensorConfiguration1.Text") + "\r\n\r\n" + info, ResourceManager.GetString("SensorConfiguration.Caption"));
                 }

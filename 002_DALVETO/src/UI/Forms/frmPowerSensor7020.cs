@@ -448,7 +448,7 @@ namespace DALVETO.UI.Forms
                     holdToolStripMenuItem_Click(null, EventArgs.Empty);
                 }
 
-                if (_sensor.ZeroCalibrate() == PowerSensor.ErrorCode.None)
+                if (_sensor.ZeroCalibrate() == PowerSensor.ResponseStatus.Success)
                 {
                     lblStatus.Text = FormatSensorStatusString(DALVETO.Sensor.ResourceManager.GetString("ZeroCalibrating.Text"));
                     // The bar restarts from Minimum. HandleClockTimerTick advances it, and
@@ -824,7 +824,7 @@ namespace DALVETO.UI.Forms
             // Whatever type or units the user selects, the sensor is always sent Average in dBm.
             // The watts and match values shown come from the calculator.
             config.Measurement = (byte)PowerSensor.MeasurementType.Average;
-            config.Units = (byte)PowerSensor.PowerUnits.DecibelMilliWatts;
+            config.Units = (byte)PowerSensor.PowerUnits.dBm;
             string configSummary = string.Format("{0}:\t{1} ({2})\r\n", DALVETO.Sensor.ResourceManager.GetString("Measurement.Text"), Enum.GetName(typeof(PowerSensor.MeasurementType), config.Measurement), config.Measurement);
             configSummary += string.Format("{0}:\t\t{1} ({2})\r\n", DALVETO.Sensor.ResourceManager.GetString("Units.Text"), Enum.GetName(typeof(PowerSensor.PowerUnits), config.Units), config.Units);
 
@@ -837,7 +837,7 @@ namespace DALVETO.UI.Forms
                 Refresh();
             }
 
-            if (_sensor.SendConfiguration(config) == PowerSensor.ErrorCode.None)
+            if (_sensor.SendConfiguration(config) == PowerSensor.ResponseStatus.Success)
             {
                 MessageUtil.CheckShow(this, DALVETO.Sensor.ResourceManager.GetString("SensorConfiguration1.Text") + "\r\n\r\n" + configSummary, DALVETO.Sensor.ResourceManager.GetString("SensorConfiguration.Caption"));
             }
