@@ -45,39 +45,39 @@ Namespace DALVETO
                 ' page of the first one listed here. Every condition reads
                 ' applicationObject.ActiveDocument.Selection.PrimaryTopic again, since nothing is
                 ' cached, so a topic that matches nothing costs one interop read per branch.
-                If applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Start Up: SU") Then
+                If applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Projektvorbereitungsphase: SU") Then
                     ' Label pages follow one naming rule: the bare code maps to CODE.htm and
-                    ' numbered step n maps to CODE-n.htm. For example, "Planning: PL3" gives
+                    ' numbered step n maps to CODE-n.htm. For example, "Planung: PL3" gives
                     ' AppPath & "HTML Guidance Files\PL-3.htm". AppPath is joined with no
                     ' separator added, so it has to end with a backslash. A new label needs both a
                     ' branch here and a file of that exact name in the folder.
                     myPane.browser = AppPath & "HTML Guidance Files\SU.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Start Up: SU1") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Projektvorbereitungsphase: SU1") Then
                     myPane.browser = AppPath & "HTML Guidance Files\SU-1.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Start Up: SU2") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Projektvorbereitungsphase: SU2") Then
                     myPane.browser = AppPath & "HTML Guidance Files\SU-2.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Start Up: SU3") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Projektvorbereitungsphase: SU3") Then
                     myPane.browser = AppPath & "HTML Guidance Files\SU-3.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Start Up: SU4") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Projektvorbereitungsphase: SU4") Then
                     myPane.browser = AppPath & "HTML Guidance Files\SU-4.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Start Up: SU5") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Projektvorbereitungsphase: SU5") Then
                     myPane.browser = AppPath & "HTML Guidance Files\SU-5.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Start Up: SU6") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Projektvorbereitungsphase: SU6") Then
                     myPane.browser = AppPath & "HTML Guidance Files\SU-6.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Initiating: IP") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Beginn: IP") Then
                     myPane.browser = AppPath & "HTML Guidance Files\IP.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Initiating: IP1") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Beginn: IP1") Then
                     myPane.browser = AppPath & "HTML Guidance Files\IP-1.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Initiating: IP2") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Beginn: IP2") Then
                     myPane.browser = AppPath & "HTML Guidance Files\IP-2.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Initiating: IP3") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Beginn: IP3") Then
                     myPane.browser = AppPath & "HTML Guidance Files\IP-3.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Initiating: IP4") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Beginn: IP4") Then
                     myPane.browser = AppPath & "HTML Guidance Files\IP-4.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Initiating: IP5") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Beginn: IP5") Then
                     myPane.browser = AppPath & "HTML Guidance Files\IP-5.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Initiating: IP6") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Beginn: IP6") Then
                     myPane.browser = AppPath & "HTML Guidance Files\IP-6.htm"
 
 
@@ -94,78 +94,78 @@ Namespace DALVETO
                 ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Lenken: DP5") Then
                     myPane.browser = AppPath & "HTML Guidance Files\DP-5.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Planning: PL") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Planung: PL") Then
                     myPane.browser = AppPath & "HTML Guidance Files\PL.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Planning: PL1") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Planung: PL1") Then
                     myPane.browser = AppPath & "HTML Guidance Files\PL-1.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Planning: PL2") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Planung: PL2") Then
                     myPane.browser = AppPath & "HTML Guidance Files\PL-2.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Planning: PL3") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Planung: PL3") Then
                     myPane.browser = AppPath & "HTML Guidance Files\PL-3.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Planning: PL4") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Planung: PL4") Then
                     myPane.browser = AppPath & "HTML Guidance Files\PL-4.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Planning: PL5") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Planung: PL5") Then
                     myPane.browser = AppPath & "HTML Guidance Files\PL-5.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Planning: PL6") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Planung: PL6") Then
                     myPane.browser = AppPath & "HTML Guidance Files\PL-6.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Planning: PL7") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Planung: PL7") Then
                     myPane.browser = AppPath & "HTML Guidance Files\PL-7.htm"
 
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Controlling: CS") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Kontrolle: CS") Then
                     myPane.browser = AppPath & "HTML Guidance Files\CS.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Controlling: CS1") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Kontrolle: CS1") Then
                     myPane.browser = AppPath & "HTML Guidance Files\CS-1.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Controlling: CS2") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Kontrolle: CS2") Then
                     myPane.browser = AppPath & "HTML Guidance Files\CS-2.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Controlling: CS3") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Kontrolle: CS3") Then
                     myPane.browser = AppPath & "HTML Guidance Files\CS-3.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Controlling: CS4") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Kontrolle: CS4") Then
                     myPane.browser = AppPath & "HTML Guidance Files\CS-4.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Controlling: CS5") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Kontrolle: CS5") Then
                     myPane.browser = AppPath & "HTML Guidance Files\CS-5.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Controlling: CS6") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Kontrolle: CS6") Then
                     myPane.browser = AppPath & "HTML Guidance Files\CS-6.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Controlling: CS7") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Kontrolle: CS7") Then
                     myPane.browser = AppPath & "HTML Guidance Files\CS-7.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Controlling: CS8") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Kontrolle: CS8") Then
                     myPane.browser = AppPath & "HTML Guidance Files\CS-8.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Controlling: CS9") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Kontrolle: CS9") Then
                     myPane.browser = AppPath & "HTML Guidance Files\CS-9.htm"
 
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Managen der Produktlieferung: SB") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Steuern der Phasenübergänge: SB") Then
                     myPane.browser = AppPath & "HTML Guidance Files\SB.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Managen der Produktlieferung: SB1") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Steuern der Phasenübergänge: SB1") Then
                     myPane.browser = AppPath & "HTML Guidance Files\SB-1.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Managen der Produktlieferung: SB2") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Steuern der Phasenübergänge: SB2") Then
                     myPane.browser = AppPath & "HTML Guidance Files\SB-2.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Managen der Produktlieferung: SB3") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Steuern der Phasenübergänge: SB3") Then
                     myPane.browser = AppPath & "HTML Guidance Files\SB-3.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Managen der Produktlieferung: SB4") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Steuern der Phasenübergänge: SB4") Then
                     myPane.browser = AppPath & "HTML Guidance Files\SB-4.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Managen der Produktlieferung: SB5") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Steuern der Phase: SB5") Then
                     myPane.browser = AppPath & "HTML Guidance Files\SB-5.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Managen der Produktlieferung: SB6") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Steuern der Phase: SB6") Then
                     myPane.browser = AppPath & "HTML Guidance Files\SB-6.htm"
 
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Managing Product: MP") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Managen der Produkt: MP") Then
                     myPane.browser = AppPath & "HTML Guidance Files\MP.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Managing Product: MP1") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Managen der Produkt: MP1") Then
                     myPane.browser = AppPath & "HTML Guidance Files\MP-1.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Managing Product: MP2") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Managen der Produkt: MP2") Then
                     myPane.browser = AppPath & "HTML Guidance Files\MP-2.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Managing Product: MP3") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Managen der Produkt: MP3") Then
                     myPane.browser = AppPath & "HTML Guidance Files\MP-3.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Closing: CP") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Projekt abschliessen: CP") Then
                     myPane.browser = AppPath & "HTML Guidance Files\CP.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Closing: CP1") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Projekt abschliessen: CP1") Then
                     myPane.browser = AppPath & "HTML Guidance Files\CP-1.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Closing: CP2") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Folgeaktionen identifzieren: CP2") Then
                     myPane.browser = AppPath & "HTML Guidance Files\CP-2.htm"
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Closing: CP3") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Projekt bewerten: CP3") Then
                     myPane.browser = AppPath & "HTML Guidance Files\CP-3.htm"
 
 

@@ -183,10 +183,10 @@ Partial Public Class Connect
                 dokMap = applicationObject.Documents.Open(myProject.mapPathPrefix & " - Projekt Dokumentation Schablone.mmap", , False)
 
                 For Each st As MindManager.Interop.Topic In dokMap.CentralTopic.SubTopics
-                    ' Only a subtopic whose text is exactly "Phasen-Dateien" receives the new
+                    ' Only a subtopic whose text is exactly "Stage Files" receives the new
                     ' stage; if none matches, nothing is added here but the map is still saved
                     ' below, and every matching subtopic gets its own copy.
-                    If st.Text = "Phasen-Dateien" Then
+                    If st.Text = "Stage Files" Then
                         st = st.AddSubTopic(frm.TextBox1.Text)
                         ' Alpha 81 of 255 makes the group topic's fill partly transparent.
                         st.FillColor.SetARGB(81, 246, 212, 203)
@@ -200,7 +200,7 @@ Partial Public Class Connect
                         st = st.AddSubTopic(frm.TextBox1.Text & " - Organisationsstruktur")
                         ' This relative link has to match the folder and file names built in path2
                         ' and path2S; renaming either side breaks the link.
-                        st.CreateHyperlink("\Phasen-Dateien\" & frm.TextBox1.Text & "\" & frm.TextBox1.Text & " - Organisationsstruktur.mmap")
+                        st.CreateHyperlink("\Stage File\" & frm.TextBox1.Text & "\" & frm.TextBox1.Text & " - Organisationsstruktur.mmap")
 
                         st.Shape.SetTypes(MmStandardTopicShape.mmTopicShapeOval, _
                                               MmFloatingTopicShape.mmFloatingTopicShapeRoundedRectangle, _
@@ -210,7 +210,7 @@ Partial Public Class Connect
                         ' sibling of the organisation map link instead of its child.
                         st = st.ParentTopic
                         st = st.AddSubTopic(frm.TextBox1.Text & " - Projekttagebuch")
-                        st.CreateHyperlink("\Phasen-Dateien\" & frm.TextBox1.Text & "\" & frm.TextBox1.Text & " - Projekttagebuch.mmap")
+                        st.CreateHyperlink("\Stage File\" & frm.TextBox1.Text & "\" & frm.TextBox1.Text & " - Projekttagebuch.mmap")
                         st.Shape.SetTypes(MmStandardTopicShape.mmTopicShapeOval, _
                                              MmFloatingTopicShape.mmFloatingTopicShapeRoundedRectangle, _
                                              MmCalloutTopicShape.mmCalloutTopicShapeRectangle)

@@ -83,7 +83,7 @@ Partial Public Class Connect
     Public Shared Function checkVersion() As Boolean
         Dim versionFile As String = path() & "HTML Guidance Files\version.txt"
         If Not File.Exists(versionFile) Then Return False
-        Return New Version(File.ReadAllText(versionFile).Trim()) > My.Application.Info.Version
+        Return New Version(File.ReadAllText(versionFile).Trim()) > GetType(Connect).Assembly.GetName().Version
     End Function
 
     ''' <summary>Shows the form that tells of the newer guidance.</summary>

@@ -8,7 +8,7 @@ Partial Public Class frmAbout
         'This call is required by the Windows Form Designer.
         InitializeComponent()
 
-        Label1.Text = Label1.Text & vbCrLf & "Version " & My.Application.Info.Version.ToString
+        Label1.Text = Label1.Text & vbCrLf & "Version " & GetType(frmAbout).Assembly.GetName().Version.ToString
     End Sub
 End Class
 End Namespace

@@ -85,7 +85,7 @@ Partial Public Class frmProjectControl
         'Create  "Projektablage-Ausgangsbasis"
         '*******************************************
         Topic = Topic.AddSubTopic("Projektablage-Ausgangsbasis")
-        ' Alpha &HFF is fully opaque, over RGB EF 41 38. The "Projekt Dateien" branch uses the
+        ' Alpha &HFF is fully opaque, over RGB EF 41 38. The "Project Files" branch uses the
         ' same fill, so change both to keep them matching.
         Topic.FillColor.SetARGB(&HFF, &HEF, &H41, &H38)
         Topic.Shape.SetTypes(MmStandardTopicShape.mmShapeEllipse, MmFloatingTopicShape.mmShapeRound, MmCalloutTopicShape.mmCalloutRound)
@@ -169,7 +169,7 @@ Partial Public Class frmProjectControl
         'Create Subthema "Project Files"
         '********************************************
 
-        Topic = Topic.AddSubTopic("Projekt Dateien")
+        Topic = Topic.AddSubTopic("Project Files")
         Topic.FillColor.SetARGB(&HFF, &HEF, &H41, &H38)
         Topic.Shape.SetTypes(MmStandardTopicShape.mmShapeEllipse, MmFloatingTopicShape.mmShapeRound, MmCalloutTopicShape.mmCalloutRound)
 
@@ -339,7 +339,7 @@ Partial Public Class frmProjectControl
         Topic.Shape.SetTypes(MmStandardTopicShape.mmShapeRectangle, MmFloatingTopicShape.mmShapeRound, MmCalloutTopicShape.mmCalloutRound)
         Connect.addControlStrip(Topic)
 
-        ' Two steps up go from the last leaf, past "Projekt Dateien", back to the central topic,
+        ' Two steps up go from the last leaf, past "Project Files", back to the central topic,
         ' which is where the caller expects Topic.
         Topic = Topic.ParentTopic
         Topic = Topic.ParentTopic

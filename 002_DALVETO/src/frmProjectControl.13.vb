@@ -7,7 +7,7 @@ Partial Public Class frmProjectControl
     'funciton for organisation and stage
     Sub createQualityBranch()
 
-        Topic = Topic.AddSubTopic("Qualitätdateien")
+        Topic = Topic.AddSubTopic("Quality Files")
         Topic.FillColor.SetARGB(255, 239, 65, 56)
         Topic.Shape.SetTypes(6, 1, 1)
 
@@ -103,7 +103,7 @@ Partial Public Class frmProjectControl
         Topic.Shape.SetTypes(1, 1, 1)
         Call Connect.addControlStrip(Topic)
 
-        ' Two steps up: the first leaves the last item, the second leaves "Qualitätdateien". The
+        ' Two steps up: the first leaves the last item, the second leaves "Quality Files". The
         ' cursor ends on the topic it started from.
         Topic = Topic.ParentTopic
         Topic = Topic.ParentTopic
@@ -112,7 +112,7 @@ Partial Public Class frmProjectControl
 
     Sub createStageBranch()
 
-        Topic = Topic.AddSubTopic("Stage Dateien")
+        Topic = Topic.AddSubTopic("Stage Files")
         Topic.FillColor.SetARGB(255, 239, 65, 56)
         Topic.Shape.SetTypes(6, 1, 1)
 

@@ -25,7 +25,7 @@ Public Class frmTask
             ' dashboard is opened and the user is asked to pick a stage.
             If Not Connect.applicationObject.ActiveDocument.Selection.PrimaryTopic Is Nothing Then
                 Connect.applicationObject.Documents.Open(Connect.myProject.saveLocation & "\" & Connect.myProject.projectReference & " - " & Connect.myProject.projectName & "\" & Connect.myProject.projectReference & " - " & _
-                                  Connect.myProject.projectName & " - " & "Project Execution Dashboard.mmap", "", True)
+                                  Connect.myProject.projectName & " - " & "Projekt Ausführung Schablone.mmap", "", True)
                 currentTopic = Connect.applicationObject.ActiveDocument.Selection.PrimaryTopic
                 ' The new task is numbered one past the stage's current child count, so a stage
                 ' "2" with three subtopics gets "2.4 - " followed by the typed name.
@@ -97,8 +97,8 @@ Public Class frmTask
                 cmbDuration.Text = "hour(s)"
                 txtResources.ResetText()
             Else
-                doc = Connect.applicationObject.Documents.Open(Connect.myProject.saveLocation & "\" & Connect.myProject.projectReference & " - " & Connect.myProject.projectName & "\" & "Project File\" & Connect.myProject.projectReference & " - " & _
-                                  Connect.myProject.projectName & " - " & "Project Execution Dashboard.mmap", "", True)
+                doc = Connect.applicationObject.Documents.Open(Connect.myProject.saveLocation & "\" & Connect.myProject.projectReference & " - " & Connect.myProject.projectName & "\" & Connect.myProject.projectReference & " - " & _
+                                  Connect.myProject.projectName & " - " & "Projekt Ausführung Schablone.mmap", "", True)
                 doc.CentralTopic.Focus()
                 MsgBox("Please select as stage to add a task to.", , "DALVETO Notification")
             End If

@@ -19,8 +19,8 @@ Partial Public Class frmTeamMember
     Private Sub btnCreate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCreate.Click
 
         ' Opens the dashboard by path pattern, e.g. saveLocation "C:\Maps", reference "P1", name
-        ' "Alpha" gives "C:\Maps\P1 - Alpha\P1 - Alpha - Project Organisation Dashboard.mmap".
-        doc = applicationObject.Documents.Open(myProject.saveLocation & "\" & myProject.projectReference & " - " & myProject.projectName & "\" & myProject.projectReference & " - " & myProject.projectName & " - Project Organisation Dashboard.mmap")
+        ' "Alpha" gives "C:\Maps\P1 - Alpha\P1 - Alpha - Projekt Organisationsstruktur Schablone.mmap".
+        doc = applicationObject.Documents.Open(myProject.saveLocation & "\" & myProject.projectReference & " - " & myProject.projectName & "\" & myProject.projectReference & " - " & myProject.projectName & " - Projekt Organisationsstruktur Schablone.mmap")
         If applicationObject.ActiveDocument.Selection.PrimaryTopic Is Nothing Then
             MsgBox("Bitte wählen Sie ein anderes Thema aus der Schablone, um ein Team-Mitglied hinzufügen", , "DALVETO Benachrichtigung")
             Exit Sub

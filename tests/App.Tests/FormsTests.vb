@@ -177,7 +177,7 @@ Public Class FormsTests
         WithAddin(Function(f) False,
                   Sub(host, driver)
                       Dim topic As Topic = host.App.Documents.Add().CentralTopic.AddSubTopic("Vorbereitung")
-                      topic.TextLabels.AddTextLabel("Start Up: SU")
+                      topic.TextLabels.AddTextLabel("Projektvorbereitungsphase: SU")
                       topic.IsSelected = True
                       host.App.Commands("ogcHelpCommand").Click()
 

@@ -20,11 +20,12 @@ namespace DALVETO.Tests
         [Fact]
         public void SensorDatabase_IsGeneratedOnFirstRunAndReadBackOnTheNext()
         {
-            string file = Path.Combine(_env.WorkDirectory, "Sensors.Windows.xml");
-            File.Delete(file);
-            // The file is named after the language setting, which must survive being saved.
+            // The file is named after the language setting, "Windows" by default, which must
+            // survive the settings being saved.
             Settings.Default.Save();
             Settings.Default.Reload();
+            string file = Path.Combine(_env.WorkDirectory, "Sensors.Windows.xml");
+            File.Delete(file);
 
             SensorDatabase.LoadDatabase();
 
