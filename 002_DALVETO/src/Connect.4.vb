@@ -246,10 +246,7 @@ Partial Public Class Connect
                         Try
                             Dim fs As New Scripting.FileSystemObject
 
-                            ' The selected folder is joined straight onto the reference with no
-                            ' separator. "D:\Archive" and "P01 - Alpha" give "D:\ArchiveP01 -
-                            ' Alpha".
-                            Dim sDestination2 = FolderBrowserDialog2.SelectedPath & projectsList.P2DALVETOProject(projectSelection.lstProject.SelectedIndex).projectReference & " - " & projectsList.P2DALVETOProject(projectSelection.lstProject.SelectedIndex).projectName
+                            Dim sDestination2 = System.IO.Path.Combine(FolderBrowserDialog2.SelectedPath, projectsList.P2DALVETOProject(projectSelection.lstProject.SelectedIndex).projectReference & " - " & projectsList.P2DALVETOProject(projectSelection.lstProject.SelectedIndex).projectName)
                             Dim sDestination = projectsList.P2DALVETOProject(projectSelection.lstProject.SelectedIndex).getProjectPath
                             MsgBox(sDestination2 & vbCrLf & sDestination)
                             Try

@@ -144,7 +144,7 @@ Public Class JobsTests
                      Dim page As System.Windows.Forms.Control = System.Windows.Forms.Control.FromHandle(New IntPtr(pane.Hwnd)).Controls.Find("AxWebBrowser1", True)(0)
                      Dim t0 As String = page.Controls(0).Text
                      host.AddIn.GetType().GetMethod("ogcHelpCommand_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(host.AddIn, Nothing)
-                     Assert.True(False, "DBG2 [" & t0 & "] [" & page.Controls(0).Text & "] " & su.IsSelected & " " & (host.App.ActiveDocument Is mgmt))
+                     Assert.True(False, "DBG2 [" & t0 & "] [" & page.Controls(0).Text & "] " & su.IsSelected & " " & (host.App.ActiveDocument Is mgmt) & (Connect.applicationObject Is host.App) & Connect.applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Projektvorbereitungsphase: SU1") & host.AddIn.GetType().GetField("AppPath", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(host.AddIn))
                      Assert.True(page.Controls(0).Text.StartsWith("SU-1"), "DBG " & page.Controls(0).GetType().Name & "[" & page.Controls(0).Text & "]" & CType(host.AddIn, Connect).GetType().GetField("myPane", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).GetValue(host.AddIn).Handle.ToString() & "=" & pane.Hwnd & String.Join("|", Messages) & " / " & page.Controls.Count & " / " & String.Join("|", su.TextLabels.Cast(Of String)()) & "/" & host.App.ActiveDocument.Selection.PrimaryTopic.Text)
                      Assert.StartsWith("SU-1", page.Controls(0).Text)
 

@@ -62,11 +62,11 @@ namespace DALVETO.Tests
                 using (S s = new S(model, power))
                 {
                     // Shown starts the stream; each reading reaches the digital, analog and chart panels.
-                    Assert.True(s.Sensor.IsStreamingData);
-                    Assert.True(s.NextRecord().ForwardPower > 0);
+                    Assert.True(s.Sensor.IsStreamingData, "streaming");
+                    Assert.True(s.NextRecord().ForwardPower > 0, "reading");
                     s.NextRecord();
-                    Assert.True(Shown(s, "_digitalDisplayPanel").Value > 0);
-                    Assert.True(Shown(s, "_analogDisplayPanel").Value > 0);
+                    Assert.True(Shown(s, "_digitalDisplayPanel").Value > 0, "digital");
+                    Assert.True(Shown(s, "_analogDisplayPanel").Value > 0, "analog");
                     ChartDisplayPanel chart = s.Get<ChartDisplayPanel>("_chartDisplayPanel");
                     var plots = (ChartDisplayPanel.MeasurementPlotTable)S.GetField(chart, "_plots");
                     Assert.NotEmpty(plots.GetPlot(chart.CurrentMeasurement, chart.Units).Plot.GetYData());
@@ -101,7 +101,7 @@ namespace DALVETO.Tests
                     s.Click("zeroToolStripMenuItem");
                     Assert.True(s.Sensor.IsZeroCalibrating);
                     Assert.False(s.Sensor.IsStreamingData);
-                    Assert.True(s.Get<ToolStripProgressBar>("zeroCalibrationProgressBar").Visible);
+                    Assert.True(s.Get<ToolStripProgressBar>("zeroCalibrationProgressBar").Available);
 
                     s.Click("runToolStripMenuItem");
                     s.Click("zeroToolStripMenuItem");
@@ -109,7 +109,7 @@ namespace DALVETO.Tests
                     Assert.Equal(2, s.Dialogs.Count(d => d.EndsWith(Text(model, "ZeroCalibration.Caption"))));
 
                     Assert.True(s.WaitFor(() => s.Dialogs.Any(d => d.EndsWith(Text(model, "ZeroCalibrationComplete.Caption")))));
-                    Assert.False(s.Get<ToolStripProgressBar>("zeroCalibrationProgressBar").Visible);
+                    Assert.False(s.Get<ToolStripProgressBar>("zeroCalibrationProgressBar").Available);
                     Assert.False(s.Sensor.IsZeroCalibrating);
                 }
             });
@@ -129,11 +129,11 @@ namespace DALVETO.Tests
                     SensorRecord record = s.NextRecord();
                     Assert.Equal(PowerSensor.MeasurementType.AverageDPM, record.Measurement);
                     Assert.Equal(PowerSensor.PowerUnits.W, record.Units);
-                    Assert.False(s.Get<ToolStripMenuItem>("forwardPeakToolStripMenuItem").Visible);
+                    Assert.False(s.Get<ToolStripMenuItem>("forwardPeakToolStripMenuItem").Available);
 
                     s.Click("fourtyThreeToolStripMenuItem");
                     Assert.Equal("43", s.Form.SessionConfiguration.GetPropertyValue(SessionPropertyName.Element));
-                    Assert.True(s.Get<ToolStripMenuItem>("forwardPeakToolStripMenuItem").Visible);
+                    Assert.True(s.Get<ToolStripMenuItem>("forwardPeakToolStripMenuItem").Available);
                     Assert.Equal(PowerSensor.MeasurementType.Average43, s.NextRecord().Measurement);
 
                     s.Click("forwardPeakToolStripMenuItem");
