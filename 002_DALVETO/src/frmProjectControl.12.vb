@@ -274,11 +274,10 @@ Partial Public Class frmProjectControl
         Topic = Topic.ParentTopic
         Topic = Topic.AddSubTopic("Risikoprotokoll")
         If wordFlag Then
-            Topic.CreateHyperlink("\Project File\" & prjRef & " - " & prjName & " - Risk Log.doc")
+            Topic.CreateHyperlink("\Project File\" & prjRef & " - " & prjName & " - Risikoprotokoll.doc")
         Else
-            ' Here the non-Word link is an .xls named "Risk Log", unlike the .mmap siblings, and
-            ' the Word name also uses "Risk Log" rather than the topic text.
-            Topic.CreateHyperlink("\Project File\" & prjRef & " - " & prjName & " - Risk Log.xls")
+            ' Here the non-Word link is an .xls, unlike the .mmap siblings.
+            Topic.CreateHyperlink("\Project File\" & prjRef & " - " & prjName & " - Risikoprotokoll.xls")
         End If
         Topic.Shape.SetTypes(MmStandardTopicShape.mmShapeRectangle, MmFloatingTopicShape.mmShapeRound, MmCalloutTopicShape.mmCalloutRound)
         Connect.addControlStrip(Topic)
@@ -316,11 +315,9 @@ Partial Public Class frmProjectControl
         Topic = Topic.ParentTopic
         Topic = Topic.AddSubTopic("Projektabschlussbericht")
         If wordFlag Then
-            ' The file name says "Projektabschluss Report" while the topic text says
-            ' "Projektabschlussbericht". Renaming one does not rename the other.
-            Topic.CreateHyperlink("\Project File\" & prjRef & " - " & prjName & " - Projektabschluss Report.doc")
+            Topic.CreateHyperlink("\Project File\" & prjRef & " - " & prjName & " - Projektabschlussbericht.doc")
         Else
-            Topic.CreateHyperlink("\Project File\" & prjRef & " - " & prjName & " - Projektabschluss Report.mmap")
+            Topic.CreateHyperlink("\Project File\" & prjRef & " - " & prjName & " - Projektabschlussbericht.mmap")
         End If
         Topic.Shape.SetTypes(MmStandardTopicShape.mmShapeRectangle, MmFloatingTopicShape.mmShapeRound, MmCalloutTopicShape.mmCalloutRound)
         Connect.addControlStrip(Topic)

@@ -17,9 +17,9 @@ Partial Public Class frmProjectControl
             ' The links are relative and begin with "\Quality File\". With prjRef "R1" and prjName
             ' "Alpha", the first .doc link below becomes "\Quality File\R1 - Alpha -
             ' Projektqualitätsplan.doc".
-            Topic.CreateHyperlink("\Quality File\" & prjRef & " - " & prjName & " - Konfigurationsmanagement Plan doc")
+            Topic.CreateHyperlink("\Quality File\" & prjRef & " - " & prjName & " - Konfigurationsmanagement Plan .doc")
         Else
-            Topic.CreateHyperlink("\Quality File\" & prjRef & " - " & prjName & " - Konfigurationsmanagement Plan mmap")
+            Topic.CreateHyperlink("\Quality File\" & prjRef & " - " & prjName & " - Konfigurationsmanagement Plan .mmap")
         End If
 
         Topic.Shape.SetTypes(1, 1, 1)
@@ -43,9 +43,9 @@ Partial Public Class frmProjectControl
         Topic = Topic.AddSubTopic("Liste der offenen Punkte")
 
         If wordFlag Then
-            Topic.CreateHyperlink("\Quality File\" & prjRef & " - " & prjName & " - Liste der offenen Punkte.doc")
+            Topic.CreateHyperlink("\Quality File\" & prjRef & " - " & prjName & " - Qualitätsprotokoll.doc")
         Else
-            Topic.CreateHyperlink("\Quality File\" & prjRef & " - " & prjName & " - Liste der offenen Punkte.xls")
+            Topic.CreateHyperlink("\Quality File\" & prjRef & " - " & prjName & " - Qualitätsprotokoll.xls")
         End If
 
         Topic.Shape.SetTypes(1, 1, 1)
@@ -56,9 +56,9 @@ Partial Public Class frmProjectControl
         Topic = Topic.AddSubTopic("Qualitätsprotokoll")
 
         If wordFlag Then
-            Topic.CreateHyperlink("\Quality File\" & prjRef & " - " & prjName & " - Qualität Log.doc")
+            Topic.CreateHyperlink("\Quality File\" & prjRef & " - " & prjName & " - Qualitätsprotokoll.doc")
         Else
-            Topic.CreateHyperlink("\Quality File\" & prjRef & " - " & prjName & " - Qualität Log.xls")
+            Topic.CreateHyperlink("\Quality File\" & prjRef & " - " & prjName & " - Qualitätsprotokoll.xls")
         End If
 
         Topic.Shape.SetTypes(1, 1, 1)
@@ -69,9 +69,9 @@ Partial Public Class frmProjectControl
         Topic = Topic.AddSubTopic("Protokoll der Änderungsanträge")
 
         If wordFlag Then
-            Topic.CreateHyperlink("\Quality File\" & prjRef & " - " & prjName & " - Change Request Log.doc")
+            Topic.CreateHyperlink("\Quality File\" & prjRef & " - " & prjName & " - Protokoll der Änderungsanträge.doc")
         Else
-            Topic.CreateHyperlink("\Quality File\" & prjRef & " - " & prjName & " - Change Request Log.xls")
+            Topic.CreateHyperlink("\Quality File\" & prjRef & " - " & prjName & " - Protokoll der Änderungsanträge.xls")
         End If
 
         Topic.Shape.SetTypes(1, 1, 1)

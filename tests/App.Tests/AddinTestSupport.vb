@@ -98,8 +98,9 @@ Friend Class AddinFixture
 
     Private Shared Function MakeProgramFiles() As String
         Dim dir As String = Path.Combine(Path.GetTempPath(), "addin-tests-" & Guid.NewGuid().ToString("N"))
-        ' The add-in's data folder, as the build lays it beside the add-in.
-        FileIO.FileSystem.CopyDirectory(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FenviLin"), Path.Combine(dir, "FenviLin"))
+        ' The add-in's data folder, as the build lays it beside the add-in. Overwriting: under
+        ' MONO_IOMAP the icon folders "Menu Icons" and "menu icons" may meet (both hold task.ico).
+        FileIO.FileSystem.CopyDirectory(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FenviLin"), Path.Combine(dir, "FenviLin"), True)
         Environment.SetEnvironmentVariable("ProgramFiles", dir)
         Return dir
     End Function

@@ -109,7 +109,8 @@ Public Class JobsTests
                    If stage IsNot Nothing Then CType(f.Controls.Find("ComboBox1", True)(0), ComboBox).SelectedItem = stage
                    SetText(f, "TextBox1", ref)
                    Check(f, If(word, "RadioButton1", "RadioButton2"))
-                   DialogAnswerer.Click(f, "Button1")
+                   ' A Word document is then handed to Process.Start outside any Catch: the dialog stays open.
+                   Opens(Sub() DialogAnswerer.Click(f, "Button1"))
                End Sub
     End Function
 
@@ -120,6 +121,21 @@ Public Class JobsTests
         Assert.Contains(doku.CentralTopic.AllSubTopics.Cast(Of Topic)(),
                         Function(t) t.Hyperlink IsNot Nothing AndAlso t.Hyperlink.Address.EndsWith(Path.GetFileName(file)))
         If ext = ".mmap" Then Assert.Contains(ref, host.App.Documents.Open(file).CentralTopic.Text)
+    End Sub
+
+    ''' <summary>Every link of the documentation map leads to a file the jobs wrote.</summary>
+    Private Shared Sub AssertLinksResolve(ByVal host As AddinHost, ByVal dir As String)
+        Assert.Empty(Map(host, dir, "Projekt Dokumentation Schablone").CentralTopic.AllSubTopics.Cast(Of Topic)().Where(Function(t) t.Hyperlink IsNot Nothing AndAlso
+                     Not File.Exists(Path.Combine(dir, t.Hyperlink.Address.TrimStart("\"c).Replace("\"c, Path.DirectorySeparatorChar)))).Select(Function(t) t.Hyperlink.Address))
+    End Sub
+
+    ''' <summary>
+    ''' Runs a job whose Process.Start has no Catch of its own: under Mono the shell refuses to run
+    ''' a document it found, and only a missing file (error 2) would fail the job.
+    ''' </summary>
+    Private Shared Sub Opens(ByVal job As Action)
+        Dim ex As Exception = Record.Exception(job)
+        If ex IsNot Nothing Then Assert.NotEqual(2, Assert.IsType(Of Win32Exception)(ex).NativeErrorCode)
     End Sub
 
     <Fact>
@@ -134,23 +150,27 @@ Public Class JobsTests
                      Dim doku As Document = Map(host, dir, "Projekt Dokumentation Schablone")
                      Assert.Equal({"Projektablage-Ausgangsbasis", "Project Files", "Quality Files", "Stage Files"}, Texts(doku.CentralTopic))
                      Assert.Contains("addStage", Map(host, dir, "Projekt Ausführung Schablone").CentralTopic.ControlStrips)
+                     AssertLinksResolve(host, dir)
 
-                     ' The guidance strip on a labelled process topic shows that process's page.
+                     ' The guidance strip on each labelled process topic shows its page: "Planung: PL3" shows PL-3.
                      Dim mgmt As Document = Map(host, dir, "Projekt Management Schablone")
-                     Dim su As Topic = mgmt.CentralTopic.AllSubTopics.Cast(Of Topic)().First(Function(t) t.TextLabels.ContainsTextLabel("Projektvorbereitungsphase: SU1"))
-                     RunStrip(host, "c:\", su)
                      Dim pane As TaskPane = host.App.TaskPanes.Cast(Of TaskPane)().Single()
-                     Assert.True(pane.Visible)
                      Dim page As System.Windows.Forms.Control = System.Windows.Forms.Control.FromHandle(New IntPtr(pane.Hwnd)).Controls.Find("AxWebBrowser1", True)(0)
-                     Dim t0 As String = page.Controls(0).Text
-                     host.AddIn.GetType().GetMethod("ogcHelpCommand_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(host.AddIn, Nothing)
-                     Assert.True(False, "DBG2 [" & t0 & "] [" & page.Controls(0).Text & "] " & su.IsSelected & " " & (host.App.ActiveDocument Is mgmt) & (Connect.applicationObject Is host.App) & Connect.applicationObject.ActiveDocument.Selection.PrimaryTopic.TextLabels.ContainsTextLabel("Projektvorbereitungsphase: SU1") & host.AddIn.GetType().GetField("AppPath", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(host.AddIn))
-                     Assert.True(page.Controls(0).Text.StartsWith("SU-1"), "DBG " & page.Controls(0).GetType().Name & "[" & page.Controls(0).Text & "]" & CType(host.AddIn, Connect).GetType().GetField("myPane", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).GetValue(host.AddIn).Handle.ToString() & "=" & pane.Hwnd & String.Join("|", Messages) & " / " & page.Controls.Count & " / " & String.Join("|", su.TextLabels.Cast(Of String)()) & "/" & host.App.ActiveDocument.Selection.PrimaryTopic.Text)
-                     Assert.StartsWith("SU-1", page.Controls(0).Text)
+                     Dim labelled As List(Of Topic) = mgmt.CentralTopic.AllSubTopics.Cast(Of Topic)().Where(Function(t) t.TextLabels.Count > 0).ToList()
+                     Assert.Equal(53, labelled.Count)
+                     For Each t As Topic In labelled
+                         Dim code As String = t.TextLabels.Cast(Of String)().First().Split(":"c)(1).Trim()
+                         RunStrip(host, "c:\", t)
+                         Assert.Matches("^" & If(code.Length > 2, code.Insert(2, "-"), code) & "(?![-0-9])", page.Controls(0).Text)
+                     Next
+                     Assert.True(pane.Visible)
 
-                     ' The navigator strip opens the next dashboard on each OK.
+                     ' The navigator strip opens the next dashboard on each OK, first the budget file.
+                     Opens(Sub() RunStrip(host, "centralTopic", mgmt.CentralTopic))
+                     Assert.True(File.Exists(Path.Combine(dir, "M1 - Job - Projektbudget Schablone.xls")))
                      RunStrip(host, "centralTopic", mgmt.CentralTopic)
-                     Assert.Empty(Messages)
+                     Assert.Equal("M1 - Job - Projekt Kommunikation Schablone.mmap", host.App.ActiveDocument.Name)
+                     Assert.Single(Messages)
                  End Sub)
     End Sub
 
@@ -162,26 +182,26 @@ Public Class JobsTests
                      AddStage(host, "Phase1")
                      Assert.True(Directory.Exists(Path.Combine(dir, "Stage File", "Phase1", "Correspondence")))
                      Assert.StartsWith("Phase1 - Projekttagebuch", host.App.Documents.Open(Path.Combine(dir, "Stage File", "Phase1", "Phase1 - Projekttagebuch.mmap")).CentralTopic.Text)
-                     Dim exec As Document = Map(host, dir, "Projekt Ausführung Schablone")
-                     Dim stage As Topic = Child(exec.CentralTopic, "Phase1")
                      Dim doku As Document = Map(host, dir, "Projekt Dokumentation Schablone")
                      Assert.Equal({"Phase1 - Organisationsstruktur", "Phase1 - Projekttagebuch"}, Texts(Child(Child(doku.CentralTopic, "Stage Files"), "Phase1")))
 
                      ' A stage name already used is refused.
                      AddStage(host, "Phase1")
                      Assert.Contains(Messages, Function(m) m.Contains("existiert bereits"))
-                     Assert.Single(exec.CentralTopic.SubTopics.Cast(Of Topic)(), Function(t) t.Text = "Phase1")
+                     Assert.Single(Map(host, dir, "Projekt Ausführung Schablone").CentralTopic.SubTopics.Cast(Of Topic)(), Function(t) t.Text = "Phase1")
 
                      Run(host, "prjStagePlanCom", Fill("SP1", False, "Phase1"))
-                     AssertFiledAndLinked(host, Path.Combine(dir, "Stage File", "Phase1"), "SP1", ".mmap")
+                     AssertFiledAndLinked(host, dir, "SP1", ".mmap")
                      Run(host, "prjWorkPackCom", Fill("WP1", False, "Phase1"))
-                     AssertFiledAndLinked(host, Path.Combine(dir, "Stage File", "Phase1"), "WP1", ".mmap")
+                     AssertFiledAndLinked(host, dir, "WP1", ".mmap")
                      Run(host, "prjPbsCom", Fill("PB1", False, "Phase1"))
-                     AssertFiledAndLinked(host, Path.Combine(dir, "Stage File", "Phase1"), "PB1", ".mmap")
+                     AssertFiledAndLinked(host, dir, "PB1", ".mmap")
                      Run(host, "prjProdDescCom", Fill("PD1", False))
                      AssertFiledAndLinked(host, dir, "PD1", ".mmap")
 
                      ' Task: the task strip on the stage adds a numbered task under it.
+                     Dim exec As Document = Map(host, dir, "Projekt Ausführung Schablone")
+                     Dim stage As Topic = Child(exec.CentralTopic, "Phase1")
                      RunStrip(host, "task", stage, Sub(f)
                                                        SetText(f, "txtName", "Plan")
                                                        DialogAnswerer.Click(f, "btnCreate")
@@ -204,8 +224,10 @@ Public Class JobsTests
                      Assert.True(File.Exists(Path.Combine(dir, "Project File", "C1 - Job - Rollenbeschreibung - " & member.Text.Substring(5) & ".mmap")))
                      Assert.NotNull(member.Hyperlink)
 
+                     AssertLinksResolve(host, dir)
                      RunStrip(host, "compane", Child(Map(host, dir, "Projekt Kommunikation Schablone").CentralTopic, "Interessent 1"))
-                     Assert.DoesNotContain(Messages, Function(m) Not m.Contains("existiert bereits"))
+                     ' No message besides the project's creation and the refused stage.
+                     Assert.Equal(2, Messages.Count)
                  End Sub)
     End Sub
 
@@ -215,7 +237,6 @@ Public Class JobsTests
                      Dim dir As String = CreateProject(host, "W1", True)
                      host.App.Documents.Cast(Of Document)().ToList().ForEach(Sub(d) d.Close())
                      AddStage(host, "Phase1")
-                     Dim stageDir As String = Path.Combine(dir, "Stage File", "Phase1")
                      For Each job As String() In {New String() {"authStartCom", "AS1"}, New String() {"authInitCom", "AI1"}, New String() {"authCloseCom", "AC1"},
                                                   New String() {"repFollowCom", "RF1"}, New String() {"repOffSpecCom", "RO1"}}
                          Run(host, job(0), Fill(job(1), True))
@@ -224,9 +245,10 @@ Public Class JobsTests
                      For Each job As String() In {New String() {"authExcCom", "SE1"}, New String() {"authContCom", "SC1"}, New String() {"repCheckCom", "RC1"},
                                                   New String() {"repEndStageCom", "RE1"}, New String() {"repExcCom", "RX1"}, New String() {"repHighCom", "RH1"}}
                          Run(host, job(0), Fill(job(1), True, "Phase1"))
-                         AssertFiledAndLinked(host, stageDir, job(1), ".doc")
+                         AssertFiledAndLinked(host, dir, job(1), ".doc")
                      Next
                      Assert.DoesNotContain(Messages, Function(m) m.Contains("fehlgeschlagen") OrElse m.Contains("geladen"))
+                     AssertLinksResolve(host, dir)
 
                      ' A reference with a character the form refuses loses it (and says so).
                      Run(host, "repFollowCom", Fill("R-", True))
@@ -247,17 +269,45 @@ Public Class JobsTests
                          Messages.Clear()
                          Run(host, job(0))
                          Assert.True(File.Exists(Path.Combine(dir, job(1), "L1 - Job - " & job(2))), job(2))
-                         Assert.DoesNotContain(Messages, Function(m) m.Contains("geladen"))
+                         Assert.DoesNotContain(Messages, Function(m) m.Contains("geladen") OrElse m.Contains("Cannot find"))
                      Next
                      Assert.Equal(0, host.App.Documents.Count)
 
                      ' In a map project the lesson log and end report are maps, opened in the host.
-                     Dim mapDir As String = CreateProject(host, "L2", False)
+                     CreateProject(host, "L2", False)
                      host.App.Documents.Cast(Of Document)().ToList().ForEach(Sub(d) d.Close())
                      Run(host, "recLessonCom")
                      Assert.Equal("L2 - Job - Erfahrungsprotokoll.mmap", host.App.ActiveDocument.Name)
                      Run(host, "repEndProjCom")
                      Assert.Equal("L2 - Job - Projektabschlussbericht.mmap", host.App.ActiveDocument.Name)
+
+                     ' Close: the project is unloaded and its maps closed.
+                     Run(host, "closeProjectCommand")
+                     Assert.False(Connect.projectLoaded)
+                     Assert.Equal(0, host.App.Documents.Count)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RagStatusReport_SavesAMapWithABranchPerChosenProject()
+        WithHost(Sub(host)
+                     Dim dir As String = CreateProject(host, "G1", False)
+                     host.App.Documents.Cast(Of Document)().ToList().ForEach(Sub(d) d.Close())
+                     Run(host, "CreateRAGCom", Sub(f)
+                                                   If TypeOf f Is frmRAG Then
+                                                       Dim list As CheckedListBox = CType(f.Controls.Find("lstProjekt", True)(0), CheckedListBox)
+                                                       list.SetItemChecked(list.Items.IndexOf("G1 - Job"), True)
+                                                       DialogAnswerer.Click(f, "Button1")
+                                                   Else
+                                                       ' Mono's folder dialog form: the user picks the project folder.
+                                                       Dim fbd As Object = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+                                                       CType(fbd, FolderBrowserDialog).SelectedPath = dir
+                                                   End If
+                                               End Sub)
+                     Dim saved As String = Path.Combine(dir, "Ampel Schablone - G1 - " & Date.Today.Day & "-" & Date.Today.Month & "-" & Date.Today.Year & ".mmap")
+                     Dim branch As Topic = host.App.Documents.Open(saved).CentralTopic.SubTopics.Cast(Of Topic)().Single()
+                     Assert.Equal("Job", branch.Text)
+                     Assert.Equal(1, Child(branch, "Überall Status").Icons.Count)
                  End Sub)
     End Sub
 
@@ -265,10 +315,8 @@ Public Class JobsTests
     Public Sub GuidanceIndexAndHelp_OpenShippedFiles()
         WithHost(Sub(host)
                      Run(host, "viewOGCCom")
-                     Assert.DoesNotContain(Messages, Function(m) m.Contains("nicht gefunden"))
-                     ' Help has no handler of its own: the shell's refusal to run a found .chm reaches the host.
-                     Dim ex As Exception = Record.Exception(Sub() Run(host, "helpCom"))
-                     If ex IsNot Nothing Then Assert.NotEqual(2, CType(ex, Win32Exception).NativeErrorCode)
+                     Assert.DoesNotContain(Messages, Function(m) m.Contains("nicht gefunden") OrElse m.Contains("Cannot find"))
+                     Opens(Sub() Run(host, "helpCom"))
                  End Sub)
     End Sub
 

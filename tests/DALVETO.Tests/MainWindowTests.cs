@@ -247,6 +247,54 @@ namespace DALVETO.Tests
         }
 
         [Fact]
+        public void LimitsAddLimitSetsTheSessionLimitAndRefusesAValueItCannotRead()
+        {
+            MainWindow.Run(() =>
+            {
+                using (MainWindow w = new MainWindow())
+                {
+                    w.NewSessions(0);
+                    frmPowerSensor session = w.Sessions[0];
+                    Measurement measurement = Measurement.None;
+                    int rows = 0;
+                    bool refused = false, added = false;
+                    // First a value that is no number (refused, the dialog stays), then an upper limit of 7.
+                    w.On("dlgAddLimit", f =>
+                    {
+                        bool retry = refused;
+                        MainWindow.Field<TextBox>(f, "txtValue").Text = retry ? "7" : "seven";
+                        MainWindow.Field<ComboBox>(f, "cbLimitType").SelectedIndex = 1;
+                        measurement = (Measurement)((EnumWrapper)MainWindow.Field<ComboBox>(f, "cbMeasurement").SelectedItem).Value;
+                        MainWindow.Field<Button>(f, "btnOK").PerformClick();
+                        refused = true;
+                        return retry;
+                    });
+                    w.On("frmLimits", f =>
+                    {
+                        if (!added)
+                        {
+                            added = true;
+                            MainWindow.Field<Button>(f, "btnAddLimit").PerformClick();
+                            return false;
+                        }
+                        rows = MainWindow.Field<DataGridView>(f, "dgLimits").Rows.Count;
+                        MainWindow.Field<Button>(f, "btnOK").PerformClick();
+                        return true;
+                    });
+                    MainWindow.Field<ToolStripMenuItem>(session, "limitsToolStripMenuItem").PerformClick();
+                    w.Pump(50);
+
+                    Assert.Contains(w.Dialogs, d => d.StartsWith("MessageBoxForm"));
+                    SensorLimit limit = session.SessionConfiguration.GetSensorLimit(measurement, SensorLimit.SensorLimitType.Upper);
+                    Assert.NotNull(limit);
+                    Assert.Equal(7, limit.Value);
+                    Assert.True(limit.Enabled);
+                    Assert.Equal(session.SessionConfiguration.Limits.Count, rows);
+                }
+            });
+        }
+
+        [Fact]
         public void PreferencesSavesTheSettingsAndIsDisabledWhileASessionIsOpen()
         {
             MainWindow.Run(() =>

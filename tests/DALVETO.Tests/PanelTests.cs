@@ -273,7 +273,6 @@ namespace DALVETO.Tests
                 using (PanelHost host = new PanelHost(panel))
                 {
                     panel.ApplyConfiguration(host.SessionConfiguration);
-                    panel.UpdateDetail(Measurement.ForwardAverage, MeasurementUnits.Watts, null);
                     panel.PrimaryMeasurement = Measurement.ForwardAverage;
                     for (int i = 0; i < 5; i++)
                         host.Feed(1 + i, 1000 * i);

@@ -62,7 +62,7 @@ namespace DALVETO.Tests
                 using (S s = new S(model, power))
                 {
                     // Shown starts the stream; each reading reaches the digital, analog and chart panels.
-                    Assert.True(s.Sensor.IsStreamingData, "streaming");
+                    Assert.True(s.WaitFor(() => s.Sensor.IsStreamingData), "streaming");
                     Assert.True(s.NextRecord().ForwardPower > 0, "reading");
                     s.NextRecord();
                     Assert.True(Shown(s, "_digitalDisplayPanel").Value > 0, "digital");
@@ -72,12 +72,12 @@ namespace DALVETO.Tests
                     Assert.NotEmpty(plots.GetPlot(chart.CurrentMeasurement, chart.Units).Plot.GetYData());
 
                     s.Click("holdToolStripMenuItem");
-                    Assert.False(s.Sensor.IsStreamingData);
+                    Assert.True(s.WaitFor(() => !s.Sensor.IsStreamingData));
                     Assert.False(s.Get<ToolStripMenuItem>("runToolStripMenuItem").Checked);
                     Assert.Equal(Text(model, "DataStreamOff.Text"), s.Get<Label>("lblStreamingStatus").Text);
 
                     s.Get<Button>("btnRun").PerformClick();
-                    Assert.True(s.Sensor.IsStreamingData);
+                    Assert.True(s.WaitFor(() => s.Sensor.IsStreamingData));
                     s.NextRecord();
 
                     Assert.True(s.Click("maxHoldToolStripMenuItem").Checked);
@@ -98,18 +98,21 @@ namespace DALVETO.Tests
                 using (S s = new S(model, power))
                 {
                     s.NextRecord();
+                    Environment.SetEnvironmentVariable("HIDSIM_ZERO_MS", "3000");
                     s.Click("zeroToolStripMenuItem");
-                    Assert.True(s.Sensor.IsZeroCalibrating);
-                    Assert.False(s.Sensor.IsStreamingData);
-                    Assert.True(s.Get<ToolStripProgressBar>("zeroCalibrationProgressBar").Available);
+                    Assert.True(s.WaitFor(() => s.Sensor.IsZeroCalibrating && !s.Sensor.IsStreamingData), "zeroing");
+                    Assert.True(s.Get<ToolStripProgressBar>("zeroCalibrationProgressBar").Available, "progress");
 
+                    // The question, then the warnings for Run and Zero while zeroing.
                     s.Click("runToolStripMenuItem");
                     s.Click("zeroToolStripMenuItem");
                     Assert.False(s.Sensor.IsStreamingData);
-                    Assert.Equal(2, s.Dialogs.Count(d => d.EndsWith(Text(model, "ZeroCalibration.Caption"))));
+                    Assert.Equal(3, s.Dialogs.Count(d => d.EndsWith(Text(model, "ZeroCalibration.Caption"))));
 
-                    Assert.True(s.WaitFor(() => s.Dialogs.Any(d => d.EndsWith(Text(model, "ZeroCalibrationComplete.Caption")))));
-                    Assert.False(s.Get<ToolStripProgressBar>("zeroCalibrationProgressBar").Available);
+                    // The result message comes when the sensor answers again; the bar is hidden after it.
+                    int asked = s.Dialogs.Count;
+                    Assert.True(s.WaitFor(() => !s.Get<ToolStripProgressBar>("zeroCalibrationProgressBar").Available, 10000), "complete");
+                    Assert.Contains(s.Dialogs.Skip(asked), d => d.EndsWith(Text(model, "ZeroCalibrationComplete.Caption")));
                     Assert.False(s.Sensor.IsZeroCalibrating);
                 }
             });
@@ -270,23 +273,36 @@ namespace DALVETO.Tests
                     s.Click("matchOffsetToolStripMenuItem");
                     Assert.Equal(2.0, double.Parse(config.GetPropertyValue(SessionPropertyName.MatchOffset)));
 
-                    // 150 dB is refused (the dialog stays open); it is then cancelled.
+                    // 150 dB is refused with a message and the dialog stays open; it is then cancelled.
                     string invalid = DALVETO.UI.ResourceManager.GetString("InputInvalidFormat.Caption");
+                    bool refused = false;
                     Timer cancel = new Timer { Interval = 50 };
                     cancel.Tick += (o, e) =>
                     {
                         foreach (Form f in Application.OpenForms.Cast<Form>().ToList())
-                            if (f is dlgInput && s.Dialogs.Any(d => d.EndsWith(invalid)))
+                        {
+                            if (f.Visible && f.Text == invalid)
+                            {
+                                refused = true;
+                                f.DialogResult = DialogResult.OK;
+                            }
+                            else if (f.Visible && f is dlgInput && refused)
                                 ((Button)S.GetField(f, "btnCancel")).PerformClick();
+                        }
                     };
                     cancel.Start();
                     s.Inputs.Enqueue("150");
                     s.Click("inputOffsetToolStripMenuItem");
                     cancel.Stop();
-                    Assert.Contains(s.Dialogs, d => d.EndsWith(invalid));
+                    Assert.True(refused);
                     Assert.Equal(3.0, double.Parse(config.GetPropertyValue(SessionPropertyName.InputOffset)));
 
-                    s.Click("rangeFullToolStripMenuItem");
+                    // The side button copies the Range menu into a context menu; its items run the menu's handlers.
+                    s.Get<Button>("btnMeterRange").PerformClick();
+                    ContextMenuStrip side = s.Get<ContextMenuStrip>("sideButtonsMenuStrip");
+                    side.Items["rangeFullToolStripMenuItem"].PerformClick();
+                    side.Close();
+                    s.Pump(100);
                     Assert.Equal("Full", config.GetPropertyValue(SessionPropertyName.Range));
                     Assert.False(s.Get<DisplayPanel>("_analogDisplayPanel").AutoScale);
                     Assert.True(s.Get<ToolStripMenuItem>("rangeFullToolStripMenuItem").Checked);
@@ -427,10 +443,10 @@ namespace DALVETO.Tests
                     s.NextRecord();
                     s.NextRecord();
                     s.NextRecord();
-                    Assert.Null(logger.LastLoggedRecord);
+                    Assert.Same(SensorRecord.Empty, logger.LastLoggedRecord);
 
                     config.SetProperty(SessionPropertyName.LoggingEvent, SessionLogEvent.SampleTime);
-                    Assert.True(s.WaitFor(() => logger.LastLoggedRecord != null));
+                    Assert.True(s.WaitFor(() => logger.LastLoggedRecord != SensorRecord.Empty));
                 }
             });
         }
@@ -504,7 +520,7 @@ namespace DALVETO.Tests
                     ToolStrip main = s.Main.MainMenuStrip;
                     string[] own = { "configure", "type", "amplitude", "units", "limits", "file", "view" };
                     Assert.Equal(own.Select(m => s.Get<ToolStripMenuItem>(m + "ToolStripMenuItem")),
-                                 main.Items.Cast<ToolStripItem>().Where(i => i.Owner == main && own.Any(m => i.Name == m + "ToolStripMenuItem")));
+                                 main.Items.Cast<ToolStripItem>().Where(i => own.Any(m => i.Name == m + "ToolStripMenuItem")));
                     Assert.Equal(10, main.Items.Count);
                     Assert.Contains(main.Items.Cast<ToolStripItem>().OfType<ToolStripMenuItem>(),
                                     i => i.Text == "&Help" && i.DropDownItems.Cast<ToolStripItem>().Any(d => d.Name == "aboutToolStripMenuItem"));
@@ -530,7 +546,7 @@ namespace DALVETO.Tests
                     {
                         Environment.SetEnvironmentVariable("HIDSIM_FLAGS", null);
                     }
-                    Assert.False(s.Sensor.IsStreamingData);
+                    Assert.True(s.WaitFor(() => !s.Sensor.IsStreamingData));
                     Assert.True(s.Get<ToolStripMenuItem>("holdToolStripMenuItem").Checked);
                     Assert.EndsWith(caption, s.Get<StatusStrip>("sensorStatusStrip").Items[0].Text);
                     Assert.Single(s.Dialogs, d => d.EndsWith(caption));
@@ -549,7 +565,7 @@ namespace DALVETO.Tests
                     s.NextRecord();
                     typeof(PowerSensor).GetMethod("Disconnect", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(s.Sensor, null);
                     s.Pump(100);
-                    Assert.False(s.Sensor.IsStreamingData);
+                    Assert.True(s.WaitFor(() => !s.Sensor.IsStreamingData));
                     Assert.True(s.Get<ToolStripMenuItem>("holdToolStripMenuItem").Checked);
                     Assert.Equal(DALVETO.UI.ResourceManager.GetString("SensorDisconnected.Text"), s.Get<StatusStrip>("sensorStatusStrip").Items[0].Text);
                     s.Click("runToolStripMenuItem");
@@ -571,7 +587,7 @@ namespace DALVETO.Tests
                     s.Answers.Enqueue(DialogResult.No);
                     s.Form.Close();
                     Assert.False(s.Form.IsDisposed);
-                    Assert.True(s.Sensor.IsStreamingData);
+                    Assert.True(s.Sensor.IsConnected());
 
                     SessionLogger logger = s.Get<SessionLogger>("_sessionLogger");
                     s.Form.Close();

@@ -22,6 +22,8 @@ namespace DALVETO.Tests
         public readonly PowerSensor Sensor;
         /// <summary>Type name and caption of every modal dialog that was answered, in order.</summary>
         public readonly List<string> Dialogs = new List<string>();
+        /// <summary>The message each of those dialogs showed.</summary>
+        public readonly List<string> Messages = new List<string>();
         /// <summary>Texts typed into the next input dialogs (dlgInput), in order.</summary>
         public readonly Queue<string> Inputs = new Queue<string>();
         /// <summary>Answers to the next message boxes, in order (Yes once the queue is empty).</summary>
@@ -120,6 +122,13 @@ namespace DALVETO.Tests
             }
         }
 
+        /// <summary>How many dialogs showed a message that starts like the resource text (up to its first {0}).</summary>
+        public int Shown(string key)
+        {
+            string text = DALVETO.UI.ResourceManager.GetString(key).Split('{')[0];
+            return Messages.FindAll(m => m.StartsWith(text)).Count;
+        }
+
         public bool WaitFor(Func<bool> condition, int ms = 5000)
         {
             DateTime end = DateTime.Now.AddMilliseconds(ms);
@@ -157,6 +166,7 @@ namespace DALVETO.Tests
                 if (!f.Modal || !f.Visible || !_answered.Add(f))
                     continue;
                 Dialogs.Add(f.GetType().Name + ": " + f.Text);
+                Messages.Add(Message(f));
                 if (f.GetType().Name == "MessageBoxForm")
                 {
                     f.DialogResult = Answers.Count > 0 ? Answers.Dequeue() : DialogResult.Yes;
@@ -172,8 +182,20 @@ namespace DALVETO.Tests
                 if (button != null)
                     button.PerformClick();
                 if (f.Visible)
-                    f.DialogResult = answer == DialogResult.OK && button == null ? DialogResult.Cancel : answer;
+                    f.DialogResult = button != null ? button.DialogResult : answer == DialogResult.OK ? DialogResult.Cancel : answer;
             }
+        }
+
+        /// <summary>The message a dialog shows (a message box's text, else its labels).</summary>
+        private static string Message(Control f)
+        {
+            FieldInfo text = f.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic);
+            if (text != null)
+                return (string)text.GetValue(f);
+            string labels = "";
+            foreach (Control c in f.Controls)
+                labels += c is Label ? c.Text : Message(c);
+            return labels;
         }
 
         private static T Find<T>(Control parent) where T : Control

@@ -36,15 +36,15 @@ namespace DALVETO.Tests
                 using (S s = new S(model, power))
                 {
                     // Shown starts the stream; readings reach the window.
-                    Assert.True(s.Sensor.IsStreamingData);
+                    Assert.True(s.WaitFor(() => s.Sensor.IsStreamingData));
                     Assert.True(s.NextRecord().ForwardPower > 0);
 
                     s.Click("holdToolStripMenuItem");
-                    Assert.False(s.Sensor.IsStreamingData);
+                    Assert.True(s.WaitFor(() => !s.Sensor.IsStreamingData));
                     Assert.False(s.Get<ToolStripMenuItem>("runToolStripMenuItem").Checked);
 
                     s.Click("runToolStripMenuItem");
-                    Assert.True(s.Sensor.IsStreamingData);
+                    Assert.True(s.WaitFor(() => s.Sensor.IsStreamingData));
                     s.NextRecord();
                 }
             });
@@ -75,10 +75,11 @@ namespace DALVETO.Tests
                 {
                     s.NextRecord();
                     s.Click("zeroToolStripMenuItem");
-                    Assert.True(s.Sensor.IsZeroCalibrating);
+                    Assert.True(s.Get<ToolStripProgressBar>("zeroCalibrationProgressBar").Available, string.Join("\n", s.Dialogs));
+                    Assert.True(s.WaitFor(() => s.Sensor.IsZeroCalibrating));
                     Assert.False(s.Sensor.IsStreamingData);
-                    Assert.True(s.WaitFor(() => s.Dialogs.Any(d => d.EndsWith(R.GetString("ZeroCalibrationComplete.Caption")))));
-                    Assert.False(s.Get<ToolStripProgressBar>("zeroCalibrationProgressBar").Visible);
+                    Assert.True(s.WaitFor(() => s.Shown("ZeroCalibrationComplete.Text") == 1));
+                    Assert.False(s.Get<ToolStripProgressBar>("zeroCalibrationProgressBar").Available);
                 }
             });
         }
@@ -98,9 +99,8 @@ namespace DALVETO.Tests
                     s.Answers.Enqueue(DialogResult.No);
                     s.Click("zeroToolStripMenuItem");
                     s.Pump(200);
-                    Assert.Equal(warned ? 2 : 1, s.Dialogs.Count(d => d.EndsWith(R.GetString("ZeroCalibration.Caption"))));
-                    Assert.Equal(!warned, s.Sensor.IsZeroCalibrating);
-                    s.WaitFor(() => !s.Sensor.IsZeroCalibrating);
+                    Assert.Equal(warned ? 1 : 0, s.Shown("ZeroCalibration4.Text"));
+                    Assert.Equal(!warned, s.WaitFor(() => s.Shown("ZeroCalibrationComplete.Text") == 1, 2000));
                 }
             });
         }

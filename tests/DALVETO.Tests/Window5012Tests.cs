@@ -42,7 +42,7 @@ namespace DALVETO.Tests
                     s.Click(menuItem);
                     Assert.Equal(shown, s.Get<DisplayPanel>("_digitalDisplayPanel").PrimaryMeasurement);
                     Assert.True(s.WaitFor(() => s.Record.Measurement == sent));
-                    Assert.True(s.Sensor.IsStreamingData);
+                    Assert.True(s.WaitFor(() => s.Sensor.IsStreamingData));
                 }
             });
         }
@@ -114,11 +114,10 @@ namespace DALVETO.Tests
                 {
                     Environment.SetEnvironmentVariable("ELDEVO_SIM_ZERO_MS", "2000");
                     s.Click("zeroToolStripMenuItem");
-                    Assert.True(s.Sensor.IsZeroCalibrating);
-                    int shown = s.Dialogs.Count;
+                    Assert.True(s.WaitFor(() => s.Sensor.IsZeroCalibrating));
                     s.Click("filter400KHzToolStripMenuItem");
                     s.Pump(200);
-                    Assert.Equal(R.GetString("ZeroCalibration.Caption"), s.Dialogs.Skip(shown).Single().Split(new[] { ": " }, 2, StringSplitOptions.None)[1]);
+                    Assert.Equal(1, s.Shown("ZeroCalibration1.Text"));
                     Assert.NotEqual(400000f, (float)DriverConfiguration(s, "Filter"));
                     Assert.True(s.WaitFor(() => !s.Sensor.IsZeroCalibrating, 5000));
                     s.Pump(200);

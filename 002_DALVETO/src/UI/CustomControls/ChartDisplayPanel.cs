@@ -1150,6 +1150,11 @@ namespace DALVETO.UI.CustomControls
                 // ContainsPlot also matches a plot stored under None, so a measurement first seen
                 // without units keeps that single plot.
                 this.CreatePlot(measurement, units, Color.Blue);
+                // Plots start hidden; the one of the measurement on screen is shown at once.
+                if (measurement == this.CurrentMeasurement && this.Created)
+                {
+                    this.ShowPlotOnly(measurement);
+                }
             }
 
             // A null pair only makes sure the plot exists; nothing is appended.

@@ -33,9 +33,24 @@ namespace DALVETO.UI.CustomControls
 		protected double _meterMinimum;
 		protected double _meterMaximum;
 		/// <summary>
-		/// Measurement or property to the control showing it; a missing key gives null.
+		/// Measurement or property to the control showing it; a missing key gives null. A control
+		/// shows one detail: mapping a detail to it drops the detail it showed before.
 		/// </summary>
 		protected Hashtable _detailControls;
+
+		private class DetailControlTable : Hashtable
+		{
+			public override object this[object key]
+			{
+				set
+				{
+					foreach (object shown in new ArrayList(Keys))
+						if (base[shown] == value)
+							Remove(shown);
+					base[key] = value;
+				}
+			}
+		}
 
 		protected FormatString _wattsMeterFormat;
 		protected FormatString _dBmMeterFormat;
@@ -45,7 +60,7 @@ namespace DALVETO.UI.CustomControls
 		public DisplayPanel()
 		{
 			_toolTip = new ToolTip();
-			_detailControls = new Hashtable();
+			_detailControls = new DetailControlTable();
 			_maxHoldPreviousValue = double.NaN;
 			_units = MeasurementUnits.Watts;
 			_primaryMeasurement = Measurement.ForwardAverage;

@@ -58,13 +58,14 @@ namespace DALVETO.UI.Forms
 
         public static void ZoomInFont(Control parent, params Control[] controls)
         {
-            // Skips hidden controls or those with a hidden parent.
+            // Skips hidden controls or those with a hidden parent, and empty ones: an empty text
+            // measures no height, so the font would grow without end.
             Graphics g = parent.CreateGraphics();
 
             for (int i = 0; i < controls.Length; i++)
             {
                 Control control = controls[i];
-                if (!control.Visible || !control.Parent.Visible)
+                if (!control.Visible || !control.Parent.Visible || control.Text.Length == 0)
                     continue;
                 Font oldFont = control.Font;
                 float fontSize = oldFont.Size;
