@@ -27,14 +27,14 @@ namespace Mindjet.MindManager.Interop
         public Document Open(string fileName, string password = "", bool visible = true)
         {
             string full = Path.GetFullPath(fileName.Replace('\\', Path.DirectorySeparatorChar));
-            var open = app.docs.FirstOrDefault(d => string.Equals(d.FullName, full, StringComparison.Ordinal));
+            var open = app.docs.FirstOrDefault(d => string.Equals(d.FilePath, full, StringComparison.Ordinal));
             if (open != null)
             {
                 if (visible) { open.Visible = true; app.ActiveDocument = open; app.OnDocumentsChanged(); }
                 return open;
             }
             if (!File.Exists(full)) throw new FileNotFoundException("The map could not be opened: " + fileName, fileName);
-            var doc = new Document(app) { Visible = visible, FullName = full };
+            var doc = new Document(app) { Visible = visible, FullName = fileName };
             doc.Load(full);
             return Added(doc);
         }
@@ -71,8 +71,10 @@ namespace Mindjet.MindManager.Interop
         public Topic CentralTopic { get; private set; }
         public Selection Selection { get; private set; }
         public Background Background { get; } = new Background();
+        /// <summary>The file name as the add-in gave it; FilePath is that file on this machine.</summary>
         public string FullName { get; internal set; } = "";
-        public string Name => FullName.Length == 0 ? "Map" : Path.GetFileName(FullName);
+        internal string FilePath => Path.GetFullPath(FullName.Replace('\\', Path.DirectorySeparatorChar));
+        public string Name => FullName.Length == 0 ? "Map" : Path.GetFileName(FilePath);
         public bool IsModified { get; internal set; }
 
         public void Activate() { Visible = true; app.ActiveDocument = this; app.OnDocumentsChanged(); }
@@ -83,17 +85,16 @@ namespace Mindjet.MindManager.Interop
         public void Save()
         {
             if (FullName.Length == 0) throw new InvalidOperationException("The map has no file name yet: use SaveAs.");
-            string dir = Path.GetDirectoryName(FullName);
+            string dir = Path.GetDirectoryName(FilePath);
             if (!Directory.Exists(dir)) throw new DirectoryNotFoundException("The folder does not exist: " + dir);
-            new XDocument(new XElement("map", CentralTopic.ToXml())).Save(FullName);
+            new XDocument(new XElement("map", CentralTopic.ToXml())).Save(FilePath);
             IsModified = false;
         }
 
         public void SaveAs(string fileName, bool overwrite = true)
         {
-            string full = Path.GetFullPath(fileName.Replace('\\', Path.DirectorySeparatorChar));
             string old = FullName;
-            FullName = full;
+            FullName = fileName;
             try { Save(); }
             catch { FullName = old; throw; }
             app.OnDocumentsChanged();
