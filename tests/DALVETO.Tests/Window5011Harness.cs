@@ -30,7 +30,7 @@ namespace DALVETO.Tests
         public readonly Queue<DialogResult> Answers = new Queue<DialogResult>();
         private readonly System.Windows.Forms.Timer _closer = new System.Windows.Forms.Timer { Interval = 50 };
 
-        public static readonly string LogDir = Path.Combine(Path.GetTempPath(), "Window501xLogs");
+        public static readonly string LogDir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "Window501xLogs-" + Guid.NewGuid().ToString("N"))).FullName;
 
         public Window501xSession(string model, string power, int index = 0)
         {

@@ -222,7 +222,7 @@ namespace DALVETO.Tests
                     s.NextRecord();
                 }
             });
-            string log = Directory.GetFiles(S.LogDir, "*.xml").Except(before).Single();
+            string log = Directory.GetFiles(S.LogDir, model + "_*.xml").Except(before).Single();
 
             SensorLog sensorLog = new SensorLog();
             Assert.True(new SessionLogValidator().Validate(log, ref sensorLog));
