@@ -51,6 +51,17 @@ namespace DALVETO.Tests
             if (beforeStart != null)
                 beforeStart();
 
+            // Mono posts the WinForms completions (a BackgroundWorker's) through one control, made on
+            // the first thread that needed it; each test has a UI thread of its own, so it is made here.
+            if (WindowsFormsSynchronizationContext.AutoInstall)
+            {
+                Control marshal = new Control();
+                marshal.CreateControl();
+                FieldInfo invoke = typeof(WindowsFormsSynchronizationContext).GetField("invoke_control", BindingFlags.Static | BindingFlags.NonPublic);
+                if (invoke != null)
+                    invoke.SetValue(null, marshal);
+            }
+
             _timer.Tick += AnswerDialogs;
             _timer.Start();
             SensorDatabase.LoadDatabase();
@@ -277,7 +288,13 @@ namespace DALVETO.Tests
             });
             t.SetApartmentState(ApartmentState.STA);
             t.Start();
-            Assert.True(t.Join(120000), "test body timed out");
+            if (!t.Join(120000))
+            {
+                // Stopped, so that its dialog answers and clean-up do not run into the next test.
+                t.Abort();
+                t.Join(10000);
+                Assert.Fail("test body timed out");
+            }
             if (error != null)
                 System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(error).Throw();
         }

@@ -49,9 +49,9 @@ namespace DALVETO.Tests
 
         [Theory]
         [InlineData("filterFullToolStripMenuItem", 0)]
-        [InlineData("filter400KHzToolStripMenuItem", 400000)]
+        [InlineData("filter400KHzToolStripMenuItem", 400)]
         [InlineData("filter4Point5KHzToolStripMenuItem", 4500)]
-        public void FilterReachesSensor(string menuItem, double hertz)
+        public void FilterReachesSensor(string menuItem, double sent)
         {
             S.Run(() =>
             {
@@ -60,8 +60,8 @@ namespace DALVETO.Tests
                     if (menuItem == "filterFullToolStripMenuItem")
                         s.Click("filter4Point5KHzToolStripMenuItem");
                     Assert.True(s.Click(menuItem).Checked);
-                    Assert.Equal((float)hertz, (float)DriverConfiguration(s, "Filter"));
-                    Assert.True(s.WaitFor(() => s.Record.Filter == hertz));
+                    Assert.Equal((float)sent, (float)DriverConfiguration(s, "Filter"));
+                    Assert.True(s.WaitFor(() => s.Record.Filter == sent));
                 }
             });
         }
@@ -118,7 +118,7 @@ namespace DALVETO.Tests
                     s.Click("filter400KHzToolStripMenuItem");
                     s.Pump(200);
                     Assert.Equal(1, s.Shown("ZeroCalibration1.Text"));
-                    Assert.NotEqual(400000f, (float)DriverConfiguration(s, "Filter"));
+                    Assert.NotEqual(400f, (float)DriverConfiguration(s, "Filter"));
                     Assert.True(s.WaitFor(() => !s.Sensor.IsZeroCalibrating, 5000));
                     s.Pump(200);
                 }

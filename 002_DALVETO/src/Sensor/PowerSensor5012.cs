@@ -15,12 +15,13 @@ namespace DALVETO.Sensor
         private static SensorCapabilities _capabilities;
 
         /// <summary>
-        /// The filter bandwidths the 5012 window sends in the configuration, in Hz (Full: no filter).
+        /// The filter bandwidths the 5012 window sends in the configuration (Full: no filter), as the
+        /// sensor reports them back: 400 kHz in kHz, 4.5 kHz in Hz (PowerSensor5012Calculator.GetFilter).
         /// </summary>
         public enum FilterBandwidth
         {
             Full = 0,
-            FourHundredKHz = 400000,
+            FourHundredKHz = 400,
             FourPointFiveKHz = 4500
         }
 
