@@ -498,6 +498,8 @@ namespace DALVETO.Tests
                     Assert.Equal(own.Select(m => s.Get<ToolStripMenuItem>(m + "ToolStripMenuItem")),
                                  main.Items.Cast<ToolStripItem>().Where(i => own.Any(m => i.Name == m + "ToolStripMenuItem")));
                     Assert.Equal(10, main.Items.Count);
+                    Assert.Equal(new[] { "sessionsToolStripMenuItem", "windowToolStripMenuItem", "helpToolStripMenuItem" },
+                                 new[] { main.Items[0].Name, main.Items[8].Name, main.Items[9].Name });
                     Assert.Contains(main.Items.Cast<ToolStripItem>().OfType<ToolStripMenuItem>(),
                                     i => i.Text == "&Help" && i.DropDownItems.Cast<ToolStripItem>().Any(d => d.Name == "aboutToolStripMenuItem"));
                 }

@@ -326,6 +326,12 @@ namespace DALVETO.UI.Forms
             {
                 _activeSession = (frmPowerSensor)this.ActiveMdiChild;
             }
+
+            // Mono merges the child's menus without raising ItemAdded: reorder once they are in.
+            if (this.mainMenuStrip.Items.Count > 1 && this.mainMenuStrip.Items[1] == this.windowToolStripMenuItem)
+            {
+                mainMenuStrip_ItemAdded(this.mainMenuStrip, null);
+            }
         }
         #endregion
 
