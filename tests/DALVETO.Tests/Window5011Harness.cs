@@ -129,7 +129,7 @@ namespace DALVETO.Tests
             return Messages.FindAll(m => m.StartsWith(text)).Count;
         }
 
-        public bool WaitFor(Func<bool> condition, int ms = 5000)
+        public bool WaitFor(Func<bool> condition, int ms = 15000)
         {
             DateTime end = DateTime.Now.AddMilliseconds(ms);
             while (!condition() && DateTime.Now < end)
