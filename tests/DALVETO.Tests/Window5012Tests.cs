@@ -47,6 +47,23 @@ namespace DALVETO.Tests
             });
         }
 
+        /// <summary>Burst shows the forward average where the match measurement stood before.</summary>
+        [Fact]
+        public void BurstShowsForwardAverageBeside()
+        {
+            S.Run(() =>
+            {
+                using (S s = new S("5012", Power))
+                {
+                    s.Click("forwardBurstToolStripMenuItem");
+                    s.NextRecord();
+                    s.Pump(300);
+                    foreach (string panel in new[] { "_digitalDisplayPanel", "_analogDisplayPanel" })
+                        Assert.Equal("100.00 W", ((Control)S.GetField(s.Get<DisplayPanel>(panel), "lblSecondaryValue2")).Text);
+                }
+            });
+        }
+
         [Theory]
         [InlineData("filterFullToolStripMenuItem", 0)]
         [InlineData("filter400KHzToolStripMenuItem", 400)]
