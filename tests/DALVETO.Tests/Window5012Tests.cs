@@ -41,7 +41,7 @@ namespace DALVETO.Tests
                     s.NextRecord();
                     s.Click(menuItem);
                     Assert.Equal(shown, s.Get<DisplayPanel>("_digitalDisplayPanel").PrimaryMeasurement);
-                    Assert.True(s.WaitFor(() => s.Record.Measurement == sent));
+                    Assert.True(s.WaitFor(() => s.Record != null && s.Record.Measurement == sent));
                     Assert.True(s.WaitFor(() => s.Sensor.IsStreamingData));
                 }
             });
@@ -78,7 +78,7 @@ namespace DALVETO.Tests
                         s.Click("filter4Point5KHzToolStripMenuItem");
                     Assert.True(s.Click(menuItem).Checked);
                     Assert.Equal((float)sent, (float)DriverConfiguration(s, "Filter"));
-                    Assert.True(s.WaitFor(() => s.Record.Filter == sent));
+                    Assert.True(s.WaitFor(() => s.Record != null && s.Record.Filter == sent));
                 }
             });
         }
