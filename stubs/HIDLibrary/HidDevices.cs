@@ -21,7 +21,7 @@ namespace HIDLibrary
 {
     public class HidDeviceData
     {
-        public enum ReadStatus { Success = 0, WaitTimedOut = 1, WaitFail = 2, NoDataRead = 3, ReadError = 4, NotConnected = 5 }
+        public enum ReadStatus { Success = 0, WaitTimedOut = 1, NotConnected = 5 }
         public byte[] Data { get; private set; }
         public ReadStatus Status { get; private set; }
         internal HidDeviceData(byte[] data, ReadStatus status) { Data = data; Status = status; }

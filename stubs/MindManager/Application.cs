@@ -83,8 +83,6 @@ namespace Mindjet.MindManager.Interop
     public class ControlStripType
     {
         public string Name { get; internal set; }
-        public string IconPath { get; internal set; }
-        public bool Flag { get; internal set; }
         public string FriendlyName { get; set; }
         public Command Command { get; set; }
     }
@@ -94,7 +92,7 @@ namespace Mindjet.MindManager.Interop
         readonly Dictionary<string, ControlStripType> types = new Dictionary<string, ControlStripType>();
         public ControlStripType RegisterControlStripType(string name, string iconPath, bool flag)
         {
-            var t = new ControlStripType { Name = name, IconPath = iconPath, Flag = flag };
+            var t = new ControlStripType { Name = name };
             types[name] = t;
             return t;
         }
@@ -107,13 +105,11 @@ namespace Mindjet.MindManager.Interop
     public class TaskPane
     {
         public int Hwnd { get; internal set; }
-        public string IconPath { get; internal set; }
         public string Caption { get; internal set; }
         public string Name { get; internal set; }
         public bool Visible { get; set; } = true;
         public bool TabVisible { get; set; } = true;
-        public bool Active { get; private set; }
-        public void Activate() { Active = true; }
+        public void Activate() { }
     }
 
     public class TaskPanes : IEnumerable
@@ -121,7 +117,7 @@ namespace Mindjet.MindManager.Interop
         readonly List<TaskPane> list = new List<TaskPane>();
         public TaskPane Add(int hwnd, string iconPath, string caption, string name)
         {
-            var p = new TaskPane { Hwnd = hwnd, IconPath = iconPath, Caption = caption, Name = name };
+            var p = new TaskPane { Hwnd = hwnd, Caption = caption, Name = name };
             list.Add(p);
             return p;
         }

@@ -135,8 +135,7 @@ namespace Mindjet.MindManager.Interop
 
     public class Background
     {
-        public bool HasImage { get; private set; } = true;
-        public void RemoveImage() { HasImage = false; }
+        public void RemoveImage() { }
     }
 
     public delegate void ITransactionEvents_ExecuteEventHandler(Document pDocument);

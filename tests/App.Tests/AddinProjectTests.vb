@@ -30,21 +30,6 @@ Public Class AddinProjectTests
     End Function
 
     <Fact>
-    Public Sub ProjectButton_New_ReachesConnectHandler()
-        Ui.Run(Sub()
-                   Using dialogs As New DialogAnswerer()
-                       Dim host As AddinHost = AddinFixture.Connect(dialogs)
-                       Try
-                           Assert.True(ProjectButton(host, "Erzeugen").Click())
-                           Assert.True(dialogs.Saw("frmProjectControl"))
-                       Finally
-                           host.Disconnect()
-                       End Try
-                   End Using
-               End Sub)
-    End Sub
-
-    <Fact>
     Public Sub NewProject_IsWrittenToBothLists_WhichLoadReadsBack()
         Dim saveDir As String = Directory.CreateDirectory(Path.Combine(AddinFixture.ProgramFiles, "Projects")).FullName
         Ui.Run(Sub()

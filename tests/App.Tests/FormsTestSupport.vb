@@ -42,10 +42,6 @@ Friend Class FormsDriver
         Return CType(f.Controls.Find(name, True)(0), T)
     End Function
 
-    Public Shared Sub Click(ByVal f As Form, ByVal buttonName As String)
-        Find(Of Button)(f, buttonName).PerformClick()
-    End Sub
-
     ''' <summary>Selects the list entry "reference - name" as the user would.</summary>
     Public Shared Sub Pick(ByVal f As Form, ByVal entry As String)
         Dim list As ListBox = Find(Of ListBox)(f, "lstProject")

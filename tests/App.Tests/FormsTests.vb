@@ -36,7 +36,7 @@ Public Class FormsTests
                       shown = FormsDriver.Find(Of ListBox)(f, "lstProject").Items.Cast(Of String)().ToArray()
                       listed = Connect.myProjects.P2DALVETOProject.Select(Function(p) p.projectReference & " - " & p.projectName).ToArray()
                       FormsDriver.Pick(f, "F01 - Open")
-                      FormsDriver.Later(f, Sub() FormsDriver.Click(f, "Button1"))
+                      FormsDriver.Later(f, Sub() DialogAnswerer.Click(f, "Button1"))
                       Return True
                   End Function,
                   Sub(host, driver)
@@ -61,7 +61,7 @@ Public Class FormsTests
                       If Not TypeOf f Is frmImportProject Then Return False
                       FormsDriver.Find(Of TextBox)(f, "TextBox1").Text = folder
                       FormsDriver.Later(f, Sub()
-                                               FormsDriver.Click(f, "Button1")
+                                               DialogAnswerer.Click(f, "Button1")
                                                answers.Add(f.DialogResult)
                                                ' A refused folder leaves the form open: the user cancels.
                                                If f.DialogResult = DialogResult.None Then f.DialogResult = DialogResult.Cancel
@@ -90,7 +90,7 @@ Public Class FormsTests
         WithAddin(Function(f)
                       If Not TypeOf f Is frmDeleteProject Then Return False
                       FormsDriver.Pick(f, "F03 - Delete")
-                      FormsDriver.Later(f, Sub() FormsDriver.Click(f, "Button1"))
+                      FormsDriver.Later(f, Sub() DialogAnswerer.Click(f, "Button1"))
                       Return True
                   End Function,
                   Sub(host, driver)
@@ -145,7 +145,7 @@ Public Class FormsTests
                       FormsDriver.Find(Of ComboBox)(f, "cmbTimeUnit").SelectedItem = "weeks"
                       FormsDriver.Find(Of ComboBox)(f, "cmbRAG").SelectedItem = "amber"
                       FormsDriver.Find(Of TextBox)(f, "txtNotes").Text = "erste" & vbCrLf & "zweite"
-                      FormsDriver.Later(f, Sub() FormsDriver.Click(f, "btnOK"))
+                      FormsDriver.Later(f, Sub() DialogAnswerer.Click(f, "btnOK"))
                       Return True
                   End Function,
                   Sub(host, driver)

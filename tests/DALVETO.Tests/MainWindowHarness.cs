@@ -218,7 +218,7 @@ namespace DALVETO.Tests
             });
         }
 
-        private static Button FindButton(Control parent, DialogResult result)
+        internal static Button FindButton(Control parent, DialogResult result)
         {
             foreach (Control c in parent.Controls)
             {

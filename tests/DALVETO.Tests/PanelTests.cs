@@ -91,15 +91,7 @@ namespace DALVETO.Tests
 
         public T Get<T>(string field) { return (T)Field(Panel, field); }
 
-        public static object Field(object o, string name)
-        {
-            for (Type t = o.GetType(); t != null; t = t.BaseType)
-            {
-                FieldInfo f = t.GetField(name, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.DeclaredOnly);
-                if (f != null) return f.GetValue(o);
-            }
-            throw new MissingFieldException(o.GetType().Name, name);
-        }
+        public static object Field(object o, string name) { return MainWindow.Field<object>(o, name); }
 
         public static void Call(object o, string method, params object[] args)
         {
@@ -115,17 +107,7 @@ namespace DALVETO.Tests
         /// <summary>Runs a test body on its own thread, the UI thread of its windows.</summary>
         public static void Run(System.Action body)
         {
-            Exception error = null;
-            Thread t = new Thread(() =>
-            {
-                try { body(); }
-                catch (Exception ex) { error = ex; }
-            });
-            t.SetApartmentState(ApartmentState.STA);
-            t.Start();
-            t.Join();
-            if (error != null)
-                throw new Exception(error.Message, error);
+            MainWindow.Run(body);
         }
     }
 

@@ -6,6 +6,7 @@ using System.Threading;
 using System.Windows.Forms;
 using DALVETO.Sensor;
 using DALVETO.Sensor.Session;
+using DALVETO.UI.CustomControls;
 using DALVETO.UI.Forms;
 using Xunit;
 
@@ -82,9 +83,7 @@ namespace DALVETO.Tests
 
         public static void Setting(string name, object value)
         {
-            Type t = typeof(frmMain).Assembly.GetType("DALVETO.Properties.Settings");
-            object settings = t.GetProperty("Default").GetValue(null, null);
-            t.GetProperty(name).SetValue(settings, value, null);
+            MainWindow.Setting(name, value);
         }
 
         public T Get<T>(string field)
@@ -94,13 +93,7 @@ namespace DALVETO.Tests
 
         public static object GetField(object o, string field)
         {
-            for (Type t = o.GetType(); t != null; t = t.BaseType)
-            {
-                FieldInfo f = t.GetField(field, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public | BindingFlags.DeclaredOnly);
-                if (f != null)
-                    return f.GetValue(o);
-            }
-            throw new MissingFieldException(o.GetType().Name, field);
+            return MainWindow.Field<object>(o, field);
         }
 
         /// <summary>Clicks a menu item of the window (they sit merged in the main menu).</summary>
@@ -110,6 +103,37 @@ namespace DALVETO.Tests
             item.PerformClick();
             Application.DoEvents();
             return item;
+        }
+
+        /// <summary>Each view of the View menu, checked, brings its panel to the front and marks its button.</summary>
+        public void ShowEachView()
+        {
+            foreach (string view in new[] { "analog", "chart", "digital" })
+            {
+                Assert.True(Click(view + "ToolStripMenuItem").Checked);
+                Assert.Equal(0, Form.Controls.GetChildIndex(Get<Control>("_" + view + "DisplayPanel")));
+                Assert.Equal(BorderStyle.FixedSingle, Get<PictureBox>("btnShow" + char.ToUpper(view[0]) + view.Substring(1)).BorderStyle);
+            }
+        }
+
+        /// <summary>The View menu's Show/Hide Buttons (the chart takes their room), Show/Hide Details and Fullscreen Mode, each toggled and checked.</summary>
+        public void HideButtonsDetailsAndFullscreen()
+        {
+            Control chart = Get<Control>("_chartDisplayPanel");
+            int width = chart.Width;
+            Click("showHideButtonsToolStripMenuItem");
+            Assert.False(Get<Control>("pnlBottom").Visible);
+            Assert.Equal(width + Get<Control>("pnlUnitsButtonGroup").Width, chart.Width);
+            Click("showHideButtonsToolStripMenuItem");
+            Assert.Equal(width, chart.Width);
+
+            Click("showHideDetailsToolStripMenuItem");
+            Assert.False(Get<DisplayPanel>("_digitalDisplayPanel").ShowDetails);
+
+            Click("fullscreenModeToolStripMenuItem");
+            Assert.Equal(FormBorderStyle.None, Main.FormBorderStyle);
+            Click("fullscreenModeToolStripMenuItem");
+            Assert.Equal(FormBorderStyle.Sizable, Main.FormBorderStyle);
         }
 
         public void Pump(int ms)
@@ -178,7 +202,7 @@ namespace DALVETO.Tests
                     box.Text = Inputs.Dequeue();
                 else if (Answers.Count > 0)
                     answer = Answers.Dequeue();
-                Button button = FindButton(f, answer) ?? FindButton(f, DialogResult.Yes) ?? FindButton(f, DialogResult.OK);
+                Button button = MainWindow.FindButton(f, answer) ?? MainWindow.FindButton(f, DialogResult.Yes) ?? MainWindow.FindButton(f, DialogResult.OK);
                 if (button != null)
                     button.PerformClick();
                 if (f.Visible)
@@ -209,20 +233,6 @@ namespace DALVETO.Tests
             return null;
         }
 
-        private static Button FindButton(Control parent, DialogResult result)
-        {
-            foreach (Control c in parent.Controls)
-            {
-                Button b = c as Button;
-                if (b != null && b.DialogResult == result && b.Enabled)
-                    return b;
-                b = FindButton(c, result);
-                if (b != null)
-                    return b;
-            }
-            return null;
-        }
-
         /// <summary>Closes the window (answering Yes to its question), then the main window; the sensor is released.</summary>
         public void Dispose()
         {
@@ -245,17 +255,7 @@ namespace DALVETO.Tests
         /// <summary>Runs a test body on its own STA thread (the window's UI thread).</summary>
         public static void Run(Action body)
         {
-            Exception error = null;
-            Thread t = new Thread(() =>
-            {
-                try { body(); }
-                catch (Exception ex) { error = ex; }
-            });
-            t.SetApartmentState(ApartmentState.STA);
-            t.Start();
-            Assert.True(t.Join(120000), "test body timed out");
-            if (error != null)
-                System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(error).Throw();
+            MainWindow.Run(body);
         }
     }
 }

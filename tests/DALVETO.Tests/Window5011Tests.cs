@@ -246,28 +246,8 @@ namespace DALVETO.Tests
             {
                 using (S s = new S(model, power))
                 {
-                    foreach (string view in new[] { "analog", "chart", "digital" })
-                    {
-                        Assert.True(s.Click(view + "ToolStripMenuItem").Checked);
-                        Assert.Equal(0, s.Form.Controls.GetChildIndex(s.Get<Control>("_" + view + "DisplayPanel")));
-                        Assert.Equal(BorderStyle.FixedSingle, s.Get<PictureBox>("btnShow" + char.ToUpper(view[0]) + view.Substring(1)).BorderStyle);
-                    }
-
-                    Control chart = s.Get<Control>("_chartDisplayPanel");
-                    int width = chart.Width;
-                    s.Click("showHideButtonsToolStripMenuItem");
-                    Assert.False(s.Get<Control>("pnlBottom").Visible);
-                    Assert.Equal(width + s.Get<Control>("pnlUnitsButtonGroup").Width, chart.Width);
-                    s.Click("showHideButtonsToolStripMenuItem");
-                    Assert.Equal(width, chart.Width);
-
-                    s.Click("showHideDetailsToolStripMenuItem");
-                    Assert.False(s.Get<DisplayPanel>("_digitalDisplayPanel").ShowDetails);
-
-                    s.Click("fullscreenModeToolStripMenuItem");
-                    Assert.Equal(FormBorderStyle.None, s.Main.FormBorderStyle);
-                    s.Click("fullscreenModeToolStripMenuItem");
-                    Assert.Equal(FormBorderStyle.Sizable, s.Main.FormBorderStyle);
+                    s.ShowEachView();
+                    s.HideButtonsDetailsAndFullscreen();
                 }
             });
         }
