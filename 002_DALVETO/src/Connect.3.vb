@@ -175,19 +175,19 @@ Namespace DALVETO
                 ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Business Case") Then
                     myPane.browser = AppPath & "HTML Guidance Files\business case.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Checkpiont Report") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Checkpoint Berichte") Or applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Kontrolle Bericht") Then
                     myPane.browser = AppPath & "HTML Guidance Files\checkpoint report.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Kommunikation Plan") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Kommunikationsplan") Then
                     myPane.browser = AppPath & "HTML Guidance Files\communication plan.htm"
 
                 ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Configuration Item Records") Then
                     myPane.browser = AppPath & "HTML Guidance Files\configuration item record.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.StartsWith("Configuration") And applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.EndsWith("Librarian") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Konfigurationsadministrator") Then
                     myPane.browser = AppPath & "HTML Guidance Files\configuration librarian.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Configuration Management Plan") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Trim().Equals("Konfigurationsmanagement Plan") Then
                     myPane.browser = AppPath & "HTML Guidance Files\configuration management plan.htm"
 
                 ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Contents") Then
@@ -205,43 +205,43 @@ Namespace DALVETO
                 ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Phasenabschlussbericht") Then
                     myPane.browser = AppPath & "HTML Guidance Files\end stage report.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Exception Plan") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Ausnahmeplan") Then
                     myPane.browser = AppPath & "HTML Guidance Files\exception plan.htm"
 
                 ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Ausnahmebericht") Then
                     myPane.browser = AppPath & "HTML Guidance Files\exception report.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.StartsWith("Project") And applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.EndsWith("Executive") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Projektauftraggeber") Then
                     myPane.browser = AppPath & "HTML Guidance Files\executive.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Follow on Action Recommendations") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Empfehlung der Folgeaktivitäten") Then
                     myPane.browser = AppPath & "HTML Guidance Files\follow-on action recommendations.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.StartsWith("Follow On") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.StartsWith("Bericht zur Empfehlung") Then
                     myPane.browser = AppPath & "HTML Guidance Files\follow-on action recommendations.htm"
 
                 ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Glossary") Then
                     myPane.browser = AppPath & "HTML Guidance Files\glossary.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Projektstatusbericht") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Highlight Bericht") Then
                     myPane.browser = AppPath & "HTML Guidance Files\highlight report.htm"
 
                 ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Index") Then
                     myPane.browser = AppPath & "HTML Guidance Files\index.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Qualitätsprotokoll") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Liste der offenen Punkte") Then
                     myPane.browser = AppPath & "HTML Guidance Files\issue log.htm"
 
                 ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Erfahrungsprotokoll") Then
                     myPane.browser = AppPath & "HTML Guidance Files\lessons learned log.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Lessons Learned Report") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Erfahrungsbericht") Then
                     myPane.browser = AppPath & "HTML Guidance Files\lessons learned report.htm"
 
                 ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Off-Specification") Then
                     myPane.browser = AppPath & "HTML Guidance Files\off-specification.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Post Project Review Plan") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Projektrevisionsplan Plan") Then
                     myPane.browser = AppPath & "HTML Guidance Files\post-project review plan.htm"
 
                 ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Product Breakdown Structure") Then
@@ -259,17 +259,17 @@ Namespace DALVETO
                 ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Product Flow Diagram") Then
                     myPane.browser = AppPath & "HTML Guidance Files\product flow diagram.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Product Status Account") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Produktstatusauskunft") Then
                     myPane.browser = AppPath & "HTML Guidance Files\product status account.htm"
 
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Project Approach") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Projektlösungsansatz") Then
                     myPane.browser = AppPath & "HTML Guidance Files\project approach.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Project Brief") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Projektbeschreibung") Then
                     myPane.browser = AppPath & "HTML Guidance Files\project brief.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Project Initiation Document") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Projektvorbereitungsphasenplan") Then
                     myPane.browser = AppPath & "HTML Guidance Files\project initiation document.htm"
 
                 ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Project Issue") Then
@@ -278,13 +278,13 @@ Namespace DALVETO
                 ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Project Management Team Roles") Then
                     myPane.browser = AppPath & "HTML Guidance Files\project management team roles.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Project Mandate") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Projektmandat") Then
                     myPane.browser = AppPath & "HTML Guidance Files\project mandate.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Project Plan") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Projektplan") Then
                     myPane.browser = AppPath & "HTML Guidance Files\project plan.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Project Quality Plan") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Trim().Equals("Projektqualitätsplan") Then
                     myPane.browser = AppPath & "HTML Guidance Files\project quality plan.htm"
 
                 ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Project Support Office") Then
@@ -293,7 +293,7 @@ Namespace DALVETO
                 ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Qualitätsprotokoll") Then
                     myPane.browser = AppPath & "HTML Guidance Files\quality log.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Request for Change") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Protokoll der Änderungsanträge") Then
                     myPane.browser = AppPath & "HTML Guidance Files\request for change.htm"
 
                 ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Risk Categories") Then
@@ -312,25 +312,25 @@ Namespace DALVETO
                     myPane.browser = AppPath & "HTML Guidance Files\work package.htm"
 
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.StartsWith("Post Project") And applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.EndsWith("Review") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Projektrevsionsplan") Then
                     myPane.browser = AppPath & "HTML Guidance Files\post-project review plan.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.StartsWith("Project") And applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.EndsWith("Assurance") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Projektsicherung") Then
                     myPane.browser = AppPath & "HTML Guidance Files\project assurance.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.StartsWith("Project") And applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.EndsWith("Board") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Lenkungsauschuss") Then
                     myPane.browser = AppPath & "HTML Guidance Files\Lenkungsausschuss.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.StartsWith("Project") And applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.EndsWith("Manager") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Projektmanager") Then
                     myPane.browser = AppPath & "HTML Guidance Files\project manager.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.StartsWith("Project") And applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.EndsWith("Support") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Projektunterstützung") Then
                     myPane.browser = AppPath & "HTML Guidance Files\project support.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.StartsWith("Senior") And applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.EndsWith("Supplier") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Lieferantenvertreter") Then
                     myPane.browser = AppPath & "HTML Guidance Files\senior supplier.htm"
 
-                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.StartsWith("Senior") And applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.EndsWith("User") Then
+                ElseIf applicationObject.ActiveDocument.Selection.PrimaryTopic.Text.Equals("Kundenvertreter") Then
                     myPane.browser = AppPath & "HTML Guidance Files\senior user.htm"
 
 

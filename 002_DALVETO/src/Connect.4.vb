@@ -119,9 +119,11 @@ Partial Public Class Connect
             Exit Sub
         Else
             Dim newProject As frmProjectControl
-            ' The form takes care of creation itself. This command only shows it modally.
+            ' The form takes care of creation itself. This command only shows it modally, and
+            ' disposes it here on the UI thread once its dialog returns.
             newProject = New frmProjectControl
             newProject.ShowDialog()
+            newProject.Dispose()
         End If
     End Sub
 

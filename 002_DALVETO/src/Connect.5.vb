@@ -334,7 +334,7 @@ Partial Public Class Connect
                                " - " & _
                                myProject.projectName & _
                                " - Protokoll der Änderungsanträge.xls") Then
-                    ' Process.Start opens the file with the program Windows associates with its
+                    ' Process.Start opens the file with the program the desktop associates with its
                     ' extension.
                     Process.Start(myProject.saveLocation & _
                                "\" & _
@@ -367,7 +367,7 @@ Partial Public Class Connect
         End If
     End Sub
     ''' <summary>
-    ''' Opens the same Qualitätsprotokoll file as recordQualityItemActionCommand_Click.
+    ''' Opens the issue log, Liste der offenen Punkte (.xls, else .doc).
     ''' </summary>
     Public Shared Sub recordIssueActionCommand_Click()
         If projectLoaded Then
@@ -376,7 +376,7 @@ Partial Public Class Connect
             Try
                 ' The path follows "<saveLocation>\<reference> - <name>\Quality File\<reference> -
                 ' <name> - <log>". For example, saveLocation "C:\P", reference "P01" and name
-                ' "Bau" give "C:\P\P01 - Bau\Quality File\P01 - Bau - Qualitätsprotokoll.xls".
+                ' "Bau" give "C:\P\P01 - Bau\Quality File\P01 - Bau - Liste der offenen Punkte.xls".
                 If File.Exists(myProject.saveLocation & _
                                "\" & _
                                myProject.projectReference & _
@@ -385,7 +385,7 @@ Partial Public Class Connect
                                "\Quality File\" & _
                                myProject.projectReference & _
                                " - " & _
-                               myProject.projectName & " - Qualitätsprotokoll.xls") Then
+                               myProject.projectName & " - Liste der offenen Punkte.xls") Then
                     Process.Start(myProject.saveLocation & _
                            "\" & _
                            myProject.projectReference & _
@@ -394,7 +394,7 @@ Partial Public Class Connect
                            "\Quality File\" & _
                            myProject.projectReference & _
                            " - " & _
-                           myProject.projectName & " - Qualitätsprotokoll.xls")
+                           myProject.projectName & " - Liste der offenen Punkte.xls")
                 Else
                     Process.Start(myProject.saveLocation & _
                            "\" & _
@@ -404,7 +404,7 @@ Partial Public Class Connect
                            "\Quality File\" & _
                            myProject.projectReference & _
                            " - " & _
-                           myProject.projectName & " - Qualitätsprotokoll.doc")
+                           myProject.projectName & " - Liste der offenen Punkte.doc")
                 End If
 
 
@@ -506,7 +506,7 @@ Partial Public Class Connect
         End If
     End Sub
     ''' <summary>
-    ''' Opens the same Qualitätsprotokoll file as recordIssueActionCommand_Click.
+    ''' Opens the quality log, Qualitätsprotokoll (.xls, else .doc).
     ''' </summary>
     Public Shared Sub recordQualityItemActionCommand_Click()
         If projectLoaded Then

@@ -598,6 +598,22 @@ MsgBoxStyle.Information, "DALVETO Benachrichtigung")
                 MsgBoxStyle.Information, "DALVETO Benachrichtigung")
         End If
     End Sub
+    ''' <summary>
+    ''' New communication item: the next "Interessent" under the selected topic, made as the
+    ''' communication map makes its first four.
+    ''' </summary>
+    ''' <remarks></remarks>
+    Private Sub csAddComTopicCommand_Click() Handles csAddComTopicCommand.Execute
+        Try
+            Dim theTopic As Mindjet.MindManager.Interop.Topic = applicationObject.ActiveDocument.Selection.PrimaryTopic
+            theTopic = theTopic.AddSubTopic("Interessent " & (theTopic.SubTopics.Count + 1))
+            Call showComPane(theTopic)
+            theTopic.FillColor.SetARGB(255, 239, 65, 56)
+            theTopic.Shape.SetTypes(6, 1, 1)
+        Catch ex As Exception
+            MsgBox(ex.Message & vbCrLf & ex.StackTrace)
+        End Try
+    End Sub
 #End Region
   
 End Class

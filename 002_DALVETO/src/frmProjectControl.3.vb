@@ -47,9 +47,9 @@ Partial Public Class frmProjectControl
         If RadioButton1.Checked = True Then
             ' Logs and checklists choose between the Word and Excel templates only, never a mind
             ' map. Overwrite is True, so rerunning replaces files that already exist.
-            File.Copy(Connect.path() & "Word Templates\Issue Log (Template).doc", prjSave & "\" & prjRef & " - " & prjName & "\Quality File\" & prjRef & " - " & prjName & " - Qualitätsprotokoll.doc", True)
+            File.Copy(Connect.path() & "Word Templates\Issue Log (Template).doc", prjSave & "\" & prjRef & " - " & prjName & "\Quality File\" & prjRef & " - " & prjName & " - Liste der offenen Punkte.doc", True)
         Else
-            File.Copy(Connect.path() & "Excel Templates\Issue Log (Template).xls", prjSave & "\" & prjRef & " - " & prjName & "\Quality File\" & prjRef & " - " & prjName & " - Qualitätsprotokoll.xls", True)
+            File.Copy(Connect.path() & "Excel Templates\Issue Log (Template).xls", prjSave & "\" & prjRef & " - " & prjName & "\Quality File\" & prjRef & " - " & prjName & " - Liste der offenen Punkte.xls", True)
         End If
 
         ' Project Management/Quality File/Quality Log

@@ -96,7 +96,7 @@ Partial Public Class frmProjectControl
         '
         Me.Label1.Location = New System.Drawing.Point(12, 15)
         Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(92, 13)
+        Me.Label1.Size = New System.Drawing.Size(92, 17)
         Me.Label1.TabIndex = 0
         Me.Label1.Text = "Projektnummer"
         '
@@ -104,7 +104,7 @@ Partial Public Class frmProjectControl
         '
         Me.Label2.Location = New System.Drawing.Point(12, 52)
         Me.Label2.Name = "Label2"
-        Me.Label2.Size = New System.Drawing.Size(88, 13)
+        Me.Label2.Size = New System.Drawing.Size(88, 17)
         Me.Label2.TabIndex = 0
         Me.Label2.Text = "Projektname"
         '
@@ -112,7 +112,7 @@ Partial Public Class frmProjectControl
         '
         Me.lblAuthorName.Location = New System.Drawing.Point(12, 93)
         Me.lblAuthorName.Name = "lblAuthorName"
-        Me.lblAuthorName.Size = New System.Drawing.Size(105, 13)
+        Me.lblAuthorName.Size = New System.Drawing.Size(105, 17)
         Me.lblAuthorName.TabIndex = 0
         Me.lblAuthorName.Text = "Autor"
         '
@@ -120,7 +120,7 @@ Partial Public Class frmProjectControl
         '
         Me.Label3.Location = New System.Drawing.Point(12, 171)
         Me.Label3.Name = "Label3"
-        Me.Label3.Size = New System.Drawing.Size(92, 13)
+        Me.Label3.Size = New System.Drawing.Size(92, 17)
         Me.Label3.TabIndex = 0
         Me.Label3.Text = "Projektübersicht"
         '
@@ -128,7 +128,7 @@ Partial Public Class frmProjectControl
         '
         Me.Label4.Location = New System.Drawing.Point(12, 135)
         Me.Label4.Name = "Label4"
-        Me.Label4.Size = New System.Drawing.Size(125, 13)
+        Me.Label4.Size = New System.Drawing.Size(125, 17)
         Me.Label4.TabIndex = 0
         Me.Label4.Text = "Erstellungsdatume"
         '
@@ -136,7 +136,7 @@ Partial Public Class frmProjectControl
         '
         Me.Label5.Location = New System.Drawing.Point(10, 243)
         Me.Label5.Name = "Label5"
-        Me.Label5.Size = New System.Drawing.Size(127, 13)
+        Me.Label5.Size = New System.Drawing.Size(127, 17)
         Me.Label5.TabIndex = 0
         Me.Label5.Text = "Speicherort " & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10)
         '

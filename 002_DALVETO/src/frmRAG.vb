@@ -250,9 +250,9 @@ Public Class frmRAG
                 mydoc.SaveAs(fbd.SelectedPath & "\Ampel Schablone - " & Connect.projectProperties.projectReference & " - " & Date.Today.Day & "-" & Date.Today.Month & "-" & Date.Today.Year & ".mmap", False)
             Catch ex0 As Exception
             End Try
-            ' Disposing closes the dialog once the map has been built, whether or not the save
-            ' worked.
-            Me.Dispose()
+            ' Closing ends the dialog once the map has been built, whether or not the save
+            ' worked; the caller disposes it after ShowDialog returns.
+            Me.Close()
         Else
             Exit Sub
         End If

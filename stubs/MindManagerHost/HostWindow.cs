@@ -1,6 +1,7 @@
 // Stand-in host: one plain window showing what the add-in registered: the ribbon tabs with their
-// groups and buttons, the open documents as topic trees, the control strips of the selected
-// topic and each visible task pane's form.
+// groups and buttons, a menu with Save and Close of the active map and the registered commands no
+// group shows, the open documents as topic trees, the control strips of the selected topic and
+// each visible task pane's form.
 using System;
 using System.Drawing;
 using System.Linq;
@@ -16,6 +17,7 @@ namespace MindManagerHost
         readonly TreeView documents = new TreeView { Dock = DockStyle.Left, Width = 420, HideSelection = false };
         readonly FlowLayoutPanel strips = new FlowLayoutPanel { Dock = DockStyle.Top, Height = 40 };
         readonly Panel panes = new Panel { Dock = DockStyle.Fill, AutoScroll = true };
+        readonly ToolStripMenuItem commands = new ToolStripMenuItem("Commands");
 
         public HostWindow(AddinHost host)
         {
@@ -26,6 +28,14 @@ namespace MindManagerHost
             Controls.Add(strips);
             Controls.Add(documents);
             Controls.Add(ribbon);
+            var menu = new MenuStrip();
+            var map = new ToolStripMenuItem("Map");
+            map.DropDownItems.Add("Save", null, (s, e) => { if (host.App.ActiveDocument != null) SaveMap(host.App.ActiveDocument); });
+            map.DropDownItems.Add("Close", null, (s, e) => { if (host.App.ActiveDocument != null) CloseMap(host.App.ActiveDocument); });
+            menu.Items.Add(map);
+            menu.Items.Add(commands);
+            Controls.Add(menu);
+            MainMenuStrip = menu;
             documents.AfterSelect += (s, e) => TopicSelected(e.Node);
             host.App.DocumentsChanged += ShowDocuments;
             FormClosing += (s, e) => host.Disconnect();
@@ -41,6 +51,7 @@ namespace MindManagerHost
         void ShowRibbon()
         {
             ribbon.Controls.Clear();
+            var shown = new System.Collections.Generic.HashSet<Command>();
             foreach (RibbonTab tab in host.App.Ribbon.Tabs)
             {
                 ribbon.Controls.Add(new Label { Text = tab.Caption, AutoSize = true, Font = new Font(Font, FontStyle.Bold) });
@@ -54,6 +65,7 @@ namespace MindManagerHost
                         var b = new Button { Text = command.Caption, Tag = command, Location = new Point(x, 18 + 28 * row) };
                         b.Size = new Size(TextRenderer.MeasureText(b.Text, b.Font).Width + 16, 24);
                         b.Click += (s, e) => RunCommand((Command)((Button)s).Tag);
+                        shown.Add(command);
                         box.Controls.Add(b);
                         width = Math.Max(width, b.Width);
                         if (++row == 4) { x += width + 6; width = 0; row = 0; }
@@ -62,6 +74,24 @@ namespace MindManagerHost
                     ribbon.Controls.Add(box);
                 }
             }
+            // The registered commands no group shows, as the host lets a user put any command on its toolbar.
+            commands.DropDownItems.Clear();
+            foreach (Command command in host.App.Commands)
+                if (!shown.Contains(command))
+                    commands.DropDownItems.Add(string.IsNullOrEmpty(command.Caption) ? command.Name : command.Caption, null, (s, e) => RunCommand(command));
+        }
+
+        static bool SaveMap(Document doc)
+        {
+            try { doc.Save(); return true; }
+            catch (Exception ex) { MessageBox.Show(ex.Message, doc.Name); return false; }
+        }
+
+        /// <summary>Closes the map; a changed one is saved first if the user says so.</summary>
+        static void CloseMap(Document doc)
+        {
+            var answer = doc.IsModified ? MessageBox.Show("Save the changes to " + doc.Name + "?", doc.Name, MessageBoxButtons.YesNoCancel) : DialogResult.No;
+            if (answer == DialogResult.Yes ? SaveMap(doc) : answer == DialogResult.No) doc.Close();
         }
 
         void RunCommand(Command command)
@@ -73,6 +103,7 @@ namespace MindManagerHost
 
         void ShowDocuments()
         {
+            strips.Controls.Clear();
             documents.BeginUpdate();
             documents.Nodes.Clear();
             foreach (Document doc in host.App.Documents)
@@ -106,8 +137,9 @@ namespace MindManagerHost
             strips.Controls.Clear();
             var topic = node?.Tag as Topic;
             if (topic == null) return;
-            if (host.App.ActiveDocument != topic.Document) topic.Document.Activate();
             topic.IsSelected = true;
+            // Activating redraws the trees and selects this topic's new node, which shows its strips.
+            if (host.App.ActiveDocument != topic.Document) { topic.Document.Activate(); return; }
             foreach (string name in topic.ControlStrips)
             {
                 var type = host.App.ControlStripTypeRegistry[name];

@@ -33,9 +33,11 @@ Public Class AddinProjectTests
     Public Sub NewProject_IsWrittenToBothLists_WhichLoadReadsBack()
         Dim saveDir As String = Directory.CreateDirectory(Path.Combine(AddinFixture.ProgramFiles, "Projects")).FullName
         Ui.Run(Sub()
+                   Dim shown As Form = Nothing
                    Dim fill As Action(Of Form) =
                        Sub(f As Form)
                            If TypeOf f Is frmProjectControl Then
+                               shown = f
                                f.Controls.Find("z", True)(0).Text = "P01"
                                f.Controls.Find("y", True)(0).Text = "Alpha"
                                f.Controls.Find("x", True)(0).Text = "Tester"
@@ -47,6 +49,8 @@ Public Class AddinProjectTests
                        Dim host As AddinHost = AddinFixture.Connect(dialogs)
                        Try
                            ProjectButton(host, "Erzeugen").Click()
+                           ' Disposed on this thread once its dialog returned, not later by the finaliser.
+                           Assert.True(shown.IsDisposed)
                            For Each f As Form In System.Windows.Forms.Application.OpenForms.OfType(Of frmProgress)().ToList()
                                f.Close()
                            Next

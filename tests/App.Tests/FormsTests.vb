@@ -188,6 +188,11 @@ Public Class FormsTests
                       Assert.Contains("Projektvorbereitung", page.Text)
                       Assert.Contains("Guidance & text", page.Text)
                       Assert.DoesNotContain("<", page.Text)
+
+                      ' A topic text as the organisation map writes it shows its page.
+                      topic.ParentTopic.AddSubTopic("Projektmanager").IsSelected = True
+                      host.App.Commands("ogcHelpCommand").Click()
+                      Assert.StartsWith("project manager", page.Text)
                   End Sub)
     End Sub
 

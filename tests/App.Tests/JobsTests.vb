@@ -1,4 +1,3 @@
-Imports System.ComponentModel
 Imports System.IO
 Imports System.Reflection
 Imports System.Windows.Forms
@@ -9,14 +8,35 @@ Imports Xunit
 
 ''' <summary>
 ''' Issue 13: the jobs run from the host's commands and control strips on projects built from the
-''' shipped data folder. Under Mono a document handed to Process.Start is not opened by any viewer
-''' (it fails with "Access denied" for an existing file), so a job's result is the file it names.
+''' shipped data folder. A document handed to Process.Start goes to xdg-open: a recording one,
+''' first on PATH, lists the files the jobs open.
 ''' </summary>
 Public Class JobsTests
 
     ''' <summary>Every MsgBox shown, as "caption: text".</summary>
     Private Shared ReadOnly Messages As New List(Of String)
     Private Shared answer As Action(Of Form)
+    Private Shared ReadOnly Opened As String = RecordingOpener()
+    ''' <summary>The project date picked on creation.</summary>
+    Private Shared ReadOnly Picked As New Date(2020, 2, 3)
+
+    ''' <summary>Puts an xdg-open first on PATH that appends the file it is handed to a list; returns the list.</summary>
+    Private Shared Function RecordingOpener() As String
+        Dim dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "opener-" & Guid.NewGuid().ToString("N"))).FullName
+        File.WriteAllText(Path.Combine(dir, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> """ & dir & "/opened""" & vbLf)
+        System.Diagnostics.Process.Start("chmod", "+x """ & dir & "/xdg-open""").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", dir & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Return Path.Combine(dir, "opened")
+    End Function
+
+    ''' <summary>Waits (up to 5 s) for the recording opener to be handed the file.</summary>
+    Private Shared Sub AssertOpened(ByVal name As String)
+        For i As Integer = 1 To 100
+            If File.Exists(Opened) AndAlso File.ReadAllLines(Opened).Contains(name) Then Return
+            Threading.Thread.Sleep(50)
+        Next
+        Assert.Contains(name, If(File.Exists(Opened), File.ReadAllLines(Opened), {}))
+    End Sub
 
     Private Shared Sub AnswerForm(ByVal f As Form)
         If f.GetType().Name = "MessageBoxForm" Then
@@ -73,6 +93,7 @@ Public Class JobsTests
         Run(host, "newPrjCom", Sub(f)
                                    If TypeOf f Is frmProjectControl Then
                                        SetText(f, "z", ref) : SetText(f, "y", "Job") : SetText(f, "x", "Tester") : SetText(f, "g", save)
+                                       CType(f.Controls.Find("j", True)(0), DateTimePicker).Value = Picked
                                        Check(f, If(word, "RadioButton1", "RadioButton2"))
                                        DialogAnswerer.Click(f, "f")
                                    End If
@@ -109,8 +130,7 @@ Public Class JobsTests
                    If stage IsNot Nothing Then CType(f.Controls.Find("ComboBox1", True)(0), ComboBox).SelectedItem = stage
                    SetText(f, "TextBox1", ref)
                    Check(f, If(word, "RadioButton1", "RadioButton2"))
-                   ' A Word document is then handed to Process.Start outside any Catch: the dialog stays open.
-                   Opens(Sub() DialogAnswerer.Click(f, "Button1"))
+                   DialogAnswerer.Click(f, "Button1")
                End Sub
     End Function
 
@@ -121,21 +141,13 @@ Public Class JobsTests
         Assert.Contains(doku.CentralTopic.AllSubTopics.Cast(Of Topic)(),
                         Function(t) t.Hyperlink IsNot Nothing AndAlso t.Hyperlink.Address.EndsWith(Path.GetFileName(file)))
         If ext = ".mmap" Then Assert.Contains(ref, host.App.Documents.Open(file).CentralTopic.Text)
+        If ext = ".doc" Then AssertOpened(file)
     End Sub
 
     ''' <summary>Every link of the documentation map leads to a file the jobs wrote.</summary>
     Private Shared Sub AssertLinksResolve(ByVal host As AddinHost, ByVal dir As String)
         Assert.Empty(Map(host, dir, "Projekt Dokumentation Schablone").CentralTopic.AllSubTopics.Cast(Of Topic)().Where(Function(t) t.Hyperlink IsNot Nothing AndAlso
                      Not File.Exists(Path.Combine(dir, t.Hyperlink.Address.TrimStart("\"c).Replace("\"c, Path.DirectorySeparatorChar)))).Select(Function(t) t.Hyperlink.Address))
-    End Sub
-
-    ''' <summary>
-    ''' Runs a job whose Process.Start has no Catch of its own: under Mono the shell refuses to run
-    ''' a document it found, and only a missing file (error 2) would fail the job.
-    ''' </summary>
-    Private Shared Sub Opens(ByVal job As Action)
-        Dim ex As Exception = Record.Exception(job)
-        If ex IsNot Nothing Then Assert.NotEqual(2, Assert.IsType(Of Win32Exception)(ex).NativeErrorCode)
     End Sub
 
     <Fact>
@@ -149,6 +161,7 @@ Public Class JobsTests
                      Assert.Equal("Projektmandat" & vbCrLf & "M1 - Job", host.App.Documents.Open(Path.Combine(dir, "Project File", "M1 - Job - Projektmandat.mmap")).CentralTopic.Text)
                      Dim doku As Document = Map(host, dir, "Projekt Dokumentation Schablone")
                      Assert.Equal({"Projektablage-Ausgangsbasis", "Project Files", "Quality Files", "Stage Files"}, Texts(doku.CentralTopic))
+                     Assert.Equal(Picked.ToString(), doku.CentralTopic.DataContainer.CustomProperties.GetCustomPropertyValue("created on"))
                      Assert.Contains("addStage", Map(host, dir, "Projekt Ausführung Schablone").CentralTopic.ControlStrips)
                      AssertLinksResolve(host, dir)
 
@@ -166,8 +179,8 @@ Public Class JobsTests
                      Assert.True(pane.Visible)
 
                      ' The navigator strip opens the next dashboard on each OK, first the budget file.
-                     Opens(Sub() RunStrip(host, "centralTopic", mgmt.CentralTopic))
-                     Assert.True(File.Exists(Path.Combine(dir, "M1 - Job - Projektbudget Schablone.xls")))
+                     RunStrip(host, "centralTopic", mgmt.CentralTopic)
+                     AssertOpened(Path.Combine(dir, "M1 - Job - Projektbudget Schablone.xls"))
                      RunStrip(host, "centralTopic", mgmt.CentralTopic)
                      Assert.Equal("M1 - Job - Projekt Kommunikation Schablone.mmap", host.App.ActiveDocument.Name)
                      Assert.Single(Messages)
@@ -225,7 +238,11 @@ Public Class JobsTests
                      Assert.NotNull(member.Hyperlink)
 
                      AssertLinksResolve(host, dir)
-                     RunStrip(host, "compane", Child(Map(host, dir, "Projekt Kommunikation Schablone").CentralTopic, "Interessent 1"))
+                     Dim komm As Topic = Map(host, dir, "Projekt Kommunikation Schablone").CentralTopic
+                     RunStrip(host, "compane", Child(komm, "Interessent 1"))
+                     ' The central topic's strip adds the next stakeholder, with its pane strip.
+                     RunStrip(host, "addcomtopic", komm)
+                     Assert.Contains("compane", Child(komm, "Interessent 5").ControlStrips)
                      ' No message besides the project's creation and the refused stage.
                      Assert.Equal(2, Messages.Count)
                  End Sub)
@@ -263,12 +280,12 @@ Public Class JobsTests
                      Dim dir As String = CreateProject(host, "L1", True)
                      host.App.Documents.Cast(Of Document)().ToList().ForEach(Sub(d) d.Close())
                      For Each job As String() In {New String() {"recRiskCom", "Project File", "Risikoprotokoll.doc"}, New String() {"recChangeCom", "Quality File", "Protokoll der Änderungsanträge.doc"},
-                                                  New String() {"recIssueCom", "Quality File", "Qualitätsprotokoll.doc"}, New String() {"recQualityCom", "Quality File", "Qualitätsprotokoll.doc"},
+                                                  New String() {"recIssueCom", "Quality File", "Liste der offenen Punkte.doc"}, New String() {"recQualityCom", "Quality File", "Qualitätsprotokoll.doc"},
                                                   New String() {"recProdCom", "Quality File", "Produktcheckliste.doc"}, New String() {"recLessonCom", "Project File", "Erfahrungsprotokoll.doc"},
                                                   New String() {"repEndProjCom", "Project File", "Projektabschlussbericht.doc"}}
                          Messages.Clear()
                          Run(host, job(0))
-                         Assert.True(File.Exists(Path.Combine(dir, job(1), "L1 - Job - " & job(2))), job(2))
+                         AssertOpened(Path.Combine(dir, job(1), "L1 - Job - " & job(2)))
                          Assert.DoesNotContain(Messages, Function(m) m.Contains("geladen") OrElse m.Contains("Cannot find"))
                      Next
                      Assert.Equal(0, host.App.Documents.Count)
@@ -293,6 +310,9 @@ Public Class JobsTests
         WithHost(Sub(host)
                      Dim dir As String = CreateProject(host, "G1", False)
                      host.App.Documents.Cast(Of Document)().ToList().ForEach(Sub(d) d.Close())
+                     ' A window of the host, disabled while the dialog is modal.
+                     Dim window As New Form()
+                     window.Show()
                      Run(host, "CreateRAGCom", Sub(f)
                                                    If TypeOf f Is frmRAG Then
                                                        Dim list As CheckedListBox = CType(f.Controls.Find("lstProjekt", True)(0), CheckedListBox)
@@ -304,6 +324,9 @@ Public Class JobsTests
                                                        CType(fbd, FolderBrowserDialog).SelectedPath = dir
                                                    End If
                                                End Sub)
+                     ' OK ends the dialog: the host's window takes clicks again.
+                     Assert.True(window.Enabled)
+                     window.Close()
                      Dim saved As String = Path.Combine(dir, "Ampel Schablone - G1 - " & Date.Today.Day & "-" & Date.Today.Month & "-" & Date.Today.Year & ".mmap")
                      Dim branch As Topic = host.App.Documents.Open(saved).CentralTopic.SubTopics.Cast(Of Topic)().Single()
                      Assert.Equal("Job", branch.Text)
@@ -315,8 +338,9 @@ Public Class JobsTests
     Public Sub GuidanceIndexAndHelp_OpenShippedFiles()
         WithHost(Sub(host)
                      Run(host, "viewOGCCom")
-                     Assert.DoesNotContain(Messages, Function(m) m.Contains("nicht gefunden") OrElse m.Contains("Cannot find"))
-                     Opens(Sub() Run(host, "helpCom"))
+                     AssertOpened(Path.Combine(AddinFixture.Resource, "HTML Guidance Files", "index.htm"))
+                     Run(host, "helpCom")
+                     AssertOpened(Path.Combine(AddinFixture.Resource, "VPMp2 Help", "VPMp2-Help.chm"))
                  End Sub)
     End Sub
 

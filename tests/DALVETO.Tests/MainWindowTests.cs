@@ -335,9 +335,16 @@ namespace DALVETO.Tests
                 {
                     w.NewSessions();
                     Assert.Equal(2, w.Sessions.Count);
-                    frmPowerSensor first = w.Sessions[1];
-                    first.Activate();
+                    // Picked by a click in its body (WM_PARENTNOTIFY of WM_LBUTTONDOWN): Mono raises its
+                    // Activated but not the main window's MdiChildActivate.
+                    frmPowerSensor first = w.Sessions[0];
+                    typeof(Form).GetMethod("WndProc", BindingFlags.Instance | BindingFlags.NonPublic)
+                        .Invoke(first, new object[] { Message.Create(first.Handle, 0x210, (IntPtr)0x201, IntPtr.Zero) });
                     w.Pump(50);
+                    Assert.Same(first, w.Main.ActiveMdiChild);
+                    ToolStripItemCollection menus = w.Main.MainMenuStrip.Items;
+                    Assert.Equal(new[] { "sessionsToolStripMenuItem", "windowToolStripMenuItem", "helpToolStripMenuItem" },
+                                 new[] { menus[0].Name, menus[menus.Count - 2].Name, menus[menus.Count - 1].Name });
 
                     // No keeps the session; Yes with "don't show again" closes it and is remembered.
                     w.OnMessage(DialogResult.No);
@@ -348,11 +355,11 @@ namespace DALVETO.Tests
                     Assert.Single(w.Sessions);
                     Assert.False(first.PowerSensor.IsConnected());
 
+                    // The window left active is the next one closed.
                     int dialogs = w.Dialogs.Count;
-                    w.Sessions[0].Activate();
-                    w.Pump(50);
                     w.Click("closeSessionToolStripMenuItem");
                     Assert.Empty(w.Sessions);
+                    Assert.Null(MainWindow.Field<frmPowerSensor>(w.Main, "_activeSession"));
                     Assert.Equal(dialogs, w.Dialogs.Count);
 
                     // Preferences > clear the message-box choices: the question is asked again.

@@ -284,6 +284,14 @@ namespace DALVETO.Tests
                     Assert.Equal(1, plot.YAxis.Range.Minimum, 9);
                     Assert.Equal(5, plot.YAxis.Range.Maximum, 9);
 
+                    // A units change shows the plot of those units: 1 W is 30 dBm.
+                    panel.Units = MeasurementUnits.DecibelMilliWatts;
+                    ScatterPlot dBm = ((ChartDisplayPanel.MeasurementPlotTable)PanelHost.Field(panel, "_plots"))
+                        .GetPlot(Measurement.ForwardAverage, MeasurementUnits.DecibelMilliWatts).Plot;
+                    Assert.True(dBm.Visible);
+                    Assert.False(plot.Visible);
+                    Assert.Equal(30, dBm.GetYData()[0], 9);
+
                     // Clearing the history asks first.
                     host.Get<ToolStripMenuItem>("clearPlotHistoryToolStripMenuItem").PerformClick();
                     Assert.Equal(1, host.MessageBoxes);

@@ -307,6 +307,11 @@ namespace DALVETO.Tests
                     s.Inputs.Enqueue("30 DecibelMilliWatts");
                     s.Click("specifyReferenceToolStripMenuItem");
                     Assert.Equal(1.0, calculator.RelativeReference, 6);
+
+                    // The reading shows against the 1 W reference: 100 W is 10000 %.
+                    s.NextRecord();
+                    Assert.Equal(MeasurementUnits.Percentage, Shown(s, "_digitalDisplayPanel").Units);
+                    Assert.Equal(double.Parse(power.Split(':')[1]) * 100, Shown(s, "_digitalDisplayPanel").Value, 0);
                 }
             });
         }
@@ -338,6 +343,15 @@ namespace DALVETO.Tests
                     s.NextRecord();
                     Assert.False(LedOn(s, "_digitalDisplayPanel", "_upperLimitLED"));
                     Assert.False(LedOn(s, "_analogDisplayPanel", "_upperLimitLED"));
+
+                    // A VSWR limit has no power units: it lights in dBm as in watts.
+                    s.Click("dBmToolStripMenuItem");
+                    s.Click("matchToolStripMenuItem");
+                    config.SetSensorLimit(Measurement.VSWR, SensorLimit.SensorLimitType.Upper, MeasurementUnits.None, 1.2, true);
+                    s.NextRecord();
+                    s.NextRecord();
+                    Assert.True(LedOn(s, "_digitalDisplayPanel", "_upperLimitLED"));
+                    Assert.True(LedOn(s, "_analogDisplayPanel", "_upperLimitLED"));
                 }
             });
         }
@@ -435,12 +449,16 @@ namespace DALVETO.Tests
                 using (S s = new S(model, power))
                 {
                     s.Click("loggingSettingsToolStripMenuItem");
+                    // Log Folder shows the logging page: its folder field is there to type into.
+                    s.Inputs.Enqueue(S.LogDir);
                     s.Get<Button>("btnLogFolder").PerformClick();
                     s.Pump(100);
+                    Assert.Empty(s.Inputs);
                     s.Click("aboutToolStripMenuItem");
                     Assert.Contains(s.Dialogs, d => d.StartsWith("frmLoggingSettings"));
                     Assert.Contains(s.Dialogs, d => d.StartsWith("frmPreferences"));
                     Assert.Contains(s.Dialogs, d => d.StartsWith("frmAboutSensor"));
+                    Assert.StartsWith("Yes", s.Messages[s.Dialogs.FindIndex(d => d.StartsWith("frmAboutSensor"))]);
                 }
             });
         }

@@ -162,9 +162,15 @@ namespace DALVETO.Tests
                     PowerSensorCalculator calculator = s.Get<PowerSensorCalculator>("_calculator");
                     s.Click("relativeReferenceEnabledToolStripMenuItem");
                     Assert.True(calculator.RelativeReferenceEnabled);
-                    s.Inputs.Enqueue("2");
+                    s.Inputs.Enqueue(model == "5011" ? "10 MicroWatts" : "20");
                     s.Click("specifyReferenceToolStripMenuItem");
-                    Assert.Equal(2.0, calculator.RelativeReference);
+                    Assert.Equal(model == "5011" ? 0.00001 : 20.0, calculator.RelativeReference, 9);
+
+                    // The reading shows against the reference: 5 µW of 10 µW, 100 W of 20 W.
+                    s.NextRecord();
+                    ValueUnitsPair shown = ((ValueUnitsLabel)S.GetField(s.Get<DisplayPanel>("_digitalDisplayPanel"), "lblPrimaryValue")).ValueUnitsPair;
+                    Assert.Equal(MeasurementUnits.Percentage, shown.Units);
+                    Assert.Equal(model == "5011" ? 50.0 : 500.0, shown.Value, 1);
                 }
             });
         }
@@ -181,6 +187,7 @@ namespace DALVETO.Tests
                     s.Click("loggingSettingsToolStripMenuItem");
                     Assert.Contains(s.Dialogs, d => d.StartsWith("frmLimits"));
                     Assert.Contains(s.Dialogs, d => d.StartsWith("frmAboutSensor"));
+                    Assert.StartsWith("Yes", s.Messages[s.Dialogs.FindIndex(d => d.StartsWith("frmAboutSensor"))]);
                     Assert.Contains(s.Dialogs, d => d.StartsWith("frmLoggingSettings"));
                 }
             });

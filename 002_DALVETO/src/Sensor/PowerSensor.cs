@@ -356,6 +356,11 @@ namespace DALVETO.Sensor
 
 			bool priorState = IsConnected();
 			bool currentState = _device.FindAndIdentify(_devicePath);
+			if(currentState)
+			{
+				// IsCalibrated reads the status this asks the sensor for.
+				GetCalibrationStatus();
+			}
 
 			if(currentState != priorState)
 			{

@@ -630,12 +630,16 @@ namespace DALVETO.Sensor.Math
         }
 
         /// <summary>
-        /// Converts via watts. For None or Percentage targets the original value is returned
-        /// untouched, and a Decibel target yields dBm.
+        /// Converts via watts. For None or Percentage units or targets (no power) the original
+        /// value is returned untouched, and a Decibel target yields dBm.
         /// </summary>
         public static double Coerce(double value, MeasurementUnits units, 
                                     MeasurementUnits targetUnits)
         { 
+            if (units == MeasurementUnits.None || units == MeasurementUnits.Percentage)
+            {
+                return value;
+            }
             double retVal = CoerceToWatts(value, units);
             switch(targetUnits)
             { 

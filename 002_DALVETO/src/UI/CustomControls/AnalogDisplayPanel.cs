@@ -372,6 +372,7 @@ namespace DALVETO.UI.CustomControls
 		/// </summary>
 		public override void UpdateDetail(Measurement detail, MeasurementUnits units, ValueUnitsPair vup)
 		{
+			vup = RelativeToReference(detail, vup);
 			if (_detailControls[detail] != _meter)
 			{
 				base.UpdateDetail(detail, units, vup);

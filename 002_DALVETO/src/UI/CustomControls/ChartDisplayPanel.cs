@@ -217,6 +217,12 @@ namespace DALVETO.UI.CustomControls
                         }
                     }
                 }
+
+                // The plot of the new units takes the place of the one on screen.
+                if (this.Created)
+                {
+                    this.ShowPlotOnly(this.CurrentMeasurement);
+                }
             }
         }
 
@@ -1131,6 +1137,7 @@ namespace DALVETO.UI.CustomControls
 
         public override void UpdateDetail(Measurement measurement, MeasurementUnits units, ValueUnitsPair vup)
         {
+            vup = this.RelativeToReference(measurement, vup);
             ValueUnitsLabel label = (ValueUnitsLabel)this._detailControls[measurement];
             if (label != null)
             {

@@ -717,6 +717,7 @@ namespace DALVETO.UI.CustomControls
 		public override void UpdateDetail(Measurement detail, MeasurementUnits units,
 			ValueUnitsPair vup)
 		{
+			vup = RelativeToReference(detail, vup);
 			object control = _detailsTable.GetControl(detail, units);
 			if (control != null)
 			{

@@ -6,6 +6,7 @@ using NationalInstruments.UI;
 using DALVETO.Sensor;
 using DALVETO.Sensor.Math;
 using DALVETO.Sensor.Session;
+using DALVETO.UI.Forms;
 
 namespace DALVETO.UI.CustomControls
 {
@@ -229,6 +230,28 @@ namespace DALVETO.UI.CustomControls
 
 		public virtual void UpdateLayout()
 		{
+		}
+
+		/// <summary>
+		/// With the relative reference on, a forward or reflected reading shows against the
+		/// reference, as the window's calculator gives it (a percentage of it).
+		/// </summary>
+		protected ValueUnitsPair RelativeToReference(Measurement detail, ValueUnitsPair vup)
+		{
+			PowerSensorCalculator calculator = (ParentForm as frmPowerSensor).Calculator;
+			if (vup == null || !calculator.RelativeReferenceEnabled)
+			{
+				return vup;
+			}
+			if (detail == Measurement.ForwardAverage)
+			{
+				return calculator.GetForwardRelative();
+			}
+			if (detail == Measurement.ReflectedAverage)
+			{
+				return calculator.GetReflectiveRelative();
+			}
+			return vup;
 		}
 
 		protected virtual void AutoScaleMeter()

@@ -321,7 +321,8 @@ namespace DALVETO.UI.Forms
 
         private void frmMain_MdiChildActivate(object sender, EventArgs e)
         {
-            // Only forms derived from frmPowerSensor become the target of Close Session.
+            // Also hooked to each session's Activated: under Mono a click that activates a child
+            // raises only that. Only forms derived from frmPowerSensor become the target of Close Session.
             if (this.ActiveMdiChild != null && this.ActiveMdiChild.GetType().IsSubclassOf(typeof(frmPowerSensor)))
             {
                 _activeSession = (frmPowerSensor)this.ActiveMdiChild;
@@ -354,6 +355,7 @@ namespace DALVETO.UI.Forms
                     session.SessionConfiguration = config;
                     session.SessionClosing += new EventHandler(HandleSessionClosing);
                     session.Disposed += new EventHandler(HandleSessionDisposed);
+                    session.Activated += new EventHandler(frmMain_MdiChildActivate);
                     session.MdiParent = this;
                     session.Show();
                     _openSessions.Add(session);
@@ -376,6 +378,12 @@ namespace DALVETO.UI.Forms
         
         private void HandleSessionDisposed(object sender, EventArgs e)
         {
+            // A closed session is no longer the target of Close Session.
+            if (_activeSession == sender)
+            {
+                _activeSession = null;
+            }
+
             // Restore the window style once no session windows remain in the MDI container
             if (MdiChildren.Length == 0 && FormBorderStyle != FormBorderStyle.Sizable)
             {
@@ -644,6 +652,7 @@ namespace DALVETO.UI.Forms
                     {
                         session.SessionClosing += new EventHandler(HandleSessionClosing);
                         session.Disposed += new EventHandler(HandleSessionDisposed);
+                        session.Activated += new EventHandler(frmMain_MdiChildActivate);
                         session.MdiParent = this;
                         session.SessionConfiguration.RaisePropertyEvents();
                         session.Show();
@@ -681,6 +690,7 @@ namespace DALVETO.UI.Forms
                     {
                         session.SessionClosing += new EventHandler(HandleSessionClosing);
                         session.Disposed += new EventHandler(HandleSessionDisposed);
+                        session.Activated += new EventHandler(frmMain_MdiChildActivate);
                         session.MdiParent = this;
                         session.Show();
                     }

@@ -506,6 +506,14 @@ namespace DALVETO.UI.Forms
             }
         }
 
+        public Sensor.Math.PowerSensorCalculator Calculator
+        {
+            get
+            {
+                return _calculator;
+            }
+        }
+
         #endregion
 
         #region ISensorSession Members

@@ -482,8 +482,11 @@ namespace DALVETO.UI.Forms
             {
                 // LoggingOnly must be set before the form loads. Removing the tabs does not stop
                 // OK from saving the hidden controls, which still hold the values loaded above.
+                // The logging page is selected first: Mono does not show the page left when the
+                // selected one is removed.
                 case DisplayModeEnum.LoggingOnly:
                     {
+                        this.tabPreferences.SelectedTab = this.tabLogging;
                         this.tabPreferences.TabPages.Remove(tabGeneral);
                         this.tabPreferences.TabPages.Remove(this.tabAdvanced);
                     }
