@@ -1137,7 +1137,6 @@ namespace DALVETO.UI.CustomControls
 
         public override void UpdateDetail(Measurement measurement, MeasurementUnits units, ValueUnitsPair vup)
         {
-            vup = this.RelativeToReference(measurement, vup);
             ValueUnitsLabel label = (ValueUnitsLabel)this._detailControls[measurement];
             if (label != null)
             {
@@ -1147,7 +1146,9 @@ namespace DALVETO.UI.CustomControls
                 {
                     // Also reached for None units, so updates from the unit-less overload always
                     // set the label.
-                    label.ValueUnitsPair = vup;
+                    // The label shows the reading against the relative reference; the plot keeps
+                    // the units of its axis.
+                    label.ValueUnitsPair = this.RelativeToReference(measurement, vup);
                 }
             }
 
