@@ -30,8 +30,8 @@ namespace MindManagerHost
             Controls.Add(ribbon);
             var menu = new MenuStrip();
             var map = new ToolStripMenuItem("Map");
-            map.DropDownItems.Add("Save", null, (s, e) => { if (host.App.ActiveDocument != null) SaveMap(host.App.ActiveDocument); });
-            map.DropDownItems.Add("Close", null, (s, e) => { if (host.App.ActiveDocument != null) CloseMap(host.App.ActiveDocument); });
+            map.DropDownItems.Add("Save", null, (s, e) => { try { host.App.ActiveDocument?.Save(); } catch (Exception ex) { MessageBox.Show(ex.Message); } });
+            map.DropDownItems.Add("Close", null, (s, e) => host.App.ActiveDocument?.Close());
             menu.Items.Add(map);
             menu.Items.Add(commands);
             Controls.Add(menu);
@@ -79,19 +79,6 @@ namespace MindManagerHost
             foreach (Command command in host.App.Commands)
                 if (!shown.Contains(command))
                     commands.DropDownItems.Add(string.IsNullOrEmpty(command.Caption) ? command.Name : command.Caption, null, (s, e) => RunCommand(command));
-        }
-
-        static bool SaveMap(Document doc)
-        {
-            try { doc.Save(); return true; }
-            catch (Exception ex) { MessageBox.Show(ex.Message, doc.Name); return false; }
-        }
-
-        /// <summary>Closes the map; a changed one is saved first if the user says so.</summary>
-        static void CloseMap(Document doc)
-        {
-            var answer = doc.IsModified ? MessageBox.Show("Save the changes to " + doc.Name + "?", doc.Name, MessageBoxButtons.YesNoCancel) : DialogResult.No;
-            if (answer == DialogResult.Yes ? SaveMap(doc) : answer == DialogResult.No) doc.Close();
         }
 
         void RunCommand(Command command)

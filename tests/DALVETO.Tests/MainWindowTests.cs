@@ -215,6 +215,9 @@ namespace DALVETO.Tests
                     w.On("frmLogBrowser", f =>
                     {
                         Button refresh = MainWindow.Field<Button>(f, "btnRefresh");
+                        // Refresh reads the folder the dialog names once it is shown.
+                        if (MainWindow.Field<TextBox>(f, "txtLogFolder").Text.Length == 0)
+                            return false;
                         if (errors == null && listed.Count == 0 && refresh.Enabled)
                         {
                             // The table outlives the dialog; Refresh reads this folder again.

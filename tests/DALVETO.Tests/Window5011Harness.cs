@@ -39,6 +39,8 @@ namespace DALVETO.Tests
             Setting("InitialStartup", false);
             Setting("ShowSelectSensorDialogOnStartup", false);
             Setting("ChartingEnabled", true);
+            // As the first start's Preferences leaves it.
+            Setting("ChartPlotHistorySize", 10000);
             Setting("LoggingFormat", "XML");
             Setting("LogDirectory", LogDir);
             Environment.SetEnvironmentVariable(model != "5012" ? "HIDSIM_SENSORS" : "ELDEVO_SIM_SENSORS", power);
