@@ -14,7 +14,7 @@ Partial Public Class frmExpire
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        System.Diagnostics.Process.Start("http://www.vendor-shop.example/visual_project_maps_purchase.html")
+        Process.Start("http://www.vendor-shop.example/visual_project_maps_purchase.html")
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click

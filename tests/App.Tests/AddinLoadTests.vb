@@ -42,9 +42,15 @@ Public Class AddinLoadTests
                    ' An install 22 days back: the 21-day trial is over.
                    Registry.CurrentUser.CreateSubKey("Software\Talrira8").SetValue("jetCheck", Date.Now.AddDays(-22))
                    Try
-                       Using dialogs As New DialogAnswerer(AddressOf AddinProjectTests.EnterLicenceCode)
+                       Dim answer As Action(Of Form) =
+                           Sub(f As Form)
+                               If TypeOf f Is frmExpire Then DialogAnswerer.Click(f, "Button2")
+                               AddinProjectTests.EnterLicenceCode(f)
+                           End Sub
+                       Using dialogs As New DialogAnswerer(answer)
                            Dim host As AddinHost = AddinFixture.Connect(dialogs)
                            Assert.True(dialogs.Saw("frmExpire"))
+                           AddinFixture.AssertOpened("http://www.vendor-shop.example/visual_project_maps_purchase.html")
                            Assert.False(dialogs.Saw("frmTrialCount"))
                            Assert.Equal(0, host.App.Ribbon.Tabs.Count)
                            Assert.Equal(0, host.App.Commands.Count)

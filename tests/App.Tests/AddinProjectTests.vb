@@ -128,12 +128,23 @@ Public Class AddinProjectTests
     End Function
 
     <Fact>
-    Public Sub TrialReminder_IsShownInsideTrial_AndContinuingLoadsTheAddin()
+    Public Sub TrialReminder_IsShownInsideTrial_AndItsShopButtonOpensTheShopAndLoadsTheAddin()
         Ui.Run(Sub()
-                   Using dialogs As New DialogAnswerer(Sub(f) If TypeOf f Is frmTrialCount Then DialogAnswerer.Click(f, "Button1"))
+                   Dim closed As Boolean = False
+                   Dim answer As Action(Of Form) =
+                       Sub(f As Form)
+                           If TypeOf f Is frmTrialCount Then
+                               DialogAnswerer.Click(f, "Button2")
+                               closed = f.DialogResult = DialogResult.OK
+                           End If
+                       End Sub
+                   Using dialogs As New DialogAnswerer(answer)
                        Dim host As AddinHost = AddinFixture.Connect(dialogs)
                        Try
                            Assert.Equal(1, dialogs.Shown.Where(Function(s) s.StartsWith("frmTrialCount:")).Count())
+                           ' The shop's page goes to the recording opener; nothing reaches the network.
+                           AddinFixture.AssertOpened("http://www.vendor-shop.example/visual_project_maps_purchase.html")
+                           Assert.True(closed)
                            Assert.Equal(1, host.App.Ribbon.Tabs.Count)
                        Finally
                            host.Disconnect()

@@ -95,6 +95,8 @@ End Class
 Friend Class AddinFixture
     Public Shared ReadOnly ProgramFiles As String = MakeProgramFiles()
     Public Shared ReadOnly Resource As String = Path.Combine(ProgramFiles, "FenviLin", "Visual Project Maps Prince 2_MM8", "Resource")
+    ''' <summary>What the add-in hands to xdg-open; nothing a test opens reaches a viewer or the network.</summary>
+    Public Shared ReadOnly Opened As String = RecordingOpener()
 
     Private Shared Function MakeProgramFiles() As String
         Dim dir As String = Path.Combine(Path.GetTempPath(), "addin-tests-" & Guid.NewGuid().ToString("N"))
@@ -104,6 +106,24 @@ Friend Class AddinFixture
         Environment.SetEnvironmentVariable("ProgramFiles", dir)
         Return dir
     End Function
+
+    ''' <summary>Puts an xdg-open first on PATH that appends the file it is handed to a list; returns the list.</summary>
+    Private Shared Function RecordingOpener() As String
+        Dim dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "opener-" & Guid.NewGuid().ToString("N"))).FullName
+        File.WriteAllText(Path.Combine(dir, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> """ & dir & "/opened""" & vbLf)
+        System.Diagnostics.Process.Start("chmod", "+x """ & dir & "/xdg-open""").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", dir & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Return Path.Combine(dir, "opened")
+    End Function
+
+    ''' <summary>Waits (up to 5 s) for the recording opener to be handed the file.</summary>
+    Public Shared Sub AssertOpened(ByVal name As String)
+        For i As Integer = 1 To 100
+            If File.Exists(Opened) AndAlso File.ReadAllLines(Opened).Contains(name) Then Return
+            Threading.Thread.Sleep(50)
+        Next
+        Assert.Contains(name, If(File.Exists(Opened), File.ReadAllLines(Opened), {}))
+    End Sub
 
     ''' <summary>Connects the add-in in a new host while dialogs answers the trial reminder.</summary>
     Public Shared Function Connect(ByVal dialogs As DialogAnswerer) As AddinHost

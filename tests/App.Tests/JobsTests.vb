@@ -16,27 +16,8 @@ Public Class JobsTests
     ''' <summary>Every MsgBox shown, as "caption: text".</summary>
     Private Shared ReadOnly Messages As New List(Of String)
     Private Shared answer As Action(Of Form)
-    Private Shared ReadOnly Opened As String = RecordingOpener()
     ''' <summary>The project date picked on creation.</summary>
     Private Shared ReadOnly Picked As New Date(2020, 2, 3)
-
-    ''' <summary>Puts an xdg-open first on PATH that appends the file it is handed to a list; returns the list.</summary>
-    Private Shared Function RecordingOpener() As String
-        Dim dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "opener-" & Guid.NewGuid().ToString("N"))).FullName
-        File.WriteAllText(Path.Combine(dir, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> """ & dir & "/opened""" & vbLf)
-        System.Diagnostics.Process.Start("chmod", "+x """ & dir & "/xdg-open""").WaitForExit()
-        Environment.SetEnvironmentVariable("PATH", dir & ":" & Environment.GetEnvironmentVariable("PATH"))
-        Return Path.Combine(dir, "opened")
-    End Function
-
-    ''' <summary>Waits (up to 5 s) for the recording opener to be handed the file.</summary>
-    Private Shared Sub AssertOpened(ByVal name As String)
-        For i As Integer = 1 To 100
-            If File.Exists(Opened) AndAlso File.ReadAllLines(Opened).Contains(name) Then Return
-            Threading.Thread.Sleep(50)
-        Next
-        Assert.Contains(name, If(File.Exists(Opened), File.ReadAllLines(Opened), {}))
-    End Sub
 
     Private Shared Sub AnswerForm(ByVal f As Form)
         If f.GetType().Name = "MessageBoxForm" Then
@@ -141,7 +122,7 @@ Public Class JobsTests
         Assert.Contains(doku.CentralTopic.AllSubTopics.Cast(Of Topic)(),
                         Function(t) t.Hyperlink IsNot Nothing AndAlso t.Hyperlink.Address.EndsWith(Path.GetFileName(file)))
         If ext = ".mmap" Then Assert.Contains(ref, host.App.Documents.Open(file).CentralTopic.Text)
-        If ext = ".doc" Then AssertOpened(file)
+        If ext = ".doc" Then AddinFixture.AssertOpened(file)
     End Sub
 
     ''' <summary>Every link of the documentation map leads to a file the jobs wrote.</summary>
@@ -180,7 +161,7 @@ Public Class JobsTests
 
                      ' The navigator strip opens the next dashboard on each OK, first the budget file.
                      RunStrip(host, "centralTopic", mgmt.CentralTopic)
-                     AssertOpened(Path.Combine(dir, "M1 - Job - Projektbudget Schablone.xls"))
+                     AddinFixture.AssertOpened(Path.Combine(dir, "M1 - Job - Projektbudget Schablone.xls"))
                      RunStrip(host, "centralTopic", mgmt.CentralTopic)
                      Assert.Equal("M1 - Job - Projekt Kommunikation Schablone.mmap", host.App.ActiveDocument.Name)
                      Assert.Single(Messages)
@@ -285,7 +266,7 @@ Public Class JobsTests
                                                   New String() {"repEndProjCom", "Project File", "Projektabschlussbericht.doc"}}
                          Messages.Clear()
                          Run(host, job(0))
-                         AssertOpened(Path.Combine(dir, job(1), "L1 - Job - " & job(2)))
+                         AddinFixture.AssertOpened(Path.Combine(dir, job(1), "L1 - Job - " & job(2)))
                          Assert.DoesNotContain(Messages, Function(m) m.Contains("geladen") OrElse m.Contains("Cannot find"))
                      Next
                      Assert.Equal(0, host.App.Documents.Count)
@@ -338,9 +319,9 @@ Public Class JobsTests
     Public Sub GuidanceIndexAndHelp_OpenShippedFiles()
         WithHost(Sub(host)
                      Run(host, "viewOGCCom")
-                     AssertOpened(Path.Combine(AddinFixture.Resource, "HTML Guidance Files", "index.htm"))
+                     AddinFixture.AssertOpened(Path.Combine(AddinFixture.Resource, "HTML Guidance Files", "index.htm"))
                      Run(host, "helpCom")
-                     AssertOpened(Path.Combine(AddinFixture.Resource, "VPMp2 Help", "VPMp2-Help.chm"))
+                     AddinFixture.AssertOpened(Path.Combine(AddinFixture.Resource, "VPMp2 Help", "VPMp2-Help.chm"))
                  End Sub)
     End Sub
 

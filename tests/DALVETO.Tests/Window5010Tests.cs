@@ -42,7 +42,7 @@ namespace DALVETO.Tests
             return ((ValueUnitsLabel)S.GetField(s.Get<DisplayPanel>(panel), "lblPrimaryValue")).ValueUnitsPair;
         }
 
-        private static bool LedOn(S s, string panel, string led)
+        internal static bool LedOn(S s, string panel, string led)
         {
             return ((Led)S.GetField(s.Get<DisplayPanel>(panel), led)).Value;
         }

@@ -7,6 +7,7 @@ using DALVETO.Sensor;
 using DALVETO.Sensor.Math;
 using DALVETO.Sensor.Session;
 using DALVETO.UI.CustomControls;
+using NationalInstruments.UI.WindowsForms;
 using Xunit;
 using S = DALVETO.Tests.Window501xSession;
 using R = DALVETO.UI.ResourceManager;
@@ -171,6 +172,16 @@ namespace DALVETO.Tests
                     ValueUnitsPair shown = ((ValueUnitsLabel)S.GetField(s.Get<DisplayPanel>("_digitalDisplayPanel"), "lblPrimaryValue")).ValueUnitsPair;
                     Assert.Equal(MeasurementUnits.Percentage, shown.Units);
                     Assert.Equal(model == "5011" ? 50.0 : 500.0, shown.Value, 1);
+
+                    // The meters and the limit LEDs keep the power in the display units: 5 µW, 100 W.
+                    double watts = model == "5011" ? 0.000005 : 100.0;
+                    s.Form.SessionConfiguration.SetSensorLimit(Measurement.ForwardAverage, SensorLimit.SensorLimitType.Upper, MeasurementUnits.Watts, 2 * watts, true);
+                    s.NextRecord();
+                    s.NextRecord();
+                    Assert.InRange(((Tank)S.GetField(s.Get<DisplayPanel>("_digitalDisplayPanel"), "_meter")).Value, 0.99 * watts, 1.01 * watts);
+                    Assert.InRange(((Meter)S.GetField(s.Get<DisplayPanel>("_analogDisplayPanel"), "_meter")).Value, 0.99 * watts, 1.01 * watts);
+                    Assert.False(Window5010Tests.LedOn(s, "_digitalDisplayPanel", "_upperLimitLED"));
+                    Assert.False(Window5010Tests.LedOn(s, "_analogDisplayPanel", "_upperLimitLED"));
                 }
             });
         }

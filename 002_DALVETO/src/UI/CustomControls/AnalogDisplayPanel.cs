@@ -338,7 +338,7 @@ namespace DALVETO.UI.CustomControls
 				{
 					continue;
 				}
-				ValueUnitsPair reading = lblPrimaryValue.ValueUnitsPair;
+				ValueUnitsPair reading = MeterReading;
 				double reference = PowerSensorCalculator.Coerce(limit.Value, limit.Units, _units);
 				// A missing or NaN reading fails both tests and leaves the LED as it was.
 				double measured = (reading == null) ? double.NaN : reading.Value;
@@ -372,6 +372,7 @@ namespace DALVETO.UI.CustomControls
 		/// </summary>
 		public override void UpdateDetail(Measurement detail, MeasurementUnits units, ValueUnitsPair vup)
 		{
+			ValueUnitsPair reading = vup;
 			vup = RelativeToReference(detail, vup);
 			if (_detailControls[detail] != _meter)
 			{
@@ -384,14 +385,16 @@ namespace DALVETO.UI.CustomControls
 			}
 			if (!_maxHoldEnabled || vup == null)
 			{
+				MeterReading = reading;
 				lblPrimaryValue.ValueUnitsPair = vup;
 			}
-			else if (double.IsNaN(_maxHoldPreviousValue) || vup.Value > _maxHoldPreviousValue)
+			else if (double.IsNaN(_maxHoldPreviousValue) || reading.Value > _maxHoldPreviousValue)
 			{
-				_maxHoldPreviousValue = vup.Value;
+				_maxHoldPreviousValue = reading.Value;
+				MeterReading = reading;
 				lblPrimaryValue.ValueUnitsPair = vup;
 			}
-			UpdateMeterValue(lblPrimaryValue.ValueUnitsPair);
+			UpdateMeterValue(MeterReading);
 		}
 
 		/// <summary>
@@ -400,7 +403,7 @@ namespace DALVETO.UI.CustomControls
 		/// </summary>
 		protected override void AutoScaleMeter()
 		{
-			ValueUnitsPair vup = lblPrimaryValue.ValueUnitsPair;
+			ValueUnitsPair vup = MeterReading;
 			double min = _meter.Range.Minimum;
 			double max = _meter.Range.Maximum;
 

@@ -641,9 +641,9 @@ namespace DALVETO.UI.CustomControls
 					limit.Measurement == _matchMeasurement) ||
 					limit.Measurement == _primaryMeasurement)
 				{
-					// The comparison uses the label value, which is the held value when max hold
-					// is on. The limit is first converted into the display units.
-					measured = lblPrimaryValue.ValueUnitsPair.Value;
+					// The comparison uses the meter's reading, which is the held value when max
+					// hold is on. The limit is first converted into the display units.
+					measured = MeterReading.Value;
 					reference 
 						= PowerSensorCalculator.Coerce(limit.Value, limit.Units, 
 							_units);
@@ -717,6 +717,7 @@ namespace DALVETO.UI.CustomControls
 		public override void UpdateDetail(Measurement detail, MeasurementUnits units,
 			ValueUnitsPair vup)
 		{
+			ValueUnitsPair reading = vup;
 			vup = RelativeToReference(detail, vup);
 			object control = _detailsTable.GetControl(detail, units);
 			if (control != null)
@@ -755,19 +756,21 @@ namespace DALVETO.UI.CustomControls
 				if (_maxHoldEnabled)
 				{
 					if (double.IsNaN(_maxHoldPreviousValue) || 
-						vup.Value > _maxHoldPreviousValue)
+						reading.Value > _maxHoldPreviousValue)
 					{
-						_maxHoldPreviousValue = vup.Value;
+						_maxHoldPreviousValue = reading.Value;
+						MeterReading = reading;
 						lblPrimaryValue.ValueUnitsPair = vup;
 					}
 				}
 				else
 				{
+					MeterReading = reading;
                     lblPrimaryValue.ValueUnitsPair = vup;
 				}
-				// The meter follows the label, so under max hold it shows the held value rather
-				// than the raw reading.
-				UpdateMeterValue(lblPrimaryValue.ValueUnitsPair);
+				// The meter follows the label's reading in the display units, so under max hold
+				// it shows the held value rather than the raw reading.
+				UpdateMeterValue(MeterReading);
 			}
 		}
 
@@ -816,7 +819,7 @@ namespace DALVETO.UI.CustomControls
 		/// </summary>
 		protected override void AutoScaleMeter()
 		{
-			ValueUnitsPair vup = lblPrimaryValue.ValueUnitsPair;
+			ValueUnitsPair vup = MeterReading;
 
 			double min = _meter.Range.Minimum;
 			double max = _meter.Range.Maximum;

@@ -30,6 +30,7 @@ namespace DALVETO.UI.CustomControls
 		/// NaN means the hold is reset, so the next reading is taken.
 		/// </summary>
 		protected double _maxHoldPreviousValue;
+		private ValueUnitsPair _meterReading = new ValueUnitsPair();
 		protected bool _autoScale;
 		protected double _meterMinimum;
 		protected double _meterMaximum;
@@ -252,6 +253,17 @@ namespace DALVETO.UI.CustomControls
 				return calculator.GetReflectiveRelative();
 			}
 			return vup;
+		}
+
+		/// <summary>
+		/// The reading the meter and the limit LEDs take, in the display units (under max hold, the
+		/// held one), while the label may show it against the relative reference. A copy is kept,
+		/// as the label keeps one.
+		/// </summary>
+		protected ValueUnitsPair MeterReading
+		{
+			get { return _meterReading; }
+			set { _meterReading = (value == null) ? null : PowerSensorCalculator.CreateVUP(value.Value, value.Units); }
 		}
 
 		protected virtual void AutoScaleMeter()
