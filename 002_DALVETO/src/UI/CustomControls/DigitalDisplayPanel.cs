@@ -768,8 +768,8 @@ namespace DALVETO.UI.CustomControls
 					MeterReading = reading;
                     lblPrimaryValue.ValueUnitsPair = vup;
 				}
-				// The meter follows the label's reading in the display units, so under max hold
-				// it shows the held value rather than the raw reading.
+				// The meter takes the reading in the display units, not the relative value the
+				// label may show; under max hold it is the held value rather than the raw reading.
 				UpdateMeterValue(MeterReading);
 			}
 		}
