@@ -182,6 +182,21 @@ namespace DALVETO.Tests
                     Assert.InRange(((Meter)S.GetField(s.Get<DisplayPanel>("_analogDisplayPanel"), "_meter")).Value, 0.99 * watts, 1.01 * watts);
                     Assert.False(Window5010Tests.LedOn(s, "_digitalDisplayPanel", "_upperLimitLED"));
                     Assert.False(Window5010Tests.LedOn(s, "_analogDisplayPanel", "_upperLimitLED"));
+
+                    // In dBm too: the label keeps the percentage, the meters stand at the reading in
+                    // dBm and a lower limit in dBm above it lights.
+                    double dBm = 10 * Math.Log10(watts * 1000);
+                    s.Click("dBmToolStripMenuItem");
+                    s.Form.SessionConfiguration.SetSensorLimit(Measurement.ForwardAverage, SensorLimit.SensorLimitType.Lower, MeasurementUnits.DecibelMilliWatts, dBm + 3, true);
+                    s.NextRecord();
+                    s.NextRecord();
+                    shown = ((ValueUnitsLabel)S.GetField(s.Get<DisplayPanel>("_digitalDisplayPanel"), "lblPrimaryValue")).ValueUnitsPair;
+                    Assert.Equal(MeasurementUnits.Percentage, shown.Units);
+                    Assert.Equal(model == "5011" ? 50.0 : 500.0, shown.Value, 1);
+                    Assert.InRange(((Tank)S.GetField(s.Get<DisplayPanel>("_digitalDisplayPanel"), "_meter")).Value, dBm - 0.1, dBm + 0.1);
+                    Assert.InRange(((Meter)S.GetField(s.Get<DisplayPanel>("_analogDisplayPanel"), "_meter")).Value, dBm - 0.1, dBm + 0.1);
+                    Assert.True(Window5010Tests.LedOn(s, "_digitalDisplayPanel", "_lowerLimitLED"));
+                    Assert.True(Window5010Tests.LedOn(s, "_analogDisplayPanel", "_lowerLimitLED"));
                 }
             });
         }

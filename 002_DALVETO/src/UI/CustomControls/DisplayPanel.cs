@@ -244,15 +244,22 @@ namespace DALVETO.UI.CustomControls
 			{
 				return vup;
 			}
+			// The calculator hands out one pair per measurement and rewrites it in watts for the
+			// relative value, so the caller's reading is put back as it was.
+			double value = vup.Value;
+			MeasurementUnits units = vup.Units;
+			ValueUnitsPair relative = vup;
 			if (detail == Measurement.ForwardAverage)
 			{
-				return calculator.GetForwardRelative();
+				relative = calculator.GetForwardRelative();
 			}
 			if (detail == Measurement.ReflectedAverage)
 			{
-				return calculator.GetReflectiveRelative();
+				relative = calculator.GetReflectiveRelative();
 			}
-			return vup;
+			vup.Value = value;
+			vup.Units = units;
+			return relative;
 		}
 
 		/// <summary>
