@@ -37,7 +37,7 @@ namespace DALVETO.Tests
             return model == "7020" ? DALVETO.Sensor.ResourceManager.GetString(key) : DALVETO.UI.ResourceManager.GetString(key);
         }
 
-        private static ValueUnitsPair Shown(S s, string panel)
+        internal static ValueUnitsPair Shown(S s, string panel)
         {
             return ((ValueUnitsLabel)S.GetField(s.Get<DisplayPanel>(panel), "lblPrimaryValue")).ValueUnitsPair;
         }

@@ -169,7 +169,7 @@ namespace DALVETO.Tests
 
                     // The reading shows against the reference: 5 µW of 10 µW, 100 W of 20 W.
                     s.NextRecord();
-                    ValueUnitsPair shown = ((ValueUnitsLabel)S.GetField(s.Get<DisplayPanel>("_digitalDisplayPanel"), "lblPrimaryValue")).ValueUnitsPair;
+                    ValueUnitsPair shown = Window5010Tests.Shown(s, "_digitalDisplayPanel");
                     Assert.Equal(MeasurementUnits.Percentage, shown.Units);
                     Assert.Equal(model == "5011" ? 50.0 : 500.0, shown.Value, 1);
 
@@ -190,7 +190,7 @@ namespace DALVETO.Tests
                     s.Form.SessionConfiguration.SetSensorLimit(Measurement.ForwardAverage, SensorLimit.SensorLimitType.Lower, MeasurementUnits.DecibelMilliWatts, dBm + 3, true);
                     s.NextRecord();
                     s.NextRecord();
-                    shown = ((ValueUnitsLabel)S.GetField(s.Get<DisplayPanel>("_digitalDisplayPanel"), "lblPrimaryValue")).ValueUnitsPair;
+                    shown = Window5010Tests.Shown(s, "_digitalDisplayPanel");
                     Assert.Equal(MeasurementUnits.Percentage, shown.Units);
                     Assert.Equal(model == "5011" ? 50.0 : 500.0, shown.Value, 1);
                     Assert.InRange(((Tank)S.GetField(s.Get<DisplayPanel>("_digitalDisplayPanel"), "_meter")).Value, dBm - 0.1, dBm + 0.1);
