@@ -188,7 +188,10 @@ namespace TaldaRia
                     return false;
                 }
                 //open the device
-                comm_openWBS5012USB(_deviceHandle);
+                if (0 == comm_openWBS5012USB(_deviceHandle))
+                {
+                    return false;
+                }
             }
             catch (Exception exc)
             {
@@ -198,9 +201,9 @@ namespace TaldaRia
                 Console.WriteLine(exc.StackTrace);
             }
 
-            // Success is judged by a non-zero handle alone; the result of comm_openWBS5012USB is
-            // not checked.
-            return ((int)_deviceHandle != INVALID_DEV_COMM_HANDLE);
+            // A failed open has already returned false; otherwise success is judged by a non-zero
+            // handle.
+            return (_deviceHandle.ToInt64() != INVALID_DEV_COMM_HANDLE);
         }
 
         /// <summary>
@@ -213,8 +216,8 @@ namespace TaldaRia
             int bytesWritten = 0;
             // The length passed is the string's character count, and the write may block for up to
             // 1000 ms.
-            comm_write(_deviceHandle, buffer, buffer.Length, out bytesWritten, 1000);
-            return true;
+            int result = comm_write(_deviceHandle, buffer, buffer.Length, out bytesWritten, 1000);
+            return (0 != result) && (bytesWritten == buffer.Length);
         }
 
         /// <summary>
