@@ -703,7 +703,24 @@ namespace TaldaRia
                     // Received unexpected response string for Z
                     _lastErrorCode = RESPONSE_MISMATCH + 'Z';
                     _lastErrorStr = "GetZeroCalibrationStatus - Device response is '" + text + "'";
+                    status = ZeroCalibrationStatus.NAK;
                     result = false;
+                }
+                else
+                {
+                    byte code;
+                    string[] fields = text.Split(',');
+                    if ((fields.Length > 1) && byte.TryParse(fields[1].Trim(), NumberStyles.HexNumber, _dataCulture, out code))
+                    {
+                        status = (ZeroCalibrationStatus)code;
+                    }
+                    else
+                    {
+                        _lastErrorCode = READ_FAIL + 'Z';
+                        _lastErrorStr = "GetZeroCalibrationStatus - Device response is '" + text + "'";
+                        status = ZeroCalibrationStatus.NAK;
+                        result = false;
+                    }
                 }
             }
             else
@@ -711,6 +728,7 @@ namespace TaldaRia
                 // Zero calibration response read failure
                 _lastErrorCode = READ_FAIL + 'Z';
                 _lastErrorStr = "GetZeroCalibrationStatus - Zero calibration response read failure";
+                status = ZeroCalibrationStatus.NAK;
                 result = false;
             }
 
