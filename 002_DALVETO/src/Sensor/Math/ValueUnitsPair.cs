@@ -104,7 +104,9 @@ namespace DALVETO.Sensor.Math
 
 		public override int GetHashCode()
 		{
-			return base.GetHashCode();
+			// Positive and negative zero compare equal, so both hash the same.
+			double value = ( _value == 0.0 ) ? 0.0 : _value;
+			return _units.GetHashCode() ^ value.GetHashCode();
 		}
 
 		/// <summary>
