@@ -112,7 +112,7 @@ namespace DALVETO.Sensor
 		protected string						_devicePath;
 		protected string						_sensorType;
 		protected Thread						_monitorThread;
-		protected bool							_monitorEnabled;
+		protected volatile bool					_monitorEnabled;
 		protected bool							_disposing;
 		protected ManagementEventWatcher		_connectionMonitor;
 		protected Mutex							CONNECTION_STATUS_MUTEX = new Mutex(false, "ConnectionStatusMutex");
@@ -522,13 +522,13 @@ namespace DALVETO.Sensor
 			_monitorThread = new Thread(monitor.Invoke);
 			_monitorThread.IsBackground = true;
 			_monitorThread.Name = name;
+			_monitorEnabled = true;
 			_monitorThread.Start(timeout);
 		}
 
 		protected void DataStreamMonitor(object argument)
 		{
-			// MonitorEnabled turns true only once this thread runs, not when Start is called.
-			_monitorEnabled = true;
+			// MonitorEnabled is set true before this thread is started.
 			_dataStreaming = true;
 
 			while(_monitorEnabled)
@@ -559,7 +559,6 @@ namespace DALVETO.Sensor
 
 		protected void ZeroCalibrationMonitor(object argument)
 		{
-			_monitorEnabled = true;
 			_zeroCalibrating = true;
 			int timeout = (int)argument;
 			ZeroCalibrationStatus status = (ZeroCalibrationStatus)DEVICE_NAK;
@@ -609,57 +608,62 @@ namespace DALVETO.Sensor
 			// every process that opens the same name. It is held through the one-second wait and
 			// the WMI scan below.
 			CONNECTION_STATUS_MUTEX.WaitOne(Timeout.Infinite, false);
-			Thread.Sleep(1000);
-			bool isPathValid = false;
-
-			string registryPattern = string.Format(@"HID.*{0}.*{1}.*", "1422", _sensorType);
-			ManagementObjectSearcher moSearcher = new ManagementObjectSearcher(new SelectQuery("Win32_PnPEntity"));
-			foreach(ManagementObject mo in moSearcher.Get())
-			{
-				string registryPath = mo.GetPropertyValue("DeviceID").ToString();
-				Match m = Regex.Match(registryPath, registryPattern);
-				if(m.Success)
-				{
-					// Trim the device path down to the unique device info
-					string uniqueID = DevicePath.Substring(DevicePath.IndexOf('#') + 1);
-					uniqueID = uniqueID.Substring(uniqueID.IndexOf('#') + 1);
-					uniqueID = uniqueID.Substring(0, uniqueID.IndexOf('#'));
-
-					registryPath = registryPath.Substring(registryPath.LastIndexOf("\\") + 1);
-
-					// registryPath is case sensitive
-					if(registryPath.Equals(uniqueID.ToUpper()))
-					{
-						isPathValid = true;
-						break;
-					}
-				}
-			}
-			moSearcher.Dispose();
-			
 			try
 			{
-				// State changes only when the connection flag disagrees with whether the device
-				// was found.
-				if(IsConnected() != isPathValid)
+				Thread.Sleep(1000);
+				bool isPathValid = false;
+
+				string registryPattern = string.Format(@"HID.*{0}.*{1}.*", "1422", _sensorType);
+				ManagementObjectSearcher moSearcher = new ManagementObjectSearcher(new SelectQuery("Win32_PnPEntity"));
+				foreach(ManagementObject mo in moSearcher.Get())
 				{
-					if(IsConnected() && !isPathValid)
+					string registryPath = mo.GetPropertyValue("DeviceID").ToString();
+					Match m = Regex.Match(registryPath, registryPattern);
+					if(m.Success)
 					{
-						Disconnect();
-					}
-					else
-					{
-						Connect();
+						// Trim the device path down to the unique device info
+						string uniqueID = DevicePath.Substring(DevicePath.IndexOf('#') + 1);
+						uniqueID = uniqueID.Substring(uniqueID.IndexOf('#') + 1);
+						uniqueID = uniqueID.Substring(0, uniqueID.IndexOf('#'));
+
+						registryPath = registryPath.Substring(registryPath.LastIndexOf("\\") + 1);
+
+						// registryPath is case sensitive
+						if(registryPath.Equals(uniqueID.ToUpper()))
+						{
+							isPathValid = true;
+							break;
+						}
 					}
 				}
-			}
-			catch(Exception err)
-			{
-				Logger.LogErr(err.Message + "\r\n" + err.StackTrace, this);
-				Console.WriteLine(err.Message);
-			}
+				moSearcher.Dispose();
 			
-			CONNECTION_STATUS_MUTEX.ReleaseMutex();
+				try
+				{
+					// State changes only when the connection flag disagrees with whether the device
+					// was found.
+					if(IsConnected() != isPathValid)
+					{
+						if(IsConnected() && !isPathValid)
+						{
+							Disconnect();
+						}
+						else
+						{
+							Connect();
+						}
+					}
+				}
+				catch(Exception err)
+				{
+					Logger.LogErr(err.Message + "\r\n" + err.StackTrace, this);
+					Console.WriteLine(err.Message);
+				}
+			}
+			finally
+			{
+				CONNECTION_STATUS_MUTEX.ReleaseMutex();
+			}
 		}
 
 		protected void OnZeroCalibrationComplete(ZeroCalibrationStatus status)
@@ -690,7 +694,7 @@ namespace DALVETO.Sensor
 
 		public override int GetHashCode()
 		{
-			return base.GetHashCode();
+			return _devicePath.GetHashCode();
 		}
 
 		public static bool operator ==(PowerSensor lhs, PowerSensor rhs)
