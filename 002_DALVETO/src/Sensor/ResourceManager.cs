@@ -15,7 +15,7 @@ namespace DALVETO.Sensor
       // translation falls back to the neutral resources.
       ResourceSet set = manager.GetResourceSet(System.Globalization.CultureInfo.CurrentUICulture, true, true);
 
-      string sourceString = set.GetString(key, true);      
+      string sourceString = set.GetString(key, true) ?? manager.GetString(key, System.Globalization.CultureInfo.CurrentUICulture);
 
       // An empty resource value is treated the same as a missing key and throws.
       if (string.IsNullOrEmpty(sourceString))
