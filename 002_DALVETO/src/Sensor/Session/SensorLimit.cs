@@ -116,7 +116,10 @@ namespace DALVETO.Sensor.Session
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            unchecked
+            {
+                return (_measurement.GetHashCode() * 397) ^ _limitType.GetHashCode();
+            }
         }
     }
 }
