@@ -61,12 +61,12 @@ namespace DALVETO.Sensor.Session
                 _value == rhs._value);
         }
         /// <summary>
-        /// The hash comes from object identity, so equal properties can hash differently and
-        /// hash-based collections will not match them.
+        /// The hash comes from name and value, so equal properties hash alike and
+        /// hash-based collections will match them.
         /// </summary>
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return _name.GetHashCode() ^ ((_value == null) ? 0 : _value.GetHashCode());
         }
     }
 
