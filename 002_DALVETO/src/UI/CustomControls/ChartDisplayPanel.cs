@@ -1050,6 +1050,7 @@ namespace DALVETO.UI.CustomControls
             {
                 plotData.Measurement = measurement;
                 plotData.Units = units;
+                plotData.FirstTimestamp = -1;
                 plotData.Plot = plot;
                 plotData.Caption = yAxis.Caption;
             }
