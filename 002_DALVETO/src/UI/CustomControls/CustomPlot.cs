@@ -92,7 +92,7 @@ namespace DALVETO.UI.CustomControls
                 PointF[] points = this.MapDataPoints(e.Bounds, xData, e.Plot.GetYData());
 
                 // iterate through the data and map it to points and lines
-                for (int i = 0; i < points.Length - 2; i++)
+                for (int i = 0; i < points.Length - 1; i++)
                 {
                     PointF p1 = points[i], p2 = points[i + 1];
                     // Indexing xData with the same i as points assumes MapDataPoints returns one
@@ -111,7 +111,7 @@ namespace DALVETO.UI.CustomControls
                     }
 
                     // Cancelling stops the base plot from drawing over the custom lines; it is
-                    // only set once the loop body runs, so with fewer than three points the
+                    // only set once the loop body runs, so with fewer than two points the
                     // default drawing is left in place.
                     e.Cancel = true;
                 }
