@@ -68,7 +68,8 @@ namespace DALVETO.UI.Forms
                 string[] parts = text.Split();
                 double value = 0;
                 // The current culture is tried first, then the math culture with any number style.
-                if(double.TryParse(parts[0].Trim(), out value))
+                if(double.TryParse(parts[0].Trim(), System.Globalization.NumberStyles.Float,
+                            System.Globalization.CultureInfo.CurrentCulture, out value))
                     _validatedValue.Value = value;
                 else if(double.TryParse(parts[0].Trim(), System.Globalization.NumberStyles.Any,
                             Constants.MATH_CULTURE, out value))
