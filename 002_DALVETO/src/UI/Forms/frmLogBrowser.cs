@@ -33,9 +33,9 @@ namespace DALVETO.UI.Forms
 
         private void frmLogBrowser_Shown(object sender, EventArgs e)
         { 
-            // When the default folder is missing, nothing is bound or loaded, but Browse can still
-            // pick another folder.
-            if (Directory.Exists(SessionLogger.LogDirectory) == false)
+            // When the default folder is missing and the table already exists, nothing is bound or
+            // loaded, but Browse can still pick another folder.
+            if (Directory.Exists(SessionLogger.LogDirectory) == false && _logFilesTable != null)
             {
                 return;
             }
@@ -174,7 +174,7 @@ namespace DALVETO.UI.Forms
         {
             pbLoadingLogs.Visible = false;
 
-            string errors = e.Result.ToString();
+            string errors = e.Error != null ? e.Error.Message : e.Result.ToString();
 
             if (errors.Length > 0)
             {
