@@ -228,7 +228,7 @@ namespace DALVETO.UI.Forms
         private void ConnectionStatusChangedHandler(Sensor.PowerSensor sensor, Sensor.PowerSensor.ConnectionStatus status)
         {
             // These events may continue long after a form has closed
-            if (this.Disposing)
+            if (this.Disposing || this.IsDisposed)
                 return;
 
             // Invoke is synchronous, so the sensor's thread waits until the UI thread has handled
@@ -244,7 +244,7 @@ namespace DALVETO.UI.Forms
         private void ZeroCalibrationCompleteHandler(Sensor.PowerSensor sensor, Sensor.PowerSensor.ZeroCalibrationStatus status)
         {
             // These events may continue long after a form has closed
-            if (this.Disposing)
+            if (this.Disposing || this.IsDisposed)
                 return;
 
             this.Invoke(new Sensor.PowerSensor.ZeroCalibrationCompleteEventHandler(ZeroCalibrationCompleteUISafeHandler), sensor, status);
