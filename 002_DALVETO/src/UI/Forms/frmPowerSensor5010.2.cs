@@ -483,25 +483,27 @@ namespace DALVETO.UI.Forms
                 {
                     case Measurement.ForwardAverage:
                         double forwardScale = PowerSensorCalculator.ToWatts(_sessionConfig.GetPropertyValue(SessionPropertyName.ForwardScale));
+                        _lowerScale = forwardScale / 40.0;
                         if (_digitalDisplayPanel.Units == MeasurementUnits.DecibelMilliWatts)
                         {
+                            _lowerScale = PowerSensorCalculator.Watts_To_dBm(_lowerScale);
                             forwardScale = PowerSensorCalculator.Watts_To_dBm(forwardScale);
                         }
                         // For DPM the lower end is one fortieth of the scale, or 2.5%. With a 50 W
                         // forward scale in watts this gives 1.25 W to 50 W plus the offset. In
-                        // dBm, 50 W is about 47 dBm, so the lower end becomes about 1.17 dBm,
-                        // because the fortieth is taken of the dBm value.
-                        _lowerScale = forwardScale / 40.0;
+                        // dBm, the fortieth is taken of the power in watts before conversion, so
+                        // the lower end is about 31 dBm.
                         _upperScale = forwardScale + _offset;
 
                         break;
                     case Measurement.ReflectedAverage:
                         double reflectedScale = PowerSensorCalculator.ToWatts(_sessionConfig.GetPropertyValue(SessionPropertyName.ReflectedScale));
+                        _lowerScale = reflectedScale / 40.0;
                         if (_digitalDisplayPanel.Units == MeasurementUnits.DecibelMilliWatts)
                         {
+                            _lowerScale = PowerSensorCalculator.Watts_To_dBm(_lowerScale);
                             reflectedScale = PowerSensorCalculator.Watts_To_dBm(reflectedScale);
                         }
-                        _lowerScale = reflectedScale / 40.0;
                         _upperScale = reflectedScale + _offset;
                         break;
                 }
