@@ -548,7 +548,11 @@ namespace DALVETO.UI.Forms
 
             DialogResult restartRequired = DialogResult.No;
             String languageCode = null;
-            if (cbLanguage.SelectedItem.ToString().Equals("Windows"))
+            if (cbLanguage.SelectedItem == null)
+            {
+                languageCode = Settings.Default.LanguageCode;
+            }
+            else if (cbLanguage.SelectedItem.ToString().Equals("Windows"))
             {
                 languageCode = cbLanguage.SelectedItem.ToString();
             }
@@ -637,7 +641,10 @@ namespace DALVETO.UI.Forms
                 Settings.Default.Save();
             }
 
-            this.DialogResult = DialogResult.Cancel;
+            if (this.DialogResult != DialogResult.OK)
+            {
+                this.DialogResult = DialogResult.Cancel;
+            }
             // Only the Cancel button asks for Close here. The FormClosing path passes false
             // because the form is already closing.
             if (closeForm)            // prevent double Close from frmPreferences_FormClosing
