@@ -117,8 +117,9 @@ namespace DALVETO.UI
 
         public override bool Equals(object obj)
         {
-            // Equality compares names only; a non-Detail argument throws on the cast, and a null
-            // left side in == throws.
+            // Equality compares names only; a non-Detail argument throws on the cast.
+            if (obj == null)
+                return false;
             Detail lhs = (Detail)obj;
             
             return ( lhs._name.Equals(_name) );
@@ -131,12 +132,14 @@ namespace DALVETO.UI
 
         public static bool operator ==(Detail lhs, Detail rhs)
         {
+            if (ReferenceEquals(lhs, null))
+                return ReferenceEquals(rhs, null);
             return lhs.Equals(rhs);
         }
 
         public static bool operator !=(Detail lhs, Detail rhs)
         {
-            return !lhs.Equals(rhs);
+            return !(lhs == rhs);
         }
     }
 
@@ -205,6 +208,8 @@ namespace DALVETO.UI
         /// </summary>
         public override bool Equals(object obj)
         {
+            if (obj == null)
+                return false;
             DetailsTable rhs = (DetailsTable)obj;
             if(Count != rhs.Count)
                 return false;
@@ -218,12 +223,14 @@ namespace DALVETO.UI
 
         public static bool operator ==(DetailsTable lhs, DetailsTable rhs)
         {
+            if (ReferenceEquals(lhs, null))
+                return ReferenceEquals(rhs, null);
             return lhs.Equals(rhs);
         }
 
         public static bool operator !=(DetailsTable lhs, DetailsTable rhs)
         {
-            return !lhs.Equals(rhs);
+            return !(lhs == rhs);
         }
     }
 
