@@ -44,49 +44,53 @@ namespace DALVETO.Sensor
             //here.
             if (_disposing) return;
 
-            // Serialises connect and disconnect across event threads; the release below is reached
-            // only if nothing throws before the try.
+            // Serialises connect and disconnect across event threads; the finally below releases it.
             CONNECTION_STATUS_MUTEX.WaitOne();
-            // Gives the device list time to reflect the USB change that raised the event.
-            System.Threading.Thread.Sleep(1000);
-            bool isDeviceListed = false;
-
-            //Check device list
-            string[] deviceList = TaldaRia.GalvoRo.GetDeviceList();
-
-            if (deviceList != null)
-            {
-                foreach (string device in deviceList)
-                {
-                    if (device.Equals(DevicePath))
-                    {
-                        isDeviceListed = true;
-                        break;
-                    }
-                }
-            }
-
             try
             {
-                // Connect/disconnect
-                if (IsConnected() != isDeviceListed)
+                // Gives the device list time to reflect the USB change that raised the event.
+                System.Threading.Thread.Sleep(1000);
+                bool isDeviceListed = false;
+
+                //Check device list
+                string[] deviceList = TaldaRia.GalvoRo.GetDeviceList();
+
+                if (deviceList != null)
                 {
-                    if (IsConnected() && !isDeviceListed)
+                    foreach (string device in deviceList)
                     {
-                        Disconnect();
-                    }
-                    else
-                    {
-                        Connect();
+                        if (device.Equals(DevicePath))
+                        {
+                            isDeviceListed = true;
+                            break;
+                        }
                     }
                 }
-            }
-            catch (Exception ex)
-            {
-                Logger.LogErr(ex.Message + "\r\n" + ex.StackTrace, this);
-            }
 
-            CONNECTION_STATUS_MUTEX.ReleaseMutex();
+                try
+                {
+                    // Connect/disconnect
+                    if (IsConnected() != isDeviceListed)
+                    {
+                        if (IsConnected() && !isDeviceListed)
+                        {
+                            Disconnect();
+                        }
+                        else
+                        {
+                            Connect();
+                        }
+                    }
+                }
+                catch (Exception ex)
+                {
+                    Logger.LogErr(ex.Message + "\r\n" + ex.StackTrace, this);
+                }
+            }
+            finally
+            {
+                CONNECTION_STATUS_MUTEX.ReleaseMutex();
+            }
         }
 
         /// <summary>
