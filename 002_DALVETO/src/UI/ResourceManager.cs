@@ -23,7 +23,7 @@ namespace DALVETO.UI
         {
             // Falls back to parent cultures and ignores case in key lookup.
             ResourceSet set = manager.GetResourceSet(CultureInfo.CurrentUICulture, true, true);
-            string value = set.GetString(key, true);
+            string value = set.GetString(key, true) ?? manager.GetString(key, CultureInfo.CurrentUICulture);
             // A missing or empty entry throws rather than returning blank text.
             if (string.IsNullOrEmpty(value))
             {
