@@ -127,7 +127,7 @@ namespace DALVETO.UI
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return _name.GetHashCode();
         }
 
         public static bool operator ==(Detail lhs, Detail rhs)
@@ -218,7 +218,7 @@ namespace DALVETO.UI
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return Count;
         }
 
         public static bool operator ==(DetailsTable lhs, DetailsTable rhs)

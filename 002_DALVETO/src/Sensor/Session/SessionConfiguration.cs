@@ -350,7 +350,8 @@ namespace DALVETO.Sensor.Session
         }
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            // Equal configurations hold as many properties and limits, in any order.
+            return Properties.Count ^ (Limits.Count << 16);
         }
 
         private static bool CompareConfigurations(SessionConfiguration lhs, SessionConfiguration rhs)
