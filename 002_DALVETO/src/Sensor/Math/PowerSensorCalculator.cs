@@ -201,7 +201,8 @@ namespace DALVETO.Sensor.Math
             double retVal = 0.0;
             if( !string.IsNullOrEmpty(numberString) )
             { 
-                if( !double.TryParse(numberString.Trim(), out retVal) )
+                if( !double.TryParse(numberString.Trim(), System.Globalization.NumberStyles.Float,
+                    System.Globalization.CultureInfo.CurrentCulture, out retVal) )
                 { 
                     if( !double.TryParse(numberString.Trim(), System.Globalization.NumberStyles.Any,
                         Constants.MATH_CULTURE, out retVal))
@@ -384,7 +385,8 @@ namespace DALVETO.Sensor.Math
             { 
                 string[] components = valueUnitsString.Split();
                 double d = 0.0;
-                if( double.TryParse(components[0].Trim(), out d) )
+                if( double.TryParse(components[0].Trim(), System.Globalization.NumberStyles.Float,
+                    System.Globalization.CultureInfo.CurrentCulture, out d) )
                 { 
                     vup.Value = d;
                 }
@@ -447,7 +449,8 @@ namespace DALVETO.Sensor.Math
             { 
                 string[] components = wattsString.Split();
                 double d = 0.0;
-                if( double.TryParse(components[0].Trim(), out d) )
+                if( double.TryParse(components[0].Trim(), System.Globalization.NumberStyles.Float,
+                    System.Globalization.CultureInfo.CurrentCulture, out d) )
                 { 
                     vup.Value = d;
                 }

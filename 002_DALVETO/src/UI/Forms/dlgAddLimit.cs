@@ -161,7 +161,7 @@ namespace DALVETO.UI.Forms
             // A value that can't be read keeps the dialog open.
             double value;
             if (cbMeasurement.SelectedItem == null ||
-                (!double.TryParse(txtValue.Text.Trim(), out value) &&
+                (!double.TryParse(txtValue.Text.Trim(), NumberStyles.Float, CultureInfo.CurrentCulture, out value) &&
                  !double.TryParse(txtValue.Text.Trim(), NumberStyles.Any, Constants.MATH_CULTURE, out value)))
             {
                 MessageBox.Show(this, ResourceManager.GetString("InputInvalidFormat.Text"),

@@ -158,7 +158,7 @@ namespace DALVETO.UI.Forms
             double value;
 
             if (parts.Length == 0 || parts.Length > 2 ||
-                (!double.TryParse(parts[0], out value) &&
+                (!double.TryParse(parts[0], NumberStyles.Float, CultureInfo.CurrentCulture, out value) &&
                  !double.TryParse(parts[0], NumberStyles.Any, Constants.MATH_CULTURE, out value)))
             {
                 return null;

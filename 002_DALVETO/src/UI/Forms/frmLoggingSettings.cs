@@ -268,7 +268,8 @@ namespace DALVETO.UI.Forms
                 double value = 0;
                 // The current culture is tried first, then Constants.MATH_CULTURE, so either
                 // number format is accepted.
-                if (Double.TryParse(s[0].Trim(), out value)) {
+                if (Double.TryParse(s[0].Trim(), System.Globalization.NumberStyles.Float,
+                        System.Globalization.CultureInfo.CurrentCulture, out value)) {
                     vup.Value = value;
                 } else if (Double.TryParse(s[0].Trim(), System.Globalization.NumberStyles.Any, Constants.MATH_CULTURE, out value)) {
                     vup.Value = value;

@@ -265,7 +265,7 @@ namespace DALVETO.UI.Forms
                 // The current culture is tried first, then MATH_CULTURE with any number style. For
                 // example, "1,5" or "1.5" can then parse either way, depending on the cultures
                 // involved.
-                if (!double.TryParse(numberString.Trim(), out result) &&
+                if (!double.TryParse(numberString.Trim(), NumberStyles.Float, CultureInfo.CurrentCulture, out result) &&
                     !double.TryParse(numberString.Trim(), NumberStyles.Any, Constants.MATH_CULTURE, out result))
                 {
                     throw new ArgumentException("Invalid input format");
