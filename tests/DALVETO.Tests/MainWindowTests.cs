@@ -202,6 +202,19 @@ namespace DALVETO.Tests
             {
                 using (MainWindow w = new MainWindow())
                 {
+                    // Opened first while the log folder is missing, the dialog names it and Refresh lists nothing.
+                    Directory.Delete(w.LogDirectory);
+                    w.On("frmLogBrowser", f =>
+                    {
+                        if (MainWindow.Field<TextBox>(f, "txtLogFolder").Text.Length == 0)
+                            return false;
+                        MainWindow.Field<Button>(f, "btnRefresh").PerformClick();
+                        f.Close();
+                        return true;
+                    });
+                    w.Click("recallLogFileToolStripMenuItem");
+                    Directory.CreateDirectory(w.LogDirectory);
+
                     // A snapshot saved by a session's own logger, and a file that is no log.
                     w.NewSessions(0);
                     frmPowerSensor session = w.Sessions[0];

@@ -210,6 +210,10 @@ namespace DALVETO.Tests
                     Assert.True(((ToolStripMenuItem)s.Get<ToolStripMenuItem>("forwardScaleToolStripMenuItem").DropDownItems["forwardScale100WToolStripMenuItem"]).Checked);
                     Assert.Equal(2.5, limit(SensorLimit.SensorLimitType.Lower), 6);
                     Assert.Equal(100.0, limit(SensorLimit.SensorLimitType.Upper), 6);
+                    // In dBm the DPM meter still starts at 2.5 % of the power: 2.5 W is 33.98 dBm.
+                    s.Click("dBmToolStripMenuItem");
+                    Assert.Equal(33.98, MainWindow.Field<double>(s.Get<DisplayPanel>("_digitalDisplayPanel"), "_meterMinimum"), 2);
+                    s.Click("wattsToolStripMenuItem");
 
                     s.Click("fourtyThreeToolStripMenuItem");
                     Assert.Equal(0.0, limit(SensorLimit.SensorLimitType.Lower));

@@ -135,6 +135,7 @@ public class GalvoRoMeasurementTests
             Assert.False(sensor.Interrogate());
             Thread.Sleep(1500);
             Assert.True(sensor.GetZeroCalibrationStatus(ref status), sensor.LastErrorStr);
+            Assert.Equal(ZeroCalibrationStatus.Pass, status);
             Assert.True(sensor.Interrogate(), sensor.LastErrorStr);
         }
         finally { sensor.Disconnect(); }
