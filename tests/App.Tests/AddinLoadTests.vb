@@ -6,7 +6,7 @@ Imports Control = System.Windows.Forms.Control
 Imports MindManagerHost
 Imports Xunit
 
-''' <summary>Issue 10: the add-in loads in the stand-in host, inside the trial only, and unloads.</summary>
+''' <summary>The add-in loads in the stand-in host, inside the trial only, and unloads.</summary>
 Public Class AddinLoadTests
 
     <Fact>

@@ -6,7 +6,7 @@ Imports Mindjet.MindManager.Interop
 Imports MindManagerHost
 Imports Xunit
 
-''' <summary>Issue 11: the Project buttons, dashboard strips, project lists and the licence check.</summary>
+''' <summary>The Project buttons, dashboard strips, project lists and the licence check.</summary>
 Public Class AddinProjectTests
 
     ''' <summary>Answers a licence or expiry form the way a user with a made-up code would.</summary>

@@ -6,7 +6,7 @@ Imports Mindjet.MindManager.Interop
 Imports MindManagerHost
 Imports Xunit
 
-''' <summary>Issue 12: the jobs of the add-in's project forms, raised as the host raises the commands.</summary>
+''' <summary>The jobs of the add-in's project forms, raised as the host raises the commands.</summary>
 Public Class FormsTests
 
     Private Shared Function ProjectButton(ByVal host As AddinHost, ByVal caption As String) As Command

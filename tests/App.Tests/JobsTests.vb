@@ -7,7 +7,7 @@ Imports MindManagerHost
 Imports Xunit
 
 ''' <summary>
-''' Issue 13: the jobs run from the host's commands and control strips on projects built from the
+''' The jobs run from the host's commands and control strips on projects built from the
 ''' shipped data folder. A document handed to Process.Start goes to xdg-open: a recording one,
 ''' first on PATH, lists the files the jobs open.
 ''' </summary>
