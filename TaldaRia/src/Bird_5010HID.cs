@@ -153,7 +153,7 @@ namespace TaldaRia
                 PacketSize = (Byte)Stream.Position;
                 Writer.Close();
 
-                return (Byte)(PacketSize);
+                return PacketSize;
             }
 
         }
@@ -183,7 +183,7 @@ namespace TaldaRia
                 PacketSize = (Byte)Stream.Position;
                 Writer.Close();
 
-                return (Byte)(PacketSize);
+                return PacketSize;
 
             }
         }
@@ -213,7 +213,7 @@ namespace TaldaRia
                 PacketSize = (Byte)Stream.Position;
                 Writer.Close();
 
-                return (Byte)PacketSize;
+                return PacketSize;
             }
         }
 
@@ -341,7 +341,7 @@ namespace TaldaRia
                         // 0x84 is CAL_CONSTANTS_CMD; the reply is parsed straight into
                         // CalConstants, but the flash-based cal factor and temperature count are
                         // not refreshed here.
-                        case (Byte)0x84:
+                        case CAL_CONSTANTS_CMD:
                             GetResponse(0);
                             CalConstants.ToStructure(ReadBuffer);
                             break;
@@ -389,16 +389,16 @@ namespace TaldaRia
                         case (Byte)'T':
                         case (Byte)'D':
                         case (Byte)'Z':
-                        case 0x84:
-                        case 0x80:
-                        case 0x81:
-                        case 0x82:
-                        case 0x83:
-                        case 0x85:
-                        case 0x86:
-                        case 0x87:
-                        case 0x88:
-                        case 0xF1:
+                        case CAL_CONSTANTS_CMD:
+                        case DIAGNOSTIC_MODE_CMD:
+                        case DUMP_FLASH_CMD:
+                        case CLEAR_CAL_CMD:
+                        case CALIBRATE_CMD:
+                        case SET_SERNUM_CMD:
+                        case WRITE_EPROM_CMD:
+                        case SET_CALIBRATION_FLAG_CMD:
+                        case SET_DEVICE_TYPE_CMD:
+                        case FIRMWARE_UPGRADE_CMD:
                             break;
                         case (Byte)'G':
                         case (Byte)'U':
@@ -501,7 +501,7 @@ namespace TaldaRia
             {
                 // 0xFF is DEVICE_NAK; a NAK counts as a successful exchange, so callers must
                 // inspect Response to tell acceptance from rejection.
-                if ((Response != (Byte)'G') && (Response != (byte)0xFF))
+                if ((Response != (Byte)'G') && (Response != DEVICE_NAK))
                 {
                     _lastErrorCode = 0x147;
                     _lastErrorStr = "Device response is '" + Response.ToString() + "'; 'G' or NAK expected";
@@ -545,7 +545,7 @@ namespace TaldaRia
                 case (Byte)'D':
                 // A NAK also counts as success here; the caller cannot tell from the return value
                 // whether streaming actually started.
-                case (Byte)0xFF:
+                case DEVICE_NAK:
                     break;
                 default:
                     _lastErrorCode = 0x144;
@@ -586,7 +586,7 @@ namespace TaldaRia
                 // wait.
                 do
                 {
-                    if ((Response == (Byte)'U') || (Response == (byte)DEVICE_NAK))
+                    if ((Response == (Byte)'U') || (Response == DEVICE_NAK))
                     {
                         Result = true;
                         _responseBuffer.Clear();
@@ -1727,10 +1727,10 @@ namespace TaldaRia
             MemoryStream Stream = new MemoryStream(buffer);
             BinaryWriter Writer = new BinaryWriter(Stream);
 
-            Writer.Write((Byte)(Int32)Configuration.Measurement);
+            Writer.Write((Byte)Configuration.Measurement);
             Writer.Write(Configuration.Offset);
             Writer.Write(Configuration.Filter);
-            Writer.Write((Byte)(Int32)Configuration.Units);
+            Writer.Write((Byte)Configuration.Units);
             Writer.Write(Configuration.CCDFLimit);
             Writer.Write(Configuration.ForwardScale);
             Writer.Write(Configuration.ReflectedScale);

@@ -180,7 +180,7 @@ namespace TaldaRia
 
                 // Exactly 9 characters are encoded, so a serial number shorter than 9 characters
                 // throws. Any characters after the ninth are dropped.
-                Encoding.ASCII.GetBytes(SerialNumber, 0, 9, Buffer, 0);
+                Encoding.ASCII.GetBytes(SerialNumber, 0, SERIAL_NUMBER_LEN, Buffer, 0);
 
                 // The caller's buffer must have room for 9 bytes. The returned length is the
                 // writer position, which is 9.
@@ -232,7 +232,7 @@ namespace TaldaRia
         /// </summary>
         private byte BuildConfigCommand(byte[] buffer)
         {
-            byte index = 0;
+            byte packetLength = 0;
             MemoryStream Stream = new MemoryStream(buffer);
             BinaryWriter Writer = new BinaryWriter(Stream);
 
@@ -244,10 +244,10 @@ namespace TaldaRia
             Writer.Write(Configuration.ForwardScale);
             Writer.Write(Configuration.ReflectedScale);
 
-            index = (byte)Stream.Position;
+            packetLength = (byte)Stream.Position;
 
             Writer.Close();
-            return (index);
+            return (packetLength);
         }
         private bool ParseIdentificationBuffer(ref IdentificationData identity, byte[] buffer)
         {
@@ -592,7 +592,6 @@ namespace TaldaRia
         public static string[] GetDeviceList(string searchVendorID, string searchProductID)
         {
             List<string> availableDevices = new List<string>();
-            string[] Devices;
             int VendorID, ProductID;
 
             // Both IDs are read as hex text, so "1422" means 0x1422. Text that is not valid hex
@@ -609,9 +608,7 @@ namespace TaldaRia
                 availableDevices.Add(device.DevicePath);
             }
 
-            Devices = availableDevices.ToArray();
-            
-            return (Devices);
+            return availableDevices.ToArray();
         }
         #endregion
 

@@ -334,7 +334,7 @@ namespace TaldaRia
             }
 
             // Each command is a single letter ended by CR LF.
-            if (!_device.writeData(((char)('I')) + "\r\n" ))
+            if (!_device.writeData('I' + "\r\n" ))
             {
                 // Interrogation command send failure
                 _lastErrorCode = SEND_FAIL + 'I';
@@ -404,7 +404,7 @@ namespace TaldaRia
             {
                 try
                 {
-                    if (text[0] != (char)'G')
+                    if (text[0] != 'G')
                     {
                         // Received unexpected response string for G
                         _lastErrorCode = RESPONSE_MISMATCH + 'G';
@@ -453,7 +453,7 @@ namespace TaldaRia
 
             string text = null;
 
-            result = _device.writeData(((char)('D')) + "\r\n");
+            result = _device.writeData('D' + "\r\n");
             if (!result)
             {
                 // Start Data Stream command send failure
@@ -466,7 +466,7 @@ namespace TaldaRia
             if (text != null)
             {
                 // test response
-                if ((text[0] != (char)'D') && (text[0] != 0xFF))
+                if ((text[0] != 'D') && (text[0] != DEVICE_NAK))
                 {
                     // Received unexpected response string for D
                     _lastErrorCode = RESPONSE_MISMATCH + 'D';
@@ -497,7 +497,7 @@ namespace TaldaRia
             // reply.
             _responseBuffer.Clear(); // purge alnything that came in after the data stream stopped
 
-            result = _device.writeData(((char)('U')) + "\r\n");
+            result = _device.writeData('U' + "\r\n");
             if (!result)
             {
                 // Stop Data Stream command send failure
@@ -513,7 +513,7 @@ namespace TaldaRia
                 // until a U arrives or the queue runs empty.
                 do
                 {
-                    if (text[0] == (char)('U'))
+                    if (text[0] == 'U')
                     {
                         result = true;
                         // This is the success command - strip off additional responses in the buffer. device could spit UG or UUU
@@ -618,7 +618,7 @@ namespace TaldaRia
 
             // The Z reply is not read here. The reader thread queues it, and
             // GetZeroCalibrationStatus or ReadDevice picks it up later.
-            result = _device.writeData(((char)('Z')) + "\r\n");
+            result = _device.writeData('Z' + "\r\n");
             if (!result)
             {
                 // Zero Calibration command send failure
@@ -642,7 +642,7 @@ namespace TaldaRia
             string text = null;
             bool result = true;
 
-            if (!_device.writeData(((char)('F')) + "\r\n"))
+            if (!_device.writeData('F' + "\r\n"))
             {
                 // Calibration status command send failure
                 _lastErrorCode = SEND_FAIL + 'F';
@@ -654,7 +654,7 @@ namespace TaldaRia
             text =  GetResponse(_responseWaitMS);
             if (text != null)
             {
-                if (text[0] != (char)'F')
+                if (text[0] != 'F')
                 {
                     // Received unexpected response string for F
                     _lastErrorCode = RESPONSE_MISMATCH + 'F';
@@ -745,7 +745,7 @@ namespace TaldaRia
             bool result = true;  
             string text = null;
 
-            result = _device.writeData(((char)('T')) + "\r\n");
+            result = _device.writeData('T' + "\r\n");
             if (!result)
             {
                 // Test command send failure
@@ -757,7 +757,7 @@ namespace TaldaRia
             text = GetResponse(_responseWaitMS);
             if( text != null )
             {
-                if (text[0] == (char)'T')
+                if (text[0] == 'T')
                 {
                     ParseSensorDataBuffer(ref Data, text);
                 }
@@ -805,7 +805,7 @@ namespace TaldaRia
             text = GetResponse(_responseWaitMS);
             if (text != null)
             {
-                if (text[0] != (char)'S')
+                if (text[0] != 'S')
                 {
                     // Received unexpected response string for S
                     _lastErrorCode = RESPONSE_MISMATCH + 'S';
@@ -856,18 +856,15 @@ namespace TaldaRia
         private string BuildConfigCommand()
         {
             // Build command
-            string commandString;
             // With Measurement TYPE_AVERAGE, Offset 1.5, Filter 0.25, Units UNITS_DBM and
             // CCDFLimit 0, this builds "G,1,1.50000e+00,2.50000e-01,6,0.00000e+00 \r\n". Note the
             // space before CR LF.
-            commandString = string.Format("{0},{1},{2},{3},{4},{5} \r\n", "G", // G = configuration command
+            return string.Format("{0},{1},{2},{3},{4},{5} \r\n", "G", // G = configuration command
                     (int)Configuration.Measurement,
                     string.Format(_dataCulture, "{0:0.00000e+00}", Configuration.Offset),
                     string.Format(_dataCulture, "{0:0.00000e+00}", Configuration.Filter),
                     (int)Configuration.Units,
                     string.Format(_dataCulture, "{0:0.00000e+00}", Configuration.CCDFLimit));
-
-            return commandString;
         }
 
         /// <summary>

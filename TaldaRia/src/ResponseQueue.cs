@@ -108,7 +108,7 @@ namespace TaldaRia
                 // new response is silently discarded.
                 if (_responseList.Count < _maxCount)
                 {
-                    Array.Copy((Array)buffer, (Array)Buffer, buffer.Length);
+                    Array.Copy(buffer, Buffer, buffer.Length);
                     ResponseEvent = new Response();
                     // IDs go up by one per accepted response, starting at 0, so a gap in the IDs
                     // shows that a response was dropped.
