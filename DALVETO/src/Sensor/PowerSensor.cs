@@ -431,7 +431,7 @@ namespace DALVETO.Sensor
 			{
 				// Success only when the device echoes CONFIG_COMMAND (0x47). Any other reply is
 				// NAK, and a failed call is Failed.
-				if(configReply == 0x47)
+				if(configReply == (byte)SensorCommand.CONFIG_COMMAND)
 				{
 					status = ResponseStatus.Success;
 				}

@@ -161,9 +161,7 @@ namespace DALVETO.Sensor
                                                           BindingFlags.Public | BindingFlags.Static | BindingFlags.FlattenHierarchy);
       MethodInfo getMethod = propInfo.GetGetMethod();
 
-      SensorCapabilities sensorCapabilities  = (SensorCapabilities)getMethod.Invoke(null, new object[] {});
-
-      return sensorCapabilities;
+      return (SensorCapabilities)getMethod.Invoke(null, new object[] {});
     }
 
     private static SensorDatabase CreateDefaultSensorDatabase()
@@ -430,9 +428,7 @@ namespace DALVETO.Sensor
 
       ConstructorInfo ctor = t.GetConstructor(new Type[] { typeof(string) });
 
-      object powerSensor = ctor.Invoke(new object[] { devicePath });
-
-      return (PowerSensor)powerSensor;
+      return (PowerSensor)ctor.Invoke(new object[] { devicePath });
     }
 
     /// <summary>

@@ -58,7 +58,7 @@ namespace DALVETO.Sensor.Math
 
         public ValueUnitsPair GetRho()
         {
-            ValueUnitsPair peak = _calculationHolder[Measurement.Rho];
+            ValueUnitsPair vup = _calculationHolder[Measurement.Rho];
             ValueUnitsPair fwd = GetForwardAverage(MeasurementUnits.Watts);
             ValueUnitsPair refd = GetReflectedAverage(MeasurementUnits.Watts);
 
@@ -66,29 +66,29 @@ namespace DALVETO.Sensor.Math
             // forward gives 0.1. Zero forward power divides by zero.
             double rho = System.Math.Sqrt(refd.Value / fwd.Value);
 
-            peak.Timestamp = CurrentRecord.Timestamp;
-            peak.Precision = _decimalPrecision;
-            peak.Value = rho;
+            vup.Timestamp = CurrentRecord.Timestamp;
+            vup.Precision = _decimalPrecision;
+            vup.Value = rho;
 
-            return peak;
+            return vup;
         }
         public ValueUnitsPair GetVSWR()
         {
-            ValueUnitsPair peak = _calculationHolder[Measurement.VSWR];
+            ValueUnitsPair vup = _calculationHolder[Measurement.VSWR];
             double vswr = GetRho().Value;
 
             // VSWR from rho, so rho 0.1 gives 1.1/0.9, about 1.22; rho of 1 divides by zero.
             vswr = (1 + vswr) / (1 - vswr);
-            peak.Timestamp = CurrentRecord.Timestamp;
-            peak.Precision = _decimalPrecision;
-            peak.Value = vswr;
+            vup.Timestamp = CurrentRecord.Timestamp;
+            vup.Precision = _decimalPrecision;
+            vup.Value = vswr;
 
-            return peak;
+            return vup;
         }
 
         public ValueUnitsPair GetReturnLoss()
         {
-            ValueUnitsPair peak = _calculationHolder[Measurement.ReturnLoss];
+            ValueUnitsPair vup = _calculationHolder[Measurement.ReturnLoss];
             ValueUnitsPair fwd = GetForwardAverage(MeasurementUnits.DecibelMilliWatts);
             ValueUnitsPair refd = GetReflectedAverage(MeasurementUnits.DecibelMilliWatts);
 
@@ -96,17 +96,17 @@ namespace DALVETO.Sensor.Math
             // dB.
             double returnLoss = refd.Value - fwd.Value;
 
-            peak.Timestamp = CurrentRecord.Timestamp;
-            peak.Precision = _decimalPrecision;
-            peak.Value = returnLoss;
-            peak.Units = MeasurementUnits.Decibel;
+            vup.Timestamp = CurrentRecord.Timestamp;
+            vup.Precision = _decimalPrecision;
+            vup.Value = returnLoss;
+            vup.Units = MeasurementUnits.Decibel;
 
-            return peak;
+            return vup;
         }
 
         public ValueUnitsPair GetBurst(MeasurementUnits units)
         {
-            ValueUnitsPair peak = _calculationHolder[Measurement.Burst];
+            ValueUnitsPair vup = _calculationHolder[Measurement.Burst];
 
             double powerInWatts = CurrentRecord.Burst;
 
@@ -131,34 +131,34 @@ namespace DALVETO.Sensor.Math
                 powerInWatts = dBm_To_Watts(powerInWatts);
             }
 
-            peak.Timestamp = CurrentRecord.Timestamp;
-            peak.Precision = _decimalPrecision;
-            peak.Value = powerInWatts;
-            peak.Units = units;
+            vup.Timestamp = CurrentRecord.Timestamp;
+            vup.Precision = _decimalPrecision;
+            vup.Value = powerInWatts;
+            vup.Units = units;
 
-            return peak;
+            return vup;
         }
 
         public ValueUnitsPair GetCrest(MeasurementUnits units)
         {
-            ValueUnitsPair peak = _calculationHolder[Measurement.Crest];
-            double powerInWatts = CurrentRecord.Crest;
+            ValueUnitsPair vup = _calculationHolder[Measurement.Crest];
+            double crest = CurrentRecord.Crest;
             if (units == MeasurementUnits.Watts)
             {
-                peak.Units = MeasurementUnits.None;
+                vup.Units = MeasurementUnits.None;
             }
             else
             {
                 // Crest in Watts is a unitless ratio; otherwise it is converted to dB.
-                powerInWatts = Watts_To_dB(powerInWatts);
-                peak.Units = MeasurementUnits.Decibel;
+                crest = Watts_To_dB(crest);
+                vup.Units = MeasurementUnits.Decibel;
             }
 
-            peak.Timestamp = CurrentRecord.Timestamp;
-            peak.Precision = _decimalPrecision;
-            peak.Value = powerInWatts;
+            vup.Timestamp = CurrentRecord.Timestamp;
+            vup.Precision = _decimalPrecision;
+            vup.Value = crest;
 
-            return peak;
+            return vup;
         }
 
         public ValueUnitsPair GetFilter()
@@ -182,35 +182,35 @@ namespace DALVETO.Sensor.Math
 
         public ValueUnitsPair GetCCDF()
         {
-            ValueUnitsPair peak = _calculationHolder[Measurement.CCDF];
+            ValueUnitsPair vup = _calculationHolder[Measurement.CCDF];
 
-            double powerInWatts = CurrentRecord.CCDF;
+            double ccdf = CurrentRecord.CCDF;
 
-            peak.Timestamp = CurrentRecord.Timestamp;
-            peak.Precision = _decimalPrecision;
-            peak.Value = powerInWatts;
+            vup.Timestamp = CurrentRecord.Timestamp;
+            vup.Precision = _decimalPrecision;
+            vup.Value = ccdf;
 
-            return peak;
+            return vup;
         }
 
         public ValueUnitsPair GetDutyCycle()
         {
-            ValueUnitsPair peak = _calculationHolder[Measurement.DutyCycle];
+            ValueUnitsPair vup = _calculationHolder[Measurement.DutyCycle];
 
-            double powerInWatts = CurrentRecord.DutyCycle;
+            double dutyCycle = CurrentRecord.DutyCycle;
 
             // Unless set to Auto, the configured duty cycle replaces the measured one.
             if (!_sessionConfig.GetPropertyValue(SessionPropertyName.DutyCycle).Equals(MeterRange.Auto.ToString()) )
             {
-                powerInWatts = ParseConfigInput(_sessionConfig.GetPropertyValue(SessionPropertyName.DutyCycle));
+                dutyCycle = ParseConfigInput(_sessionConfig.GetPropertyValue(SessionPropertyName.DutyCycle));
             }
 
-            peak.Timestamp = CurrentRecord.Timestamp;
-            peak.Precision = _decimalPrecision;
-            peak.Value = powerInWatts;
-            peak.Units = MeasurementUnits.Percentage;
+            vup.Timestamp = CurrentRecord.Timestamp;
+            vup.Precision = _decimalPrecision;
+            vup.Value = dutyCycle;
+            vup.Units = MeasurementUnits.Percentage;
 
-            return peak;
+            return vup;
         }
 
     }

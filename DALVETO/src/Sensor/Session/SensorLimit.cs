@@ -98,8 +98,8 @@ namespace DALVETO.Sensor.Session
 
             // Units, Value and Enabled are ignored, so two limits with different thresholds still
             // count as equal.
-            return (_measurement == ((SensorLimit)rhs)._measurement &&
-                _limitType == ((SensorLimit) rhs)._limitType);
+            return (_measurement == other._measurement &&
+                _limitType == other._limitType);
         }
 
         public bool Equals(SensorLimit rhs)

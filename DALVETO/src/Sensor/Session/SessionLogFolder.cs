@@ -438,8 +438,8 @@ namespace DALVETO.Sensor.Session {
 							PdfPCell[] dataCells = new PdfPCell[table.Rows[0].GetCells().Length];
 
 							for ( int i = 0; i < dataCells.Length; i++ ) {
-								string header = data[i];
-								dataCells[i] = new PdfPCell( new Phrase( header, font ) );
+								string value = data[i];
+								dataCells[i] = new PdfPCell( new Phrase( value, font ) );
 								dataCells[i].Border = 0;
 							}
 
@@ -467,7 +467,6 @@ namespace DALVETO.Sensor.Session {
 		/// </summary>
 		private static string SerializeObject( object pObject ) {
 			try {
-				string xmlizedString = null;
 				MemoryStream memoryStream = new MemoryStream();
 				System.Xml.Serialization.XmlSerializer xs = new System.Xml.Serialization.XmlSerializer( pObject.GetType() );
 				XmlTextWriter xmlTextWriter = new XmlTextWriter( memoryStream, Encoding.Unicode );
@@ -475,8 +474,7 @@ namespace DALVETO.Sensor.Session {
 				ns.Add( "", "" );
 				xs.Serialize( xmlTextWriter, pObject, ns );
 				memoryStream = (MemoryStream) xmlTextWriter.BaseStream;
-				xmlizedString = UnicodeByteArrayToString( memoryStream.ToArray() );
-				return xmlizedString;
+				return UnicodeByteArrayToString( memoryStream.ToArray() );
 			} catch( Exception pE ) {
 				System.Console.WriteLine( pE );
 			}

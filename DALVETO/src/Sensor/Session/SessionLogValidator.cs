@@ -56,8 +56,8 @@ namespace DALVETO.Sensor.Session
         {
             try
             {
-                string[] alist = messages.Split('\n');
-                foreach (string line in alist)
+                string[] lines = messages.Split('\n');
+                foreach (string line in lines)
                 {
                     string key = line.Split(':')[0];
                     string val = line.Split(':')[1];

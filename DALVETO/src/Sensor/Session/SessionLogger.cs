@@ -222,9 +222,9 @@ namespace DALVETO.Sensor.Session
         /// </summary>
         public void Log(SensorRecord record, Dictionary<Measurement, ValueUnitsPair> calculatedResults)
         {
-            bool eLogging = bool.Parse(_sessionConfig.GetPropertyValue(SessionPropertyName.LoggingEnabled));
+            bool loggingEnabled = bool.Parse(_sessionConfig.GetPropertyValue(SessionPropertyName.LoggingEnabled));
 
-            if (!eLogging)
+            if (!loggingEnabled)
             {
                 if (IsOpen)
                     Close();
@@ -236,7 +236,7 @@ namespace DALVETO.Sensor.Session
 
             // The configuration is re-read on every call, so trigger changes take effect
             // mid-session.
-            SessionLogEvent lastTriggerEvent = (SessionLogEvent)EnumUtils.Parse(
+            SessionLogEvent triggerEvent = (SessionLogEvent)EnumUtils.Parse(
                 typeof(SessionLogEvent),
                 _sessionConfig.GetPropertyValue(SessionPropertyName.LoggingEvent)
             );
@@ -254,10 +254,10 @@ namespace DALVETO.Sensor.Session
             // logging is used, so the dictionary lookups below never miss a key.
             if (!calculatedResults.ContainsKey(triggerMeasurementType))
             {
-                lastTriggerEvent = SessionLogEvent.SampleTime;
+                triggerEvent = SessionLogEvent.SampleTime;
             }
 
-            switch (lastTriggerEvent)
+            switch (triggerEvent)
             {
                 case SessionLogEvent.SampleTime:
                     LogRecordBySampleTime(record);
@@ -423,8 +423,7 @@ namespace DALVETO.Sensor.Session
         /// <returns></returns>
         private static byte[] StringToUnicodeByteArray(string pXmlString)
         {
-            byte[] byteArray = System.Text.Encoding.Unicode.GetBytes(pXmlString);
-            return byteArray;
+            return System.Text.Encoding.Unicode.GetBytes(pXmlString);
         }
 
 
@@ -437,7 +436,6 @@ namespace DALVETO.Sensor.Session
         {
             try
             {
-                string XmlizedString = null;
                 MemoryStream memoryStream = new MemoryStream();
                 XmlSerializer xs = new XmlSerializer(pObject.GetType());
                 XmlTextWriter xmlTextWriter = new XmlTextWriter(memoryStream, Encoding.Unicode);
@@ -449,8 +447,7 @@ namespace DALVETO.Sensor.Session
                 // Written as UTF-16 to match the encoding DeserializeObject assumes when it reads
                 // the string back.
                 memoryStream = (MemoryStream)xmlTextWriter.BaseStream;
-                XmlizedString = UnicodeByteArrayToString(memoryStream.ToArray());
-                return XmlizedString;
+                return UnicodeByteArrayToString(memoryStream.ToArray());
             }
             catch (Exception e)
             {

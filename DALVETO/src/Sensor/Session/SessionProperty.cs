@@ -49,8 +49,8 @@ namespace DALVETO.Sensor.Session
             if (property == null)
                 return false;
 
-            return (_name == ((SessionProperty)rhs)._name &&
-                _value == ((SessionProperty)rhs)._value);
+            return (_name == property._name &&
+                _value == property._value);
         }
         public bool Equals(SessionProperty rhs)
         {
