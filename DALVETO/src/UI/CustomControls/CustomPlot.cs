@@ -72,7 +72,7 @@ namespace DALVETO.UI.CustomControls
             //this code allows for graphics creation after the base onbeforedraw method is called
             base.OnBeforeDraw(e);
             // create the thick black pen and the skinny blue one
-            Pen bluePen = new Pen(Color.Black);
+            Pen blackPen = new Pen(Color.Black);
             Pen skinnyBluePen = new Pen(Color.Blue);
 
             // The pen is picked again for every segment, so each line is drawn with its own
@@ -99,7 +99,7 @@ namespace DALVETO.UI.CustomControls
                     // point per data value, in the same order.
                     double x1 = xData[i], x2 = xData[i + 1];
                     // if we don't automatically set the gap size, we will never hit this check so it will always be w/e color we want
-                    pen = GapSize != null && IsGap(x1, x2) ? bluePen : skinnyBluePen;
+                    pen = GapSize != null && IsGap(x1, x2) ? blackPen : skinnyBluePen;
                     // invoke the line graphics and draw it
                     g.DrawLine(pen, p1, p2);
                     // double check to make sure we are dealing with above data points

@@ -823,8 +823,8 @@ namespace DALVETO.UI.CustomControls
 
 			double min = _meter.Range.Minimum;
 			double max = _meter.Range.Maximum;
-			double temp;
-			double temp1;
+			double upperThreshold;
+			double lowerThreshold;
 			
 			switch (vup.Units)
 			{
@@ -858,14 +858,14 @@ namespace DALVETO.UI.CustomControls
 						// side. For 0.95 it becomes 0.1 to 10, and for 0.105 it becomes 0.01 to 1.
 						// An exact power such as 1.0 gives min equal to max, and this step lifts
 						// max to 10.
-						temp = max * 0.9;
-						temp1 = min * 1.1;
-						if (vup.Value >= temp)
+						upperThreshold = max * 0.9;
+						lowerThreshold = min * 1.1;
+						if (vup.Value >= upperThreshold)
 						{
 							min = Math.Pow(10, down);
 							max = Math.Pow(10, up + 1);
 						}
-						else if (vup.Value <= temp1)
+						else if (vup.Value <= lowerThreshold)
 						{
 							min = Math.Pow(10, down - 1);
 							max = Math.Pow(10, up);
@@ -877,16 +877,16 @@ namespace DALVETO.UI.CustomControls
 					// The dB range moves only when the reading comes within 2 units of the current
 					// edges; otherwise the current range is kept. For a range of -20 to 0 and a
 					// reading of -1, the bounds become -10 to 10.
-					temp = _meter.Range.Maximum - 2;
-					temp1 = _meter.Range.Minimum + 2;
+					upperThreshold = _meter.Range.Maximum - 2;
+					lowerThreshold = _meter.Range.Minimum + 2;
 					int lower = (int)Math.Floor(vup.Value / 10);
 					int upper = (int)Math.Ceiling(vup.Value / 10);
-					if (vup.Value >= temp)
+					if (vup.Value >= upperThreshold)
 					{
 						min = 10 * lower;
 						max = 10 * (upper + 1);
 					}
-					else if (vup.Value <= temp1)
+					else if (vup.Value <= lowerThreshold)
 					{
 						min = 10 * (lower - 1);
 						max = 10 * upper;

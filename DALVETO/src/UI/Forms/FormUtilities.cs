@@ -144,15 +144,15 @@ namespace DALVETO.UI.Forms
         /// </summary>
         public static void SelectButton(Button button, Button[] group)
         {
-            foreach (Button sensor in group)
+            foreach (Button groupButton in group)
             {
-                if (sensor == button)
+                if (groupButton == button)
                 {
                     SelectButton(button);
                     continue;
 
                 }
-                DeselectButton(sensor);
+                DeselectButton(groupButton);
             }
         }
     }

@@ -172,24 +172,24 @@ namespace DALVETO.UI.Forms
 		{
 			// If no unit button is checked, the value is taken as milliseconds. For example, 5
 			// with Minutes checked gives 5 * 60,000 = 300,000.
-			int x = (int)txtTimeInterval.Value;
+			int interval = (int)txtTimeInterval.Value;
 			if (!this.rdoMilliseconds.Checked)
 			{
                 if (this.rdoSeconds.Checked)
                 {
-                    x *= 1000; //miliseconds
+                    interval *= 1000; //miliseconds
                 }
                 else if (this.rdoMinutes.Checked)
                 {
-                    x *= (1000 * 60);
+                    interval *= (1000 * 60);
                 }
                 else if (this.rdoHours.Checked)
                 {
-                    x *= (1000 * 60 * 60);
+                    interval *= (1000 * 60 * 60);
                 }
             }
 
-            return x;
+            return interval;
 		}
 
         /// <summary>
@@ -197,29 +197,29 @@ namespace DALVETO.UI.Forms
         /// </summary>
         private void PopulateSamplingInterval() 
 		{
-			int x = int.Parse(_sessionConfig.GetPropertyValue(SessionPropertyName.LoggingSamplingInterval));
+			int interval = int.Parse(_sessionConfig.GetPropertyValue(SessionPropertyName.LoggingSamplingInterval));
             // Picks the largest unit that divides the stored milliseconds evenly. For example,
             // 7,200,000 gives 2 hours, 90,000 gives 90 seconds, and 1,500 stays 1,500
             // milliseconds. A stored 0 shows as 0 hours.
-            if ((x % (1000 * 60 * 60)) == 0) {
+            if ((interval % (1000 * 60 * 60)) == 0) {
                 // Has a valid hour value
                 rdoHours.Checked = true;
-                txtTimeInterval.Value = (x / (1000 * 60 * 60));
+                txtTimeInterval.Value = (interval / (1000 * 60 * 60));
 
-            } else if ((x % (1000 * 60)) == 0) {
+            } else if ((interval % (1000 * 60)) == 0) {
                 // Has a valid minute value
                 rdoMinutes.Checked = true;
-                txtTimeInterval.Value = (x / (1000 * 60));
+                txtTimeInterval.Value = (interval / (1000 * 60));
 
-            } else if ((x % 1000) == 0) {
+            } else if ((interval % 1000) == 0) {
                 // Has a valid second value
                 rdoSeconds.Checked = true;
-                txtTimeInterval.Value = (x / 1000);
+                txtTimeInterval.Value = (interval / 1000);
 
             } else {
                 // Anything else - we will default to milliseconds
                 rdoMilliseconds.Checked = true;
-                txtTimeInterval.Value = x;
+                txtTimeInterval.Value = interval;
             }
 		}
 

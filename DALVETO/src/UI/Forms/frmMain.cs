@@ -566,19 +566,19 @@ namespace DALVETO.UI.Forms
             // Check if the new language's user manual has been extracted or needs to be extracted
             Assembly asm = Assembly.GetEntryAssembly();
             string zipFile = Path.GetDirectoryName(asm.Location) + @"\Manual.zip";
-            string cultureInfo = Properties.Settings.Default.LanguageCode;
+            string languageCode = Properties.Settings.Default.LanguageCode;
             string cultureIndex;
             string htmlFile;
 
             // "Windows" and "en-US" open index.html. Other codes use the part before the dash, so
             // "de-DE" opens indexde.html.
-            if (cultureInfo.Equals("Windows") || cultureInfo.Equals("en-US"))
+            if (languageCode.Equals("Windows") || languageCode.Equals("en-US"))
             {
                 cultureIndex = string.Empty;
             }
             else
             {
-                cultureIndex = cultureInfo.Split(new char[1] { '-' })[0];
+                cultureIndex = languageCode.Split(new char[1] { '-' })[0];
             }
 
             // Path.Combine: the page path is handed to the browser, which maps no backslashes.
@@ -908,11 +908,9 @@ namespace DALVETO.UI.Forms
             StreamReader fileStream = null;
             try
             {
-                SensorSessionList sessions = null;
                 XmlSerializer serializer = new XmlSerializer(typeof(SensorSessionList));
                 fileStream = new StreamReader(SAVED_SESSIONS_FILE, Encoding.Unicode);
-                sessions = (SensorSessionList)serializer.Deserialize(fileStream);
-                return sessions;
+                return (SensorSessionList)serializer.Deserialize(fileStream);
             }
             catch (Exception e)
             {
@@ -946,7 +944,7 @@ namespace DALVETO.UI.Forms
 
             for (int i = 0; i < itemCount; i++)
             {
-                ToolStripItem item = (ToolStripItem)recallSavedSessionToolStripMenuItem.DropDownItems[0];
+                ToolStripItem item = recallSavedSessionToolStripMenuItem.DropDownItems[0];
                 // The handler is detached before the item is dropped from the menu.
                 item.Click -= new EventHandler(HandleSessionRecall);
                 recallSavedSessionToolStripMenuItem.DropDownItems.RemoveAt(0);
@@ -972,13 +970,13 @@ namespace DALVETO.UI.Forms
         [STAThread]
         static void Main()
         {
-            string cultureInfo = Properties.Settings.Default.LanguageCode;
+            string languageCode = Properties.Settings.Default.LanguageCode;
 
             // The culture is set before any form is created, so localized resources load in the
             // chosen language. "Windows" keeps the system culture.
-            if (!cultureInfo.Equals("Windows"))
+            if (!languageCode.Equals("Windows"))
             {
-                System.Globalization.CultureInfo ci = System.Globalization.CultureInfo.GetCultureInfo(cultureInfo);
+                System.Globalization.CultureInfo ci = System.Globalization.CultureInfo.GetCultureInfo(languageCode);
                 System.Threading.Thread.CurrentThread.CurrentCulture = ci;
                 System.Threading.Thread.CurrentThread.CurrentUICulture = ci;
             }

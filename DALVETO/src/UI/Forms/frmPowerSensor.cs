@@ -169,7 +169,7 @@ namespace DALVETO.UI.Forms
             Dictionary<Sensor.Measurement, Sensor.Math.ValueUnitsPair> data = _calculator.Calculate(record);
 
             // log the calculated result if logging is enabled
-            _sessionLogger.Log((Sensor.SensorRecord)record, data);
+            _sessionLogger.Log(record, data);
 
             // process sensor input for alarm
             ProcessSensorWarnings();

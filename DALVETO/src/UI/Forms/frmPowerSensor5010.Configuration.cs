@@ -227,36 +227,36 @@ namespace DALVETO.UI.Forms
         {
             // The scale string must be "<number> <unit>" separated by whitespace; a value without
             // a unit part makes the index [1] below throw.
-            double _forwardScaleRatio = ParseConfigInput(_sessionConfig.GetPropertyValue(SessionPropertyName.ForwardScale).Split()[0]);
-            string _forwardScaleUnitString = _sessionConfig.GetPropertyValue(SessionPropertyName.ForwardScale).Split()[1];
+            double forwardScaleValue = ParseConfigInput(_sessionConfig.GetPropertyValue(SessionPropertyName.ForwardScale).Split()[0]);
+            string scaleUnits = _sessionConfig.GetPropertyValue(SessionPropertyName.ForwardScale).Split()[1];
 
             // The reflected scale is one tenth of the forward scale. For example "50 W" gives 5,
             // and "5 W" gives 0.5, which is scaled by 1000 and written as "500 mW".
-            double _reflectedScaleRatio = _forwardScaleRatio / 10;
+            double reflectedScaleValue = forwardScaleValue / 10;
 
             // A sub-unit result is moved down one unit step and rounded to a whole number, so "5
             // kW" gives 0.5, which becomes "500 W". Only the kW and W cases are stepped down, so
             // any other unit keeps its fractional value rounded to one place.
-            if (_forwardScaleUnitString == "kW" && _reflectedScaleRatio < 1)
+            if (scaleUnits == "kW" && reflectedScaleValue < 1)
             {
-                _reflectedScaleRatio = Math.Round(_reflectedScaleRatio * 1000);
-                _forwardScaleUnitString = "W";
+                reflectedScaleValue = Math.Round(reflectedScaleValue * 1000);
+                scaleUnits = "W";
             }
-            else if (_forwardScaleUnitString == "W" && _reflectedScaleRatio < 1)
+            else if (scaleUnits == "W" && reflectedScaleValue < 1)
             {
-                _reflectedScaleRatio = Math.Round(_reflectedScaleRatio * 1000);
-                _forwardScaleUnitString = "mW";
+                reflectedScaleValue = Math.Round(reflectedScaleValue * 1000);
+                scaleUnits = "mW";
             }
             else
             {
-                _reflectedScaleRatio = Math.Round(_reflectedScaleRatio, 1);
+                reflectedScaleValue = Math.Round(reflectedScaleValue, 1);
             }
 
             // Writes an integral ratio without a decimal point ("5 W" rather than "5.0 W"),
             // because the ratio divided by its truncated value is exactly 1 only when it has no
             // fraction. A ratio below 1 truncates to 0, the division then gives infinity or NaN,
             // and the fractional value is kept.
-            _sessionConfig.SetProperty(SessionPropertyName.ReflectedScale, (_reflectedScaleRatio / (int)_reflectedScaleRatio == 1 ? (int)_reflectedScaleRatio : _reflectedScaleRatio) + " " + _forwardScaleUnitString);
+            _sessionConfig.SetProperty(SessionPropertyName.ReflectedScale, (reflectedScaleValue / (int)reflectedScaleValue == 1 ? (int)reflectedScaleValue : reflectedScaleValue) + " " + scaleUnits);
         }
 
         /// <summary>
@@ -453,33 +453,31 @@ namespace DALVETO.UI.Forms
                 switch (_digitalDisplayPanel.MatchMeasurement)
                 {
                     case Measurement.VSWR:
-                        _lowerScale = 1.0;
+                        _lowerScale = MATCH_VSWR_METER_SCALE_MIN;
                         _upperScale = MATCH_VSWR_METER_SCALE_MAX;
                         break;
                     case Measurement.ReturnLoss:
-                        _lowerScale = -50.0;
-                        _upperScale = 0.0;
+                        _lowerScale = MATCH_RETURN_LOSS_DB_SCALE_MIN;
+                        _upperScale = MATCH_RETURN_LOSS_DB_SCALE_MAX;
                         break;
                     case Measurement.Rho:
-                        _lowerScale = 0.0;
-                        _upperScale = 1.0;
+                        _lowerScale = MATCH_RHO_SCALE_MIN;
+                        _upperScale = MATCH_RHO_SCALE_MAX;
                         break;
                     case Measurement.MatchEfficiency:
-                        _lowerScale = 0.0;
-                        _upperScale = 100.0;
+                        _lowerScale = MATCH_EFFICIENCY_PERCENTAGE_SCALE_MIN;
+                        _upperScale = MATCH_EFFICIENCY_PERCENTAGE_SCALE_MAX;
                         break;
                     case Measurement.ReflectedPercentage:
-                        _lowerScale = 0.0;
-                        _upperScale = 100.0;
+                        _lowerScale = MATCH_REFLECTED_PERCENTAGE_SCALE_MIN;
+                        _upperScale = MATCH_REFLECTED_PERCENTAGE_SCALE_MAX;
                         break;
                 }
             }
             else if (elementsType == ElementsType.DPMElements)
             {
-                Measurement _primaryMeasurement = _digitalDisplayPanel.PrimaryMeasurement;
-
                 // Any other DPM primary measurement leaves the scale at 0 to 0.
-                switch (_primaryMeasurement)
+                switch (_digitalDisplayPanel.PrimaryMeasurement)
                 {
                     case Measurement.ForwardAverage:
                         double forwardScale = PowerSensorCalculator.ToWatts(_sessionConfig.GetPropertyValue(SessionPropertyName.ForwardScale));
@@ -521,12 +519,12 @@ namespace DALVETO.UI.Forms
                             forwardScale = PowerSensorCalculator.Watts_To_dBm(forwardScale);
                             // In dBm, the 43-element meters start at a fixed 20 dBm rather than at
                             // a fraction of the scale.
-                            _lowerScale = 20.0;
+                            _lowerScale = FORWARD_AVERAGE_METER_SCALE_DBM_MIN;
                             _upperScale = forwardScale + _offset;
                         }
                         else
                         {
-                            _lowerScale = 0;
+                            _lowerScale = FORWARD_AVERAGE_METER_SCALE_WATTS_MIN;
                             _upperScale = forwardScale + _offset;
                         }
                         break;
@@ -535,12 +533,12 @@ namespace DALVETO.UI.Forms
                         if (_digitalDisplayPanel.Units == MeasurementUnits.DecibelMilliWatts)
                         {
                             reflectedScale = PowerSensorCalculator.Watts_To_dBm(reflectedScale);
-                            _lowerScale = 20.0;
+                            _lowerScale = REFLECTED_AVERAGE_METER_SCALE_DBM_MIN;
                             _upperScale = reflectedScale + _offset;
                         }
                         else
                         {
-                            _lowerScale = 0;
+                            _lowerScale = REFLECTED_AVERAGE_METER_SCALE_WATTS_MIN;
                             _upperScale = reflectedScale + _offset;
                         }
                         break;

@@ -1111,15 +1111,15 @@ namespace DALVETO.UI.Forms
             // Both settings are captured before the preferences dialog so they can be compared
             // with what it writes back.
             string oldLoggingFormat = Settings.Default.LoggingFormat;
-            string oldLogDirect = Settings.Default.LogDirectory;
-            frmPreferences Lframe = new frmPreferences(_sessionConfig);
-            Lframe.DisplayMode = frmPreferences.DisplayModeEnum.LoggingOnly;
-            Lframe.ShowDialog(this);
+            string oldLogDirectory = Settings.Default.LogDirectory;
+            frmPreferences preferencesDialog = new frmPreferences(_sessionConfig);
+            preferencesDialog.DisplayMode = frmPreferences.DisplayModeEnum.LoggingOnly;
+            preferencesDialog.ShowDialog(this);
 
             // A restart notice is shown only when logging is on and the format or the directory
             // has changed.
             if (bool.Parse(_sessionConfig.GetPropertyValue(SessionPropertyName.LoggingEnabled))
-                && (!oldLoggingFormat.Equals(Settings.Default.LoggingFormat) || !oldLogDirect.Equals(Settings.Default.LogDirectory)))
+                && (!oldLoggingFormat.Equals(Settings.Default.LoggingFormat) || !oldLogDirectory.Equals(Settings.Default.LogDirectory)))
             {
                 // the File Settings are different from the one the User used to save the Data.
                 MessageBox.Show(this, ResourceManager.GetString("LoggingUpdatedRestartRequired.Text"), ResourceManager.GetString("LoggingUpdated.Caption"), 
@@ -1414,27 +1414,27 @@ namespace DALVETO.UI.Forms
                     switch (_digitalDisplayPanel.MatchMeasurement)
                     {
                         case Measurement.VSWR:
-                            min = 1;
+                            min = MATCH_VSWR_METER_SCALE_MIN;
                             // MATCH_VSWR_METER_SCALE_MAX comes from the base form. A VSWR of 1 is
                             // the lowest possible value, so it is the floor.
                             max = MATCH_VSWR_METER_SCALE_MAX;
                             break;
                         // Return loss is shown as a negative dB figure, from -50 up to 0.
                         case Measurement.ReturnLoss:
-                            min = -50;
-                            max = 0;
+                            min = MATCH_RETURN_LOSS_DB_SCALE_MIN;
+                            max = MATCH_RETURN_LOSS_DB_SCALE_MAX;
                             break;
                         case Measurement.Rho:
-                            min = 0;
-                            max = 1;
+                            min = MATCH_RHO_SCALE_MIN;
+                            max = MATCH_RHO_SCALE_MAX;
                             break;
                         case Measurement.MatchEfficiency:
-                            min = 0;
-                            max = 100;
+                            min = MATCH_EFFICIENCY_PERCENTAGE_SCALE_MIN;
+                            max = MATCH_EFFICIENCY_PERCENTAGE_SCALE_MAX;
                             break;
                         case Measurement.ReflectedPercentage:
-                            min = 0;
-                            max = 100;
+                            min = MATCH_REFLECTED_PERCENTAGE_SCALE_MIN;
+                            max = MATCH_REFLECTED_PERCENTAGE_SCALE_MAX;
                             break;
                     }
                     break;
@@ -1802,8 +1802,8 @@ namespace DALVETO.UI.Forms
                     if (!System.IO.Directory.Exists(SessionLogger.LogDirectory))
                     {
                         //No Log directory is found, prompt the user to select a Log directory.
-                        frmPreferences Lframe = new frmPreferences();
-                        Lframe.ShowDialog(this);
+                        frmPreferences preferencesDialog = new frmPreferences();
+                        preferencesDialog.ShowDialog(this);
                     }
                     enableDataLoggingToolStripMenuItem.Checked = bool.Parse(property.Value);
                     if (bool.Parse(property.Value))

@@ -653,7 +653,7 @@ namespace DALVETO.UI.Forms
             // The settings are captured before the dialog to detect a change in format or
             // directory. bool.Parse throws if LoggingEnabled holds anything other than true or
             // false.
-            string prevSessionType = Settings.Default.LoggingFormat;
+            string prevLoggingFormat = Settings.Default.LoggingFormat;
             string prevLoggingDir = Settings.Default.LogDirectory;
 
             frmPreferences prefForm = new frmPreferences(_sessionConfig);
@@ -661,7 +661,7 @@ namespace DALVETO.UI.Forms
             prefForm.ShowDialog(this);
 
             if (bool.Parse(_sessionConfig.GetPropertyValue(SessionPropertyName.LoggingEnabled))
-                && (!prevSessionType.Equals(Settings.Default.LoggingFormat) || !prevLoggingDir.Equals(Settings.Default.LogDirectory)))
+                && (!prevLoggingFormat.Equals(Settings.Default.LoggingFormat) || !prevLoggingDir.Equals(Settings.Default.LogDirectory)))
             {
                 MessageBox.Show(this, DALVETO.Sensor.ResourceManager.GetString("LoggingUpdatedRestartRequired.Text"), DALVETO.Sensor.ResourceManager.GetString("LoggingUpdated.Caption"), MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
@@ -900,21 +900,21 @@ namespace DALVETO.UI.Forms
                     switch(_digitalDisplayPanel.MatchMeasurement)
                     {
                         case Measurement.VSWR:
-                            minMeasurement = 1;
+                            minMeasurement = MATCH_VSWR_METER_SCALE_MIN;
                             maxMeasurement = MATCH_VSWR_METER_SCALE_MAX;
                             break;
                         case Measurement.ReturnLoss:
-                            minMeasurement = -50;
-                            maxMeasurement = 0;
+                            minMeasurement = MATCH_RETURN_LOSS_DB_SCALE_MIN;
+                            maxMeasurement = MATCH_RETURN_LOSS_DB_SCALE_MAX;
                             break;
                         case Measurement.Rho:
-                            minMeasurement = 0;
-                            maxMeasurement = 1;
+                            minMeasurement = MATCH_RHO_SCALE_MIN;
+                            maxMeasurement = MATCH_RHO_SCALE_MAX;
                             break;
                         case Measurement.MatchEfficiency:
                         case Measurement.ReflectedPercentage:
-                            minMeasurement = 0;
-                            maxMeasurement = 100;
+                            minMeasurement = MATCH_EFFICIENCY_PERCENTAGE_SCALE_MIN;
+                            maxMeasurement = MATCH_EFFICIENCY_PERCENTAGE_SCALE_MAX;
                             break;
                     }
                     break;

@@ -439,10 +439,10 @@ namespace DALVETO.UI.Forms
             Assembly executer = Assembly.GetExecutingAssembly();
             // Get all the language folders
             CultureInfo[] folderCultures = CultureInfo.GetCultures(CultureTypes.NeutralCultures | CultureTypes.SpecificCultures);
-            foreach (CultureInfo folder in folderCultures)
+            foreach (CultureInfo culture in folderCultures)
             {
                 // Create the folder strings
-                String folderName = Path.GetDirectoryName(Application.ExecutablePath) + "\\" + folder.Name;
+                String folderName = Path.GetDirectoryName(Application.ExecutablePath) + "\\" + culture.Name;
                 // Check if it exists
                 if (Directory.Exists(folderName))
                 {
@@ -450,11 +450,11 @@ namespace DALVETO.UI.Forms
                     {
                         // Try initializing resource manager for that lang, if if fails
                         // there exists no satellite assembly
-                        executer.GetSatelliteAssembly(folder);
+                        executer.GetSatelliteAssembly(culture);
                         // A culture is listed only if a folder with its name exists next to the
                         // executable and its satellite assembly loads. A failed load is ignored,
                         // and that culture is left out.
-                        cbLanguage.Items.Add(folder);
+                        cbLanguage.Items.Add(culture);
                     }
                     catch
                     {
