@@ -505,8 +505,8 @@ MsgBoxStyle.Information, "DALVETO Benachrichtigung")
             ' The counter is Shared and is incremented before the Select, so the first OK opens
             ' case 1 and each later OK moves to the next case. Values above 7 match no case, so
             ' nothing opens.
-            x += 1
-            Select Case x
+            dashboardStep += 1
+            Select Case dashboardStep
                 Case 1
                     ' Both the spreadsheet and the document form of the budget template open if
                     ' both exist; if neither exists nothing happens.

@@ -40,9 +40,7 @@ Partial Public Class Connect
                         ' The map file name is mapPathPrefix followed by " - Projekt Management
                         ' Schablone.mmap".
                         applicationObject.Documents.Open(myProjects.P2DALVETOProject(projectSelection.lstProject.SelectedIndex).mapPathPrefix & " - " & "Projekt Management Schablone" & ".mmap", "", True)
-                        Dim doc As Document
-                        doc = applicationObject.ActiveDocument
-                        doc.Zoom(MmZoomOption.mmZoomEntireSheet)
+                        applicationObject.ActiveDocument.Zoom(MmZoomOption.mmZoomEntireSheet)
                         ' myProject is set only after the map has opened. The properties lookup
                         ' further down then works on the project chosen here.
                         myProject = myProjects.P2DALVETOProject(projectSelection.lstProject.SelectedIndex)
@@ -132,9 +130,9 @@ Partial Public Class Connect
             MsgBox("Sie müssen alle offene Dokumente schließen, bevor Sie ein neuen Projektt öffnen" & vbLf & "Bitte versuchen Sie es erneut.", , "DALVETO Fehler")
             Exit Sub
         Else
-            Dim importedProject As frmImportProject
-            importedProject = New frmImportProject
-            importedProject.ShowDialog()
+            Dim importForm As frmImportProject
+            importForm = New frmImportProject
+            importForm.ShowDialog()
         End If
     End Sub
 
@@ -209,11 +207,11 @@ Partial Public Class Connect
                     MyProjectsFile.Close()
 
                     If File.Exists(path() & "Properties.xml") = True Then
-                        Dim MyProjectsFile2 As New System.IO.StreamReader(path() & "Properties.xml")
+                        Dim MyPropertiesFile As New System.IO.StreamReader(path() & "Properties.xml")
                         serial2 = New XmlSerializer(myProperties.GetType())
-                        myProperties = serial2.Deserialize(MyProjectsFile2)
+                        myProperties = serial2.Deserialize(MyPropertiesFile)
                         propertiesCollection = myProperties
-                        MyProjectsFile2.Close()
+                        MyPropertiesFile.Close()
                     End If
                     'sortiert die myProjects-Liste
                     Try
@@ -248,20 +246,20 @@ Partial Public Class Connect
                         Try
                             Dim fs As New Scripting.FileSystemObject
 
-                            Dim sDestination2 = System.IO.Path.Combine(FolderBrowserDialog2.SelectedPath, projectsList.P2DALVETOProject(projectSelection.lstProject.SelectedIndex).projectReference & " - " & projectsList.P2DALVETOProject(projectSelection.lstProject.SelectedIndex).projectName)
-                            Dim sDestination = projectsList.P2DALVETOProject(projectSelection.lstProject.SelectedIndex).getProjectPath
-                            MsgBox(sDestination2 & vbCrLf & sDestination)
+                            Dim destinationFolder = System.IO.Path.Combine(FolderBrowserDialog2.SelectedPath, projectsList.P2DALVETOProject(projectSelection.lstProject.SelectedIndex).projectReference & " - " & projectsList.P2DALVETOProject(projectSelection.lstProject.SelectedIndex).projectName)
+                            Dim sourceFolder = projectsList.P2DALVETOProject(projectSelection.lstProject.SelectedIndex).getProjectPath
+                            MsgBox(destinationFolder & vbCrLf & sourceFolder)
                             Try
                                 ' If the source folder is missing it is created empty, so the
                                 ' steps below always have a folder to work with.
-                                If Directory.Exists(sDestination) = False Then
-                                    Directory.CreateDirectory(sDestination)
+                                If Directory.Exists(sourceFolder) = False Then
+                                    Directory.CreateDirectory(sourceFolder)
                                 End If
 
-                                If Directory.Exists(sDestination2) = True Then
+                                If Directory.Exists(destinationFolder) = True Then
                                     ' Deleting with True removes the existing destination folder
                                     ' and everything in it, with no prompt.
-                                    Directory.Delete(sDestination2, True)
+                                    Directory.Delete(destinationFolder, True)
                                 End If
 
                             Catch ex As Exception
@@ -270,8 +268,8 @@ Partial Public Class Connect
 
                             ' The project's folder is copied to the destination on the copy
                             ' thread. A failed copy ends the command before the lists change.
-                            CopyStuff.sourcePath = sDestination
-                            CopyStuff.destinationPath = sDestination2
+                            CopyStuff.sourcePath = sourceFolder
+                            CopyStuff.destinationPath = destinationFolder
                             thrdCopyFiles = New System.Threading.Thread(AddressOf CopyStuff.CopyFolder)
                             thrdCopyFiles.Start()
                             thrdCopyFiles.Join()
@@ -404,14 +402,14 @@ Partial Public Class Connect
                     FolderBrowserDialog1.Description = " " & ControlChars.Quote & "Wählen Sie den Zielordner für Ihr Projekt." & ControlChars.Quote
                     If FolderBrowserDialog1.ShowDialog = DialogResult.OK Then
 
-                        Dim ProjectName As String
-                        ProjectName = projectsList.P2DALVETOProject(projectSelection.lstProject.SelectedIndex).projectReference & " - " & projectsList.P2DALVETOProject(projectSelection.lstProject.SelectedIndex).projectName
+                        Dim projectFolderName As String
+                        projectFolderName = projectsList.P2DALVETOProject(projectSelection.lstProject.SelectedIndex).projectReference & " - " & projectsList.P2DALVETOProject(projectSelection.lstProject.SelectedIndex).projectName
 
                         Try
                             ' Directory.Move throws if the target folder already exists or lies on
                             ' another volume. Here the exception is only shown, and the command
                             ' carries on.
-                            Directory.Move(projectsList.P2DALVETOProject(projectSelection.lstProject.SelectedIndex).getProjectPath, FolderBrowserDialog1.SelectedPath & "\" & ProjectName)
+                            Directory.Move(projectsList.P2DALVETOProject(projectSelection.lstProject.SelectedIndex).getProjectPath, FolderBrowserDialog1.SelectedPath & "\" & projectFolderName)
                         Catch ex As Exception
                             MsgBox(ex.Message & vbCrLf & ex.StackTrace)
                         End Try

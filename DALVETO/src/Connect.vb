@@ -120,7 +120,7 @@ Namespace DALVETO
 
         Public Shared projectProperties As ProjectProperties
         Public Shared propertiesCollection As ProjectsProperties
-        Public Shared x As Integer
+        Public Shared dashboardStep As Integer
 
 #End Region
 

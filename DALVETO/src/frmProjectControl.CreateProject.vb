@@ -250,10 +250,9 @@ Partial Public Class frmProjectControl
     Sub closeAllDocs()
 
 
-        Dim myDoc As Document, msgText As String, ErrNum As Integer
-        ' 7 is the "No" result, so unmodified documents close without saving until a message box
-        ' answer is stored.
-        ErrNum = 7 '-- Set ErrNum for error-checking.
+        Dim myDoc As Document, msgText As String, answer As Integer
+        ' Unmodified documents close without saving until a message box answer is stored.
+        answer = MsgBoxResult.No '-- Set answer for error-checking.
         ' A Save or Close that fails is skipped, and the loop continues with the next document.
         On Error Resume Next       '-- Turn on error-handling.
         For Each myDoc In Connect.applicationObject.Documents       '-- Check all Documents.
@@ -261,14 +260,13 @@ Partial Public Class frmProjectControl
                 msgText = myDoc.Name & " geändert worden ist. Wollen Sie "
                 msgText = msgText & "die Änderungen speichern? " & Chr(13) + Chr(10)
                 msgText = msgText & "(Klicken Sie auf Abbrechen für Beenden Schließen von Dokumenten)"
-                ' The answer stays in ErrNum for later iterations, so it also applies to documents
+                ' The answer is kept for later iterations, so it also applies to documents
                 ' that are not modified.
-                ErrNum = MsgBox(msgText, MsgBoxStyle.Question + MsgBoxStyle.OkCancel + MsgBoxStyle.AbortRetryIgnore)
-                ' 6 is the "Yes" result.
-                If ErrNum = 6 Then myDoc.Save()    '-- If Yes button; save the Document.
+                answer = MsgBox(msgText, MsgBoxStyle.Question + MsgBoxStyle.OkCancel + MsgBoxStyle.AbortRetryIgnore)
+                If answer = MsgBoxResult.Yes Then myDoc.Save()    '-- If Yes button; save the Document.
             End If
-            ' 2 is the "Cancel" result. The current document and all later ones stay open.
-            If ErrNum = 2 Then Exit For  '-- On Cancel; exit.
+            ' On Cancel the current document and all later ones stay open.
+            If answer = MsgBoxResult.Cancel Then Exit For  '-- On Cancel; exit.
             myDoc.Close()      '-- Close the Document.
         Next myDoc       '-- Get the next open Document.
     End Sub

@@ -352,7 +352,7 @@ Partial Public Class frmProjectControl
     Private Function overwriteFile(ByVal folderPath As String) As Integer
         Dim ow, Res As Integer
         Dim diOver As DirectoryInfo
-        Dim fileName As String = z.Text & " - " & y.Text
+        Dim folderName As String = z.Text & " - " & y.Text
 
         Dim dir As New DirectoryInfo(folderPath & "\")
 
@@ -360,8 +360,8 @@ Partial Public Class frmProjectControl
             For Each diOver In dir.GetDirectories()
                 ' Only the first matching subfolder triggers the prompt, since both answers return
                 ' at once.
-                If diOver.Name = fileName Then
-                    Res = MsgBox("" & fileName & " bereits vorhanden. " & Chr(13) & Chr(10) & _
+                If diOver.Name = folderName Then
+                    Res = MsgBox("" & folderName & " bereits vorhanden. " & Chr(13) & Chr(10) & _
                     "Wollen Sie es ersetzen?", MsgBoxStyle.YesNo, "Projekt bereits vorhanden")
                     If Res = MsgBoxResult.No Then ow = 1 : Return ow
                     If Res = MsgBoxResult.Yes Then ow = 2 : Return ow
@@ -369,7 +369,7 @@ Partial Public Class frmProjectControl
             Next
             ow = 3
         Catch e As Exception
-            MsgBox("Die Ordner können nicht aufgeführt sein " & fileName & ":" & e.ToString())
+            MsgBox("Die Ordner können nicht aufgeführt sein " & folderName & ":" & e.ToString())
         End Try
 
         Return ow

@@ -10,7 +10,7 @@ Namespace DALVETO
 Public Class frmTask
     Dim doc As Document
     Dim currentTopic As Topic
-    Dim stageCount As Integer = 0
+    Dim taskNumber As Integer = 0
 
     Public Sub New()
         MyBase.New()
@@ -29,8 +29,8 @@ Public Class frmTask
                 currentTopic = Connect.applicationObject.ActiveDocument.Selection.PrimaryTopic
                 ' The new task is numbered one past the stage's current child count, so a stage
                 ' "2" with three subtopics gets "2.4 - " followed by the typed name.
-                stageCount = currentTopic.AllSubTopics.Count + 1
-                currentTopic = currentTopic.AddSubTopic(CStr(Connect.applicationObject.ActiveDocument.Selection.PrimaryTopic.Text) & "." & stageCount.ToString & " - " & txtName.Text)
+                taskNumber = currentTopic.AllSubTopics.Count + 1
+                currentTopic = currentTopic.AddSubTopic(Connect.applicationObject.ActiveDocument.Selection.PrimaryTopic.Text & "." & taskNumber.ToString & " - " & txtName.Text)
                 currentTopic.FillColor.SetARGB(81, 246, 212, 203)
                 currentTopic.Shape.SetTypes(MmStandardTopicShape.mmStandardTopicShapeRectangle, MmFloatingTopicShape.mmFloatingTopicShapeRectangle, MmCalloutTopicShape.mmCalloutTopicShapeRoundedRectangle)
                 ' Only indexes 1 to 9 set a priority; "None" (index 0) or text typed into the box
