@@ -12,7 +12,7 @@ namespace DALVETO.UI
         /// <summary>
         /// Text assoicated with the value units pair.
         /// </summary>
-        String Text { get; set; }
+        string Text { get; set; }
 
         /// <summary>
         /// Value units pair to display.
