@@ -103,11 +103,11 @@ Public Class ProjectProperties
     End Property
 
     Public Function CompareTo(ByVal obj As Object) As Integer Implements IComparable.CompareTo
-        If Not (TypeOf obj Is P2DALVETOProject) Then
-            Throw New ArgumentException("Das Objekt muss vom Typ ‘P2DALVETOProjekt sein‘")
+        If Not (TypeOf obj Is ProjectProperties) Then
+            Throw New ArgumentException("Das Objekt muss vom Typ ‘Projekteigenschaften sein‘")
         End If
-        Dim project As P2DALVETOProject = CType(obj, P2DALVETOProject)
-        Return CInt(projectName - project.projectName)
+        Dim project As ProjectProperties = CType(obj, ProjectProperties)
+        Return String.Compare(projectName, project.projectName)
     End Function
 
 End Class
@@ -244,6 +244,7 @@ Public Class ProjectsProperties
             MsgBox(ex.Message + vbNewLine + ex.StackTrace, MsgBoxStyle.OkOnly, "DALVETO Fehler")
             MsgBox("Es sind keine Eigenschaften vorhanden.", MsgBoxStyle.OkOnly, "DALVETO Benachrichtigung")
         End Try
+        Return -1
 
     End Function
     ''' <summary>
@@ -264,6 +265,7 @@ Public Class ProjectsProperties
             MsgBox(ex.Message + vbNewLine + ex.StackTrace, MsgBoxStyle.OkOnly, "DALVETO Fehler")
             MsgBox("Es sind keine Eigenschaften vorhanden", MsgBoxStyle.OkOnly, "DALVETO Benachrichtigung")
         End Try
+        Return -1
 
     End Function
 
