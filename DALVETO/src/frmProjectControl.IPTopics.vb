@@ -447,7 +447,6 @@ Partial Public Class frmProjectControl
             Topic.Hyperlink.Absolute = True
         Else
             Topic.CreateHyperlink("\Project File\" & prjRef & " - " & prjName & " - " & "Projektbeschreibung" & ".mmap")
-            Topic.Hyperlink.Absolute = True
         End If
         Topic.Shape.SetTypes(MmStandardTopicShape.mmRectangleShape, MmFloatingTopicShape.mmEllipseTopic, MmCalloutTopicShape.mmCalloutRoundedBubble)
         Topic.Icons(False).AddStockIcon(MmStockIcon.mmStockIcon67, True)
