@@ -286,7 +286,6 @@ Partial Public Class frmProjectControl
         ' stay inputs of DP3.
         Topic = Topic.ParentTopic
         Topic.Shape.SetTypes(MmStandardTopicShape.mmTopicShapeParallelogram, MmFloatingTopicShape.mmFloatingTopicEllipse)
-        Topic.Icons.AddStockIcon(MmStockIcon.mmIconIncomingMail)
         Topic = Topic.AddSubTopic("Phasenabschlussbericht")
         Call Connect.addControlStrip(Topic)
         Topic.CreateHyperlink(prjRef & " - " & prjName & " - Projekt Dokumentation Schablone.mmap")
