@@ -322,10 +322,10 @@ Partial Public Class frmProjectControl
             ' An empty box fails the pattern, which needs at least one character, but this guard
             ' stops any trimming or message.
             If (z.Text.Length > 0) Then
-                ' Drops only the last character, so it expects the invalid one to have been typed
-                ' at the end. Setting Text raises TextChanged again, and the check repeats on the
-                ' shorter text.
-                z.Text = z.Text.Substring(0, z.Text.Length - 1)
+                ' Removes every character outside the allowed set, wherever it was entered.
+                ' Setting Text raises TextChanged again, and the check repeats on the
+                ' cleaned text.
+                z.Text = System.Text.RegularExpressions.Regex.Replace(z.Text, "[^a-zA-Z0-9 _]", "")
                 MsgBox("Unzulässiges Zeichen.", , "DALVETO Fehler")
             End If
         End If
@@ -338,7 +338,7 @@ Partial Public Class frmProjectControl
             Me.Text = "Projekt - " & y.Text
         Else
             If (y.Text.Length > 0) Then
-                y.Text = y.Text.Substring(0, y.Text.Length - 1)
+                y.Text = System.Text.RegularExpressions.Regex.Replace(y.Text, "[^a-zA-Z0-9 _]", "")
                 MsgBox("Unzulässiges Zeichen.", , "DALVETO Fehler")
             End If
         End If
