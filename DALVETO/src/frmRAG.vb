@@ -249,6 +249,7 @@ Public Class frmRAG
                 ' year. Running twice on the same day produces the same path.
                 mydoc.SaveAs(fbd.SelectedPath & "\Ampel Schablone - " & Connect.projectProperties.projectReference & " - " & Date.Today.Day & "-" & Date.Today.Month & "-" & Date.Today.Year & ".mmap", False)
             Catch ex0 As Exception
+                MsgBox(ex0.Message, MsgBoxStyle.OkOnly, "DALVETO Fehler")
             End Try
             ' Closing ends the dialog once the map has been built, whether or not the save
             ' worked; the caller disposes it after ShowDialog returns.
