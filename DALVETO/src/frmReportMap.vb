@@ -106,7 +106,7 @@ Public Class frmReportMap
                     ' is joined with no separator and has to end in a backslash. File.Copy creates
                     ' no folders, so the project folder and its Project File subfolder must
                     ' already exist; a missing folder or template also ends in the outer Catch.
-                    System.IO.File.Copy(Connect.path() & "Word Templates\Bericht zur Empfehlung der Folgeaktivitäten (Template).doc", Connect.myProject.saveLocation & "\" & Connect.myProject.projectReference & " - " & Connect.myProject.projectName & "\Project File\" & Connect.myProject.projectReference & " - " & Connect.myProject.projectName & " - Bericht zur Empfehlung der Folgeaktivitäten - " & Me.TextBox1.Text & ".doc", False)
+                    System.IO.File.Copy(Connect.path() & "Word Templates\Follow on Actions Report (Template).doc", Connect.myProject.saveLocation & "\" & Connect.myProject.projectReference & " - " & Connect.myProject.projectName & "\Project File\" & Connect.myProject.projectReference & " - " & Connect.myProject.projectName & " - Bericht zur Empfehlung der Folgeaktivitäten - " & Me.TextBox1.Text & ".doc", False)
 
                     'Otherwise the document already exists
                 Else
@@ -262,7 +262,7 @@ Public Class frmReportMap
                         'Try to create the report
                         Try
                             'copy a new version over the top
-                            System.IO.File.Copy(Connect.path() & "Word Templates\Autorisierung des Projektabschlusses (Template).doc", Connect.myProject.saveLocation & "\" & Connect.myProject.projectReference & " - " & Connect.myProject.projectName & "\Project File\" & Connect.myProject.projectReference & " - " & Connect.myProject.projectName & " - Autorisierung des Projektabschlusses - " & Me.TextBox1.Text & ".doc", True)
+                            System.IO.File.Copy(Connect.path() & "Word Templates\Closure Authorisation (Template).doc", Connect.myProject.saveLocation & "\" & Connect.myProject.projectReference & " - " & Connect.myProject.projectName & "\Project File\" & Connect.myProject.projectReference & " - " & Connect.myProject.projectName & " - Autorisierung des Projektabschlusses - " & Me.TextBox1.Text & ".doc", True)
 
                         Catch
 
