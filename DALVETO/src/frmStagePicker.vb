@@ -150,10 +150,12 @@ Public Class frmStagePicker
                     End If
                 End If
             Catch ex As Exception
-                ' An exception from the first copy is caught here and not shown, for example a
-                ' missing template or a missing stage folder. The routine still adds the link
-                ' topic and still starts the file at that path.
+                ' An exception from the first copy is caught here, for example a missing template
+                ' or a missing stage folder. A message is shown and the routine ends without
+                ' adding a link topic or starting a file.
                 exException = ex
+                MsgBox("Wir entschuldigen uns, hat es ein Fehler gewesen und DALVETO ist nicht in der Lage, diese Aufgabe für.", MsgBoxStyle.OkOnly, "DALVETO Fehler")
+                Exit Sub
             End Try
 
             ' Opens the documentation map on every call. It is saved after the link is added but
@@ -208,9 +210,11 @@ Public Class frmStagePicker
                     End If
                 End If
             Catch ex As Exception
-                ' As in the Word branch, a failed first copy is swallowed here, and the routine
-                ' goes on to open whatever file is at that path.
+                ' As in the Word branch, a failed first copy shows a message here, and the routine
+                ' ends without opening a map.
                 exCreated = ex
+                MsgBox("Wir entschuldigen uns, hat es ein Fehler gewesen und DALVETO ist nicht in der Lage, diese Aufgabe für.", MsgBoxStyle.OkOnly, "DALVETO Fehler")
+                Exit Sub
             End Try
             'The create prints values to the document & adds a stage in the doc to reflect the new stage
             'Open files
@@ -278,9 +282,11 @@ Public Class frmStagePicker
                     End If
                 End If
             Catch ex As Exception
-                ' A failure of the first copy is caught and not shown. Linking and Process.Start
-                ' still follow.
+                ' A failure of the first copy shows a message, and the routine ends without
+                ' linking or starting the file.
                 exException = ex
+                MsgBox("Wir entschuldigen uns, hat es ein Fehler gewesen und DALVETO ist nicht in der Lage, diese Aufgabe für.", MsgBoxStyle.OkOnly, "DALVETO Fehler")
+                Exit Sub
             End Try
 
             doc = Connect.applicationObject.Documents.Open(Connect.myProject.mapPathPrefix & " - Projekt Dokumentation Schablone.mmap")
@@ -325,6 +331,8 @@ Public Class frmStagePicker
                 End If
             Catch ex As Exception
                 exCreated = ex
+                MsgBox("Wir entschuldigen uns, hat es ein Fehler gewesen und DALVETO ist nicht in der Lage, diese Aufgabe für.", MsgBoxStyle.OkOnly, "DALVETO Fehler")
+                Exit Sub
             End Try
             'The create prints values to the document & adds a stage in the doc to reflect the new stage
             'Open files
@@ -387,9 +395,11 @@ Public Class frmStagePicker
                     End If
                 End If
             Catch ex As Exception
-                ' A failed first copy is swallowed here, and the routine still links and starts
-                ' the file.
+                ' A failed first copy shows a message here, and the routine ends without linking
+                ' or starting the file.
                 exException = ex
+                MsgBox("Wir entschuldigen uns, hat es ein Fehler gewesen und DALVETO ist nicht in der Lage, diese Aufgabe für.", MsgBoxStyle.OkOnly, "DALVETO Fehler")
+                Exit Sub
             End Try
 
             doc = Connect.applicationObject.Documents.Open(Connect.myProject.mapPathPrefix & " - Projekt Dokumentation Schablone.mmap")
@@ -431,6 +441,8 @@ Public Class frmStagePicker
                 End If
             Catch ex As Exception
                 exCreated = ex
+                MsgBox("Wir entschuldigen uns, hat es ein Fehler gewesen und DALVETO ist nicht in der Lage, diese Aufgabe für.", MsgBoxStyle.OkOnly, "DALVETO Fehler")
+                Exit Sub
             End Try
             'The create prints values to the document & adds a stage in the doc to reflect the new stage
             'Open files
@@ -489,9 +501,11 @@ Public Class frmStagePicker
                     End If
                 End If
             Catch ex As Exception
-                ' A failed first copy is swallowed here, and the routine still links and starts
-                ' the file.
+                ' A failed first copy shows a message here, and the routine ends without linking
+                ' or starting the file.
                 exException = ex
+                MsgBox("Wir entschuldigen uns, hat es ein Fehler gewesen und DALVETO ist nicht in der Lage, diese Aufgabe für.", MsgBoxStyle.OkOnly, "DALVETO Fehler")
+                Exit Sub
             End Try
 
             doc = Connect.applicationObject.Documents.Open(Connect.myProject.mapPathPrefix & " - Projekt Dokumentation Schablone.mmap")
@@ -533,6 +547,8 @@ Public Class frmStagePicker
                 End If
             Catch ex As Exception
                 exCreated = ex
+                MsgBox("Wir entschuldigen uns, hat es ein Fehler gewesen und DALVETO ist nicht in der Lage, diese Aufgabe für.", MsgBoxStyle.OkOnly, "DALVETO Fehler")
+                Exit Sub
             End Try
             'The create prints values to the document & adds a stage in the doc to reflect the new stage
             'Open files
@@ -591,9 +607,11 @@ Public Class frmStagePicker
                     End If
                 End If
             Catch ex As Exception
-                ' A failed first copy is swallowed here, and the routine still links and starts
-                ' the file.
+                ' A failed first copy shows a message here, and the routine ends without linking
+                ' or starting the file.
                 exException = ex
+                MsgBox("Wir entschuldigen uns, hat es ein Fehler gewesen und DALVETO ist nicht in der Lage, diese Aufgabe für.", MsgBoxStyle.OkOnly, "DALVETO Fehler")
+                Exit Sub
             End Try
 
             doc = Connect.applicationObject.Documents.Open(Connect.myProject.mapPathPrefix & " - Projekt Dokumentation Schablone.mmap")
@@ -635,6 +653,8 @@ Public Class frmStagePicker
                 End If
             Catch ex As Exception
                 exCreated = ex
+                MsgBox("Wir entschuldigen uns, hat es ein Fehler gewesen und DALVETO ist nicht in der Lage, diese Aufgabe für.", MsgBoxStyle.OkOnly, "DALVETO Fehler")
+                Exit Sub
             End Try
             'The create prints values to the document & adds a stage in the doc to reflect the new stage
             'Open files
@@ -693,9 +713,11 @@ Public Class frmStagePicker
                     End If
                 End If
             Catch ex As Exception
-                ' A failed first copy is swallowed here, and the routine still links and starts
-                ' the file.
+                ' A failed first copy shows a message here, and the routine ends without linking
+                ' or starting the file.
                 exException = ex
+                MsgBox("Wir entschuldigen uns, hat es ein Fehler gewesen und DALVETO ist nicht in der Lage, diese Aufgabe für.", MsgBoxStyle.OkOnly, "DALVETO Fehler")
+                Exit Sub
             End Try
 
             doc = Connect.applicationObject.Documents.Open(Connect.myProject.mapPathPrefix & " - Projekt Dokumentation Schablone.mmap")
@@ -737,6 +759,8 @@ Public Class frmStagePicker
                 End If
             Catch ex As Exception
                 exCreated = ex
+                MsgBox("Wir entschuldigen uns, hat es ein Fehler gewesen und DALVETO ist nicht in der Lage, diese Aufgabe für.", MsgBoxStyle.OkOnly, "DALVETO Fehler")
+                Exit Sub
             End Try
             'The create prints values to the document & adds a stage in the doc to reflect the new stage
             'Open files
@@ -795,9 +819,11 @@ Public Class frmStagePicker
                     End If
                 End If
             Catch ex As Exception
-                ' A failed first copy is swallowed here, and the routine still links and starts
-                ' the file.
+                ' A failed first copy shows a message here, and the routine ends without linking
+                ' or starting the file.
                 exException = ex
+                MsgBox("Wir entschuldigen uns, hat es ein Fehler gewesen und DALVETO ist nicht in der Lage, diese Aufgabe für.", MsgBoxStyle.OkOnly, "DALVETO Fehler")
+                Exit Sub
             End Try
 
             doc = Connect.applicationObject.Documents.Open(Connect.myProject.mapPathPrefix & " - Projekt Dokumentation Schablone.mmap")
@@ -839,6 +865,8 @@ Public Class frmStagePicker
                 End If
             Catch ex As Exception
                 exCreated = ex
+                MsgBox("Wir entschuldigen uns, hat es ein Fehler gewesen und DALVETO ist nicht in der Lage, diese Aufgabe für.", MsgBoxStyle.OkOnly, "DALVETO Fehler")
+                Exit Sub
             End Try
             'The create prints values to the document & adds a stage in the doc to reflect the new stage
             'Open files
@@ -897,9 +925,11 @@ Public Class frmStagePicker
                     End If
                 End If
             Catch ex As Exception
-                ' A failed first copy is swallowed here, and the routine still links and starts
-                ' the file.
+                ' A failed first copy shows a message here, and the routine ends without linking
+                ' or starting the file.
                 exException = ex
+                MsgBox("Wir entschuldigen uns, hat es ein Fehler gewesen und DALVETO ist nicht in der Lage, diese Aufgabe für.", MsgBoxStyle.OkOnly, "DALVETO Fehler")
+                Exit Sub
             End Try
 
             doc = Connect.applicationObject.Documents.Open(Connect.myProject.mapPathPrefix & " - Projekt Dokumentation Schablone.mmap")
@@ -941,6 +971,8 @@ Public Class frmStagePicker
                 End If
             Catch ex As Exception
                 exCreated = ex
+                MsgBox("Wir entschuldigen uns, hat es ein Fehler gewesen und DALVETO ist nicht in der Lage, diese Aufgabe für.", MsgBoxStyle.OkOnly, "DALVETO Fehler")
+                Exit Sub
             End Try
             'The create prints values to the document & adds a stage in the doc to reflect the new stage
             'Open files
@@ -999,9 +1031,11 @@ Public Class frmStagePicker
                     End If
                 End If
             Catch ex As Exception
-                ' A failed first copy is swallowed here, and the routine still links and starts
-                ' the file.
+                ' A failed first copy shows a message here, and the routine ends without linking
+                ' or starting the file.
                 exException = ex
+                MsgBox("Wir entschuldigen uns, hat es ein Fehler gewesen und DALVETO ist nicht in der Lage, diese Aufgabe für.", MsgBoxStyle.OkOnly, "DALVETO Fehler")
+                Exit Sub
             End Try
 
             doc = Connect.applicationObject.Documents.Open(Connect.myProject.mapPathPrefix & " - Projekt Dokumentation Schablone.mmap")
@@ -1043,6 +1077,8 @@ Public Class frmStagePicker
                 End If
             Catch ex As Exception
                 exCreated = ex
+                MsgBox("Wir entschuldigen uns, hat es ein Fehler gewesen und DALVETO ist nicht in der Lage, diese Aufgabe für.", MsgBoxStyle.OkOnly, "DALVETO Fehler")
+                Exit Sub
             End Try
             'The create prints values to the document & adds a stage in the doc to reflect the new stage
             'Open files
@@ -1116,7 +1152,7 @@ Public Class frmStagePicker
                     exceptionAuthorisation()
             End Select
             ' This runs after whichever routine was called, including one that returned early
-            ' because the user declined to overwrite or the overwrite copy failed. In those cases
+            ' because the user declined to overwrite or a copy failed. In those cases
             ' the caller also sees OK. Setting DialogResult on a modally shown form closes it.
             DialogResult = Windows.Forms.DialogResult.OK
         End If
@@ -1132,11 +1168,10 @@ Public Class frmStagePicker
         If rgx.IsMatch(TextBox1.Text) Then
             'If an invalid character is entered, don't allow it & delete any undesired characters
         ElseIf TextBox1.Text.Length > 0 Then
-            ' Setting Text raises TextChanged again, so this handler runs recursively. Each pass
-            ' drops the last character and shows one message, until the text matches or is empty.
-            ' Only the end is trimmed. With "ab#cd", first "d", then "c", then "#" are removed,
-            ' which leaves "ab" after three messages.
-            TextBox1.Text = TextBox1.Text.Substring(0, TextBox1.Text.Length - 1)
+            ' Setting Text raises TextChanged again, so this handler runs once more on the cleaned
+            ' text. Every character outside the allowed set is removed wherever it stands, and one
+            ' message is shown. With "ab#cd", only "#" is removed, which leaves "abcd".
+            TextBox1.Text = Regex.Replace(TextBox1.Text, "[^a-zA-Z0-9 _]", "")
             MsgBox("Ungültig Charakter", MsgBoxStyle.OkOnly, "DALVETO Benachrichtigung")
         End If
     End Sub
