@@ -103,6 +103,7 @@ Public Class frmTask
                 MsgBox("Please select as stage to add a task to.", , "DALVETO Notification")
             End If
         Catch Exc As Exception
+            MsgBox("The task could not be created: " & Exc.Message, MsgBoxStyle.Exclamation, "DALVETO Notification")
         End Try
     End Sub
 End Class
