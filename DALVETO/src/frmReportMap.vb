@@ -929,9 +929,9 @@ Public Class frmReportMap
     ''' <summary>
     ''' Limits the reference number to letters A to Z in either case, digits, space and underscore.
     ''' The reference becomes part of file names, hyperlinks and topic text, and this handler is the
-    ''' only check on it in this form. When the text fails the pattern, the last character is
-    ''' dropped and a message is shown. Setting Text raises TextChanged again, and that nested run
-    ''' sees the shortened text, so typing "R7-" leaves "R7" with one message. An empty box matches
+    ''' only check on it in this form. When the text fails the pattern, every character outside the
+    ''' set is removed and a message is shown. Setting Text raises TextChanged again, and that nested
+    ''' run sees the cleaned text, so typing "R7-" leaves "R7" with one message. An empty box matches
     ''' neither branch and is accepted, so OK can run with an empty reference.
     ''' </summary>
     Private Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox1.TextChanged
@@ -942,9 +942,8 @@ Public Class frmReportMap
         If regexObj.IsMatch(Me.TextBox1.Text) Then
 
         ElseIf Me.TextBox1.Text.Length > 0 Then
-            ' Removes exactly one character from the end. Length - 1 cannot go negative here
-            ' because the ElseIf guarantees Length > 0.
-            Me.TextBox1.Text = Microsoft.VisualBasic.Left(Me.TextBox1.Text, Me.TextBox1.Text.Length - 1)
+            ' Removes every character outside the allowed set, wherever it was entered.
+            Me.TextBox1.Text = System.Text.RegularExpressions.Regex.Replace(Me.TextBox1.Text, "[^a-zA-Z0-9 _]", "")
             MsgBox("Ungültige Charakter", , "DALVETO Benachrichtigung")
         End If
     End Sub
