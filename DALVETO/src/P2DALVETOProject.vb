@@ -50,7 +50,7 @@ Public Class P2DALVETOProject : Implements IComparable
     Public Function CompareTo(ByVal obj As Object) As Integer Implements IComparable.CompareTo
         If Not TypeOf obj Is P2DALVETOProject Then Throw New ArgumentException("Der Objekt muss vom Typ ‘P2DALVETOProjekt ")
         Dim other As P2DALVETOProject = obj
-        Return Me.projectName - other.projectName
+        Return String.Compare(Me.projectName, other.projectName)
     End Function
 
 
