@@ -87,9 +87,10 @@ Public Class FormsTests
 
     <Fact>
     Public Sub DeleteProject_RemovesItFromBothLists_AndKeepsItsFolder()
+        Dim entry As String = "F03 - Delete"
         WithAddin(Function(f)
                       If Not TypeOf f Is frmDeleteProject Then Return False
-                      FormsDriver.Pick(f, "F03 - Delete")
+                      FormsDriver.Pick(f, entry)
                       FormsDriver.Later(f, Sub() DialogAnswerer.Click(f, "Button1"))
                       Return True
                   End Function,
@@ -104,6 +105,16 @@ Public Class FormsTests
                       Assert.Contains("F03a", lists.Item1)
                       Assert.Contains("F03a", lists.Item2)
                       Assert.True(Directory.Exists(folder))
+
+                      ' A listed project without a properties entry leaves the other projects' entries alone.
+                      entry = "F04 - Bare"
+                      MakeProject("F04", "Bare")
+                      Connect.propertiesCollection.deleteProject(Connect.propertiesCollection.propertiesCollection.Length - 1, Connect.propertiesCollection.propertiesCollection)
+                      Connect.saveProperties()
+                      ProjectButton(host, "Löschen").Click()
+                      lists = Listed()
+                      Assert.DoesNotContain("F04", lists.Item1)
+                      Assert.Contains("F03a", lists.Item2)
                   End Sub)
     End Sub
 

@@ -252,6 +252,15 @@ Public Class JobsTests
                      Run(host, "repFollowCom", Fill("R-", True))
                      Assert.Contains(Messages, Function(m) m.Contains("Ungültige Charakter"))
                      AssertFiledAndLinked(host, dir, "R", ".doc")
+                     ' Inside the reference, only the refused character goes.
+                     Run(host, "authContCom", Fill("S#2", True, "Phase1"))
+                     AssertFiledAndLinked(host, dir, "S2", ".doc")
+
+                     ' A stage topic added by hand has no stage folder: the copy fails, is reported, and nothing is linked or opened.
+                     Map(host, dir, "Projekt Ausführung Schablone").CentralTopic.AddSubTopic("Phase2")
+                     Run(host, "authContCom", Fill("SC2", True, "Phase2"))
+                     Assert.Contains(Messages, Function(m) m.Contains("nicht in der Lage"))
+                     AssertLinksResolve(host, dir)
                  End Sub)
     End Sub
 
