@@ -127,7 +127,7 @@ Partial Public Class frmProjectControl
         ' prjSave\R1 - Alpha\R1 - Alpha - <name>.mmap. Doc.Save at the end writes over that copy
         ' in place.
         Doc = Connect.applicationObject.Documents.Open(prjSave & "\" & prjRef & " - " & prjName & "\" & prjRef & " - " & prjName & " - Projekt Organisationsstruktur Schablone.mmap")
-        Call bT.run(Doc, prjName, prjRef, x.Text, prjDate)
+        Call bT.run(Doc, prjName, prjRef, txtAuthor.Text, prjDate)
 
         Topic = Doc.CentralTopic
 
@@ -234,7 +234,7 @@ Partial Public Class frmProjectControl
         Doc = Connect.applicationObject.Documents.Open(prjSave & "\" & prjRef & " - " & prjName & "\" & prjRef & " - " & prjName & " - Projekt Kommunikation Schablone.mmap")
 
         Topic = Doc.CentralTopic
-        Call bT.run(Doc, prjName, prjRef, x.Text, prjDate)
+        Call bT.run(Doc, prjName, prjRef, txtAuthor.Text, prjDate)
 
         'add mindstep pane
         Call Connect.addControlStripCentral(Topic)
@@ -293,7 +293,7 @@ Partial Public Class frmProjectControl
 
         'set color
         Topic.FillColor.SetARGB(126, 255, 255, 153)
-        Call bT.run(Doc, prjName, prjRef, x.Text, prjDate)
+        Call bT.run(Doc, prjName, prjRef, txtAuthor.Text, prjDate)
 
         'rename stage
         Topic.Text = "Ausführung Schablone"
@@ -317,7 +317,7 @@ Partial Public Class frmProjectControl
 
         'add mindstep pane
         Topic = Doc.Selection.PrimaryTopic
-        Call bT.run(Doc, prjName, prjRef, x.Text, prjDate)
+        Call bT.run(Doc, prjName, prjRef, txtAuthor.Text, prjDate)
         Call Connect.addControlStripCentral(Topic)
         Topic.FillColor.SetARGB(126, 255, 255, 153)
 

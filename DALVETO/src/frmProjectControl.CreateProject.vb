@@ -8,7 +8,7 @@ Namespace DALVETO
 Partial Public Class frmProjectControl
     Inherits System.Windows.Forms.Form
 
-    Private Sub MenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles f.Click
+    Private Sub btnCreateProject_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCreateProject.Click
         ' Shared, so other code can read the choice made in this dialog.
         If (RadioButton1.Checked) Then
             wordFlag = True
@@ -18,37 +18,37 @@ Partial Public Class frmProjectControl
 
         ' Text still holding the placeholder "Erforderlich" counts as empty, so a field the user
         ' never edited fails the check.
-        If InStr(Me.z.Text, "Erforderlich") Or Me.z.Text = "" Then
+        If InStr(Me.txtProjectNumber.Text, "Erforderlich") Or Me.txtProjectNumber.Text = "" Then
             MsgBox("Bitte geben Sie ein Referenz-Projekt an!", , "DALVETO Benachrichtigung")
-            Me.z.Focus()
+            Me.txtProjectNumber.Focus()
 
             Return
         End If
 
         ' The project folder is named reference & " - " & name, so a reference containing that
         ' separator is refused.
-        If InStr(Me.z.Text, " - ") Then
+        If InStr(Me.txtProjectNumber.Text, " - ") Then
             MsgBox("Sie haben in Ihrem " & "Porojekt-Verweis keine Berechtigung")
 
             Return
         End If
 
-        If InStr(Me.y.Text, "Erforderlich") Or Me.y.Text = "" Then
+        If InStr(Me.txtProjectName.Text, "Erforderlich") Or Me.txtProjectName.Text = "" Then
             MsgBox("Bitte geben Sie den Name des Projekts", , "DALVETO Benachrichtigung")
-            Me.y.Focus()
+            Me.txtProjectName.Focus()
             Return
         End If
 
-        If InStr(Me.x.Text, "Erforderlich") Or Me.x.Text.Length <= 0 Then
+        If InStr(Me.txtAuthor.Text, "Erforderlich") Or Me.txtAuthor.Text.Length <= 0 Then
             MsgBox("Bitte geben Sie den Namen des Autors an!", , "DALVETO Benachrichtigung")
-            Me.x.Focus()
+            Me.txtAuthor.Focus()
 
             Return
         End If
 
-        If InStr(Me.g.Text, "Erforderlich") Or Me.g.Text.Length <= 0 Then
+        If InStr(Me.txtSaveLocation.Text, "Erforderlich") Or Me.txtSaveLocation.Text.Length <= 0 Then
             MsgBox("Bitte wählen Sie einen Speicherort für das Projekt zu speichern", , "DALVETO Projekt speichern")
-            Me.h.Focus()
+            Me.btnBrowse.Focus()
 
             Return
         End If
@@ -65,7 +65,7 @@ Partial Public Class frmProjectControl
 
         ' 1 aborts. 2 replaces the project's existing entry in Properties.xml. 3 adds a new entry
         ' to both registries. Any other value does nothing.
-        Select Case overwriteFile(Me.g.Text)
+        Select Case overwriteFile(Me.txtSaveLocation.Text)
             Case 1
                 Return
 
@@ -77,24 +77,24 @@ Partial Public Class frmProjectControl
                     ' folders and documents are created.
                     Me.Visible = False
 
-                    prjRef = Me.z.Text
-                    prjName = Me.y.Text
+                    prjRef = Me.txtProjectNumber.Text
+                    prjName = Me.txtProjectName.Text
 
-                    prjSave = Me.g.Text
+                    prjSave = Me.txtSaveLocation.Text
 
-                    refText = Me.z.Text
-                    nameText = Me.y.Text
+                    refText = Me.txtProjectNumber.Text
+                    nameText = Me.txtProjectName.Text
 
 
                     Dim projectProperty As ProjectProperties
                     Dim propertyProjects As ProjectsProperties
 
 
-                    Dim meinProjekt As New P2DALVETOProject(refText, nameText, Me.g.Text)
+                    Dim meinProjekt As New P2DALVETOProject(refText, nameText, Me.txtSaveLocation.Text)
                     Dim meineProjekts As New P2DALVETOProjects()
                     ' These objects must be built before CreateProject, because CreateProject
-                    ' clears z, y and g.
-                    projectProperty = New ProjectProperties(Me.z.Text, Me.y.Text, Me.g.Text, Me.x.Text)
+                    ' clears txtProjectNumber, txtProjectName and txtSaveLocation.
+                    projectProperty = New ProjectProperties(Me.txtProjectNumber.Text, Me.txtProjectName.Text, Me.txtSaveLocation.Text, Me.txtAuthor.Text)
                     propertyProjects = New ProjectsProperties()
 
                     CreateProject()
@@ -144,10 +144,10 @@ Partial Public Class frmProjectControl
 
                     ' Restoring the placeholders makes the checks above reject the fields until
                     ' the user enters new values.
-                    Me.z.Text = "Erforderlich"
-                    Me.y.Text = "Erforderlich"
-                    Me.x.Text = "Erforderlich"
-                    Me.g.Text = ""
+                    Me.txtProjectNumber.Text = "Erforderlich"
+                    Me.txtProjectName.Text = "Erforderlich"
+                    Me.txtAuthor.Text = "Erforderlich"
+                    Me.txtSaveLocation.Text = ""
 
 
                     MsgBox(" Ihr Projekt wurde erfolgreich erstellt" & Chr(13) & "Bitte klicken Sie auf die Taste ‘Öffnen’, um Ihr Projekt zu sehen.", MsgBoxStyle.Information, "DALVETO   -   Erzeugen Projekt")
@@ -166,21 +166,21 @@ Partial Public Class frmProjectControl
                     Dim refText, nameText As String
                     Me.Visible = False
 
-                    prjRef = Me.z.Text
-                    prjName = Me.y.Text
+                    prjRef = Me.txtProjectNumber.Text
+                    prjName = Me.txtProjectName.Text
 
-                    prjSave = Me.g.Text
+                    prjSave = Me.txtSaveLocation.Text
 
-                    refText = Me.z.Text
-                    nameText = Me.y.Text
+                    refText = Me.txtProjectNumber.Text
+                    nameText = Me.txtProjectName.Text
 
 
                     Dim projectProperty As ProjectProperties
                     Dim propertyProjects As ProjectsProperties
 
 
-                    Dim meinProjekt As New P2DALVETOProject(refText, nameText, Me.g.Text)
-                    projectProperty = New ProjectProperties(Me.z.Text, Me.y.Text, Me.g.Text, Me.x.Text)
+                    Dim meinProjekt As New P2DALVETOProject(refText, nameText, Me.txtSaveLocation.Text)
+                    projectProperty = New ProjectProperties(Me.txtProjectNumber.Text, Me.txtProjectName.Text, Me.txtSaveLocation.Text, Me.txtAuthor.Text)
 
                     Dim meineProjekts As New P2DALVETOProjects()
                     propertyProjects = New ProjectsProperties()
@@ -228,10 +228,10 @@ Partial Public Class frmProjectControl
                     Connect.projectLoaded = True
 
 
-                    Me.z.Text = "Erforderlich"
-                    Me.y.Text = "Erforderlich"
-                    Me.x.Text = "Erforderlich"
-                    Me.g.Text = ""
+                    Me.txtProjectNumber.Text = "Erforderlich"
+                    Me.txtProjectName.Text = "Erforderlich"
+                    Me.txtAuthor.Text = "Erforderlich"
+                    Me.txtSaveLocation.Text = ""
 
                     MsgBox("Ihr Projekt wurde erfolgreich erstellt" & Chr(13) & "Bitte klicken Sie auf die Taste ‘Öffnen’, um Ihr Projekt zu sehen.", MsgBoxStyle.Information, "DALVETO   -   Erzeugen Projekt")
                     DialogResult = Windows.Forms.DialogResult.OK
@@ -271,12 +271,12 @@ Partial Public Class frmProjectControl
         Next myDoc       '-- Get the next open Document.
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles h.Click
+    Private Sub btnBrowse_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
         ' The dialog result is not checked. On Cancel, SelectedPath keeps its earlier value, and
-        ' that value is written to g.
+        ' that value is written to txtSaveLocation.
         ProjectSaveLocationDialog1.ShowDialog()
         prjSave = ProjectSaveLocationDialog1.SelectedPath
-        Me.g.Text = prjSave
+        Me.txtSaveLocation.Text = prjSave
 
     End Sub
 
@@ -284,19 +284,19 @@ Partial Public Class frmProjectControl
 
         ' The shared fields are captured before the controls are cleared, because the folder and
         ' document steps read these fields, not the controls.
-        prjRef = Me.z.Text
-        prjName = Me.y.Text
-        prjOver = Me.i.Text
-        prjDate = Me.j.Value
+        prjRef = Me.txtProjectNumber.Text
+        prjName = Me.txtProjectName.Text
+        prjOver = Me.txtOverview.Text
+        prjDate = Me.creationDate.Value
 
-        prjSave = Me.g.Text
+        prjSave = Me.txtSaveLocation.Text
 
 
-        Me.z.Text = ""
-        Me.y.Text = ""
-        Me.i.Text = ""
-        Me.j.Value = Now()
-        Me.g.Text = ""
+        Me.txtProjectNumber.Text = ""
+        Me.txtProjectName.Text = ""
+        Me.txtOverview.Text = ""
+        Me.creationDate.Value = Now()
+        Me.txtSaveLocation.Text = ""
 
 
         Call Me.Generate_Project_Structure()

@@ -49,7 +49,7 @@ Partial Public Class frmProjectControl
         ' Alpha - Projekt Management Schablone.mmap", which must already exist.
         Doc = Connect.applicationObject.Documents(False).Open(prjSave & "\" & prjRef & " - " & prjName & "\" & prjRef & " - " & prjName & " - Projekt Management Schablone.mmap", "", False)
 
-        bT.run(Doc, prjName, prjRef, x.Text, prjDate)
+        bT.run(Doc, prjName, prjRef, txtAuthor.Text, prjDate)
 
         Topic = Doc.CentralTopic
         Connect.addControlStripCentral(Topic)

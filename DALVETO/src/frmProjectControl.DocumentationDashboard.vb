@@ -31,7 +31,7 @@ Partial Public Class frmProjectControl
 
         Doc = Connect.applicationObject.Documents(False).Open(prjSave & "\" & prjRef & " - " & prjName & "\" & prjRef & " - " & prjName & " - Projekt Dokumentation Schablone.mmap", "", False)
 
-        bT.run(Doc, prjName, prjRef, Me.x.Text, prjDate)
+        bT.run(Doc, prjName, prjRef, Me.txtAuthor.Text, prjDate)
 
         Topic = Doc.CentralTopic
         Connect.addControlStripCentral(Topic)

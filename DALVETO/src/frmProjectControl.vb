@@ -23,14 +23,14 @@ Partial Public Class frmProjectControl
     Friend WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
     Friend WithEvents ProjectSaveLocationDialog1 As System.Windows.Forms.FolderBrowserDialog
     Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
-    Friend WithEvents z As System.Windows.Forms.TextBox
-    Friend WithEvents y As System.Windows.Forms.TextBox
-    Friend WithEvents x As System.Windows.Forms.TextBox
-    Friend WithEvents f As System.Windows.Forms.Button
-    Friend WithEvents g As System.Windows.Forms.TextBox
-    Friend WithEvents h As System.Windows.Forms.Button
-    Friend WithEvents i As System.Windows.Forms.TextBox
-    Friend WithEvents j As System.Windows.Forms.DateTimePicker
+    Friend WithEvents txtProjectNumber As System.Windows.Forms.TextBox
+    Friend WithEvents txtProjectName As System.Windows.Forms.TextBox
+    Friend WithEvents txtAuthor As System.Windows.Forms.TextBox
+    Friend WithEvents btnCreateProject As System.Windows.Forms.Button
+    Friend WithEvents txtSaveLocation As System.Windows.Forms.TextBox
+    Friend WithEvents btnBrowse As System.Windows.Forms.Button
+    Friend WithEvents txtOverview As System.Windows.Forms.TextBox
+    Friend WithEvents creationDate As System.Windows.Forms.DateTimePicker
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
     Friend WithEvents RadioButton2 As System.Windows.Forms.RadioButton
     Friend WithEvents RadioButton1 As System.Windows.Forms.RadioButton
@@ -51,7 +51,7 @@ Partial Public Class frmProjectControl
     Public Sub New()
         MyBase.New()
         InitializeComponent()
-        j.Value = Date.Today.ToShortDateString
+        creationDate.Value = Date.Today.ToShortDateString
     End Sub
     '  Dispose Methode
 
@@ -74,14 +74,14 @@ Partial Public Class frmProjectControl
         Me.Label3 = New System.Windows.Forms.Label()
         Me.Label4 = New System.Windows.Forms.Label()
         Me.Label5 = New System.Windows.Forms.Label()
-        Me.z = New System.Windows.Forms.TextBox()
-        Me.y = New System.Windows.Forms.TextBox()
-        Me.x = New System.Windows.Forms.TextBox()
-        Me.i = New System.Windows.Forms.TextBox()
-        Me.j = New System.Windows.Forms.DateTimePicker()
-        Me.g = New System.Windows.Forms.TextBox()
-        Me.h = New System.Windows.Forms.Button()
-        Me.f = New System.Windows.Forms.Button()
+        Me.txtProjectNumber = New System.Windows.Forms.TextBox()
+        Me.txtProjectName = New System.Windows.Forms.TextBox()
+        Me.txtAuthor = New System.Windows.Forms.TextBox()
+        Me.txtOverview = New System.Windows.Forms.TextBox()
+        Me.creationDate = New System.Windows.Forms.DateTimePicker()
+        Me.txtSaveLocation = New System.Windows.Forms.TextBox()
+        Me.btnBrowse = New System.Windows.Forms.Button()
+        Me.btnCreateProject = New System.Windows.Forms.Button()
         Me.FolderBrowserDialog1 = New System.Windows.Forms.FolderBrowserDialog()
         Me.ProjectSaveLocationDialog1 = New System.Windows.Forms.FolderBrowserDialog()
         Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog()
@@ -140,82 +140,82 @@ Partial Public Class frmProjectControl
         Me.Label5.TabIndex = 0
         Me.Label5.Text = "Speicherort " & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10)
         '
-        'z
+        'txtProjectNumber
         '
-        Me.z.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.txtProjectNumber.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.z.Location = New System.Drawing.Point(129, 12)
-        Me.z.Name = "z"
-        Me.z.Size = New System.Drawing.Size(182, 20)
-        Me.z.TabIndex = 1
-        Me.z.Text = "Erforderlich"
+        Me.txtProjectNumber.Location = New System.Drawing.Point(129, 12)
+        Me.txtProjectNumber.Name = "txtProjectNumber"
+        Me.txtProjectNumber.Size = New System.Drawing.Size(182, 20)
+        Me.txtProjectNumber.TabIndex = 1
+        Me.txtProjectNumber.Text = "Erforderlich"
         '
-        'y
+        'txtProjectName
         '
-        Me.y.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.txtProjectName.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.y.Location = New System.Drawing.Point(129, 49)
-        Me.y.Name = "y"
-        Me.y.Size = New System.Drawing.Size(183, 20)
-        Me.y.TabIndex = 2
-        Me.y.Text = "Erforderlich"
+        Me.txtProjectName.Location = New System.Drawing.Point(129, 49)
+        Me.txtProjectName.Name = "txtProjectName"
+        Me.txtProjectName.Size = New System.Drawing.Size(183, 20)
+        Me.txtProjectName.TabIndex = 2
+        Me.txtProjectName.Text = "Erforderlich"
         '
-        'x
+        'txtAuthor
         '
-        Me.x.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.txtAuthor.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.x.Location = New System.Drawing.Point(129, 90)
-        Me.x.Name = "x"
-        Me.x.Size = New System.Drawing.Size(183, 20)
-        Me.x.TabIndex = 3
-        Me.x.Text = "Erforderlich"
+        Me.txtAuthor.Location = New System.Drawing.Point(129, 90)
+        Me.txtAuthor.Name = "txtAuthor"
+        Me.txtAuthor.Size = New System.Drawing.Size(183, 20)
+        Me.txtAuthor.TabIndex = 3
+        Me.txtAuthor.Text = "Erforderlich"
         '
-        'i
+        'txtOverview
         '
-        Me.i.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.txtOverview.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.i.Location = New System.Drawing.Point(12, 187)
-        Me.i.Multiline = True
-        Me.i.Name = "i"
-        Me.i.Size = New System.Drawing.Size(299, 42)
-        Me.i.TabIndex = 5
+        Me.txtOverview.Location = New System.Drawing.Point(12, 187)
+        Me.txtOverview.Multiline = True
+        Me.txtOverview.Name = "txtOverview"
+        Me.txtOverview.Size = New System.Drawing.Size(299, 42)
+        Me.txtOverview.TabIndex = 5
         '
-        'j
+        'creationDate
         '
-        Me.j.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.creationDate.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.j.Format = System.Windows.Forms.DateTimePickerFormat.[Short]
-        Me.j.Location = New System.Drawing.Point(143, 133)
-        Me.j.Name = "j"
-        Me.j.Size = New System.Drawing.Size(169, 20)
-        Me.j.TabIndex = 4
-        Me.j.Value = New Date(2006, 10, 4, 0, 0, 0, 0)
+        Me.creationDate.Format = System.Windows.Forms.DateTimePickerFormat.[Short]
+        Me.creationDate.Location = New System.Drawing.Point(143, 133)
+        Me.creationDate.Name = "creationDate"
+        Me.creationDate.Size = New System.Drawing.Size(169, 20)
+        Me.creationDate.TabIndex = 4
+        Me.creationDate.Value = New Date(2006, 10, 4, 0, 0, 0, 0)
         '
-        'g
+        'txtSaveLocation
         '
-        Me.g.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.txtSaveLocation.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.g.Location = New System.Drawing.Point(12, 259)
-        Me.g.Name = "g"
-        Me.g.Size = New System.Drawing.Size(270, 20)
-        Me.g.TabIndex = 0
+        Me.txtSaveLocation.Location = New System.Drawing.Point(12, 259)
+        Me.txtSaveLocation.Name = "txtSaveLocation"
+        Me.txtSaveLocation.Size = New System.Drawing.Size(270, 20)
+        Me.txtSaveLocation.TabIndex = 0
         '
-        'h
+        'btnBrowse
         '
-        Me.h.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.h.Location = New System.Drawing.Point(288, 259)
-        Me.h.Name = "h"
-        Me.h.Size = New System.Drawing.Size(23, 23)
-        Me.h.TabIndex = 6
-        Me.h.Text = "..."
+        Me.btnBrowse.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.btnBrowse.Location = New System.Drawing.Point(288, 259)
+        Me.btnBrowse.Name = "btnBrowse"
+        Me.btnBrowse.Size = New System.Drawing.Size(23, 23)
+        Me.btnBrowse.TabIndex = 6
+        Me.btnBrowse.Text = "..."
         '
-        'f
+        'btnCreateProject
         '
-        Me.f.Location = New System.Drawing.Point(13, 365)
-        Me.f.Name = "f"
-        Me.f.Size = New System.Drawing.Size(212, 23)
-        Me.f.TabIndex = 10
-        Me.f.Text = "Projekt erstellen"
+        Me.btnCreateProject.Location = New System.Drawing.Point(13, 365)
+        Me.btnCreateProject.Name = "btnCreateProject"
+        Me.btnCreateProject.Size = New System.Drawing.Size(212, 23)
+        Me.btnCreateProject.TabIndex = 10
+        Me.btnCreateProject.Text = "Projekt erstellen"
         '
         'FolderBrowserDialog1
         '
@@ -270,14 +270,14 @@ Partial Public Class frmProjectControl
         Me.BackColor = System.Drawing.Color.WhiteSmoke
         Me.ClientSize = New System.Drawing.Size(324, 403)
         Me.Controls.Add(Me.GroupBox1)
-        Me.Controls.Add(Me.z)
-        Me.Controls.Add(Me.y)
-        Me.Controls.Add(Me.x)
-        Me.Controls.Add(Me.j)
-        Me.Controls.Add(Me.i)
-        Me.Controls.Add(Me.h)
-        Me.Controls.Add(Me.g)
-        Me.Controls.Add(Me.f)
+        Me.Controls.Add(Me.txtProjectNumber)
+        Me.Controls.Add(Me.txtProjectName)
+        Me.Controls.Add(Me.txtAuthor)
+        Me.Controls.Add(Me.creationDate)
+        Me.Controls.Add(Me.txtOverview)
+        Me.Controls.Add(Me.btnBrowse)
+        Me.Controls.Add(Me.txtSaveLocation)
+        Me.Controls.Add(Me.btnCreateProject)
         Me.Controls.Add(Me.Label5)
         Me.Controls.Add(Me.Label4)
         Me.Controls.Add(Me.Label3)
@@ -313,32 +313,32 @@ Partial Public Class frmProjectControl
     End Property
 
     'TextZeichentest (alphanummerisch)
-    Private Sub a_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles z.TextChanged
+    Private Sub txtProjectNumber_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtProjectNumber.TextChanged
         Dim regex As New System.Text.RegularExpressions.Regex("^[a-zA-Z0-9 _]+$")
-        If regex.IsMatch(z.Text) Then
+        If regex.IsMatch(txtProjectNumber.Text) Then
             ' The caption follows whichever of the two boxes changed last.
-            Me.Text = "Projekt - " & z.Text
+            Me.Text = "Projekt - " & txtProjectNumber.Text
         Else
             ' An empty box fails the pattern, which needs at least one character, but this guard
             ' stops any trimming or message.
-            If (z.Text.Length > 0) Then
+            If (txtProjectNumber.Text.Length > 0) Then
                 ' Removes every character outside the allowed set, wherever it was entered.
                 ' Setting Text raises TextChanged again, and the check repeats on the
                 ' cleaned text.
-                z.Text = System.Text.RegularExpressions.Regex.Replace(z.Text, "[^a-zA-Z0-9 _]", "")
+                txtProjectNumber.Text = System.Text.RegularExpressions.Regex.Replace(txtProjectNumber.Text, "[^a-zA-Z0-9 _]", "")
                 MsgBox("Unzulässiges Zeichen.", , "DALVETO Fehler")
             End If
         End If
     End Sub
 
     'Zweites Textfeld Alphanummerisch
-    Private Sub b_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles y.TextChanged
+    Private Sub txtProjectName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtProjectName.TextChanged
         Dim regex As New System.Text.RegularExpressions.Regex("^[a-zA-Z0-9 _]+$")
-        If regex.IsMatch(y.Text) Then
-            Me.Text = "Projekt - " & y.Text
+        If regex.IsMatch(txtProjectName.Text) Then
+            Me.Text = "Projekt - " & txtProjectName.Text
         Else
-            If (y.Text.Length > 0) Then
-                y.Text = System.Text.RegularExpressions.Regex.Replace(y.Text, "[^a-zA-Z0-9 _]", "")
+            If (txtProjectName.Text.Length > 0) Then
+                txtProjectName.Text = System.Text.RegularExpressions.Regex.Replace(txtProjectName.Text, "[^a-zA-Z0-9 _]", "")
                 MsgBox("Unzulässiges Zeichen.", , "DALVETO Fehler")
             End If
         End If
@@ -352,7 +352,7 @@ Partial Public Class frmProjectControl
     Private Function overwriteFile(ByVal folderPath As String) As Integer
         Dim ow, Res As Integer
         Dim diOver As DirectoryInfo
-        Dim folderName As String = z.Text & " - " & y.Text
+        Dim folderName As String = txtProjectNumber.Text & " - " & txtProjectName.Text
 
         Dim dir As New DirectoryInfo(folderPath & "\")
 

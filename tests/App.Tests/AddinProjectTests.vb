@@ -38,11 +38,11 @@ Public Class AddinProjectTests
                        Sub(f As Form)
                            If TypeOf f Is frmProjectControl Then
                                shown = f
-                               f.Controls.Find("z", True)(0).Text = "P01"
-                               f.Controls.Find("y", True)(0).Text = "Alpha"
-                               f.Controls.Find("x", True)(0).Text = "Tester"
-                               f.Controls.Find("g", True)(0).Text = saveDir
-                               DialogAnswerer.Click(f, "f")
+                               f.Controls.Find("txtProjectNumber", True)(0).Text = "P01"
+                               f.Controls.Find("txtProjectName", True)(0).Text = "Alpha"
+                               f.Controls.Find("txtAuthor", True)(0).Text = "Tester"
+                               f.Controls.Find("txtSaveLocation", True)(0).Text = saveDir
+                               DialogAnswerer.Click(f, "btnCreateProject")
                            End If
                        End Sub
                    Using dialogs As New DialogAnswerer(fill)

@@ -73,10 +73,10 @@ Public Class JobsTests
         Dim save As String = Directory.CreateDirectory(Path.Combine(AddinFixture.ProgramFiles, "Jobs")).FullName
         Run(host, "newPrjCom", Sub(f)
                                    If TypeOf f Is frmProjectControl Then
-                                       SetText(f, "z", ref) : SetText(f, "y", "Job") : SetText(f, "x", "Tester") : SetText(f, "g", save)
-                                       CType(f.Controls.Find("j", True)(0), DateTimePicker).Value = Picked
+                                       SetText(f, "txtProjectNumber", ref) : SetText(f, "txtProjectName", "Job") : SetText(f, "txtAuthor", "Tester") : SetText(f, "txtSaveLocation", save)
+                                       CType(f.Controls.Find("creationDate", True)(0), DateTimePicker).Value = Picked
                                        Check(f, If(word, "RadioButton1", "RadioButton2"))
-                                       DialogAnswerer.Click(f, "f")
+                                       DialogAnswerer.Click(f, "btnCreateProject")
                                    End If
                                End Sub)
         For Each p As Form In System.Windows.Forms.Application.OpenForms.OfType(Of frmProgress)().ToList()
