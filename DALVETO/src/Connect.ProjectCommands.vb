@@ -407,11 +407,12 @@ Partial Public Class Connect
 
                         Try
                             ' Directory.Move throws if the target folder already exists or lies on
-                            ' another volume. Here the exception is only shown, and the command
-                            ' carries on.
+                            ' another volume. The exception is shown and the command ends, so
+                            ' neither list changes.
                             Directory.Move(projectsList.P2DALVETOProject(projectSelection.lstProject.SelectedIndex).getProjectPath, FolderBrowserDialog1.SelectedPath & "\" & projectFolderName)
                         Catch ex As Exception
                             MsgBox(ex.Message & vbCrLf & ex.StackTrace)
+                            Exit Sub
                         End Try
 
                         'if Path.selectedPath is a root folder i.e C:\ then only \ must be add
