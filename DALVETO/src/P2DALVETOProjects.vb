@@ -48,7 +48,7 @@ Namespace DALVETO
         Public Function findProject(ByVal aProject As P2DALVETOProject, ByRef projectCollection As P2DALVETOProjects) As Integer
 
             Dim i As Integer
-            If projectCollection.P2DALVETOProject.Length >= 0 Then
+            If projectCollection.P2DALVETOProject IsNot Nothing Then
                 i = -1
                 Try
 
@@ -73,6 +73,7 @@ Namespace DALVETO
                 End Try
 
             End If
+            Return -1
         End Function
     End Class
 
